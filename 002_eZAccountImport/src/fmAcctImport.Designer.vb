@@ -1,0 +1,55 @@
+Partial Class fmAcctImport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Lbl_CA As System.Windows.Forms.Label
+    Friend WithEvents Lbl_DN As System.Windows.Forms.Label
+    Friend WithEvents Lbl_DA As System.Windows.Forms.Label
+    Friend WithEvents cmImportTransactions As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tsmAddAlias As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmAddAlias1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmEditAlias As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ugQBData As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents lblQBAcct As System.Windows.Forms.Label
+    Friend WithEvents ugImportTransactions As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents UltraPanel1 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents UltraPanel2 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents tsLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tsbPref As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbRegInfo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbAliasPref As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbAudit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents scTransactions As System.Windows.Forms.SplitContainer
+    Friend WithEvents tpnlQuickBooksAcct As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblTranFilter As System.Windows.Forms.Label
+    Friend WithEvents tbpnlImport As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblImportHeader As System.Windows.Forms.Label
+    Friend WithEvents btnFilterImport As System.Windows.Forms.Button
+    Friend WithEvents btnAddtoQB As System.Windows.Forms.Button
+    Friend WithEvents btnSelectTransactions As System.Windows.Forms.Button
+    Friend WithEvents ucbAccounts As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents ucbClass As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents ucbPayee As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents ucbCustomersJobs As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents ucbCCAccts As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lblImportFilter As System.Windows.Forms.Label
+    Friend WithEvents ucQBFilter As Infragistics.Win.UltraWinGrid.UltraCombo
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tsmSplitTran As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmAssignInvBill As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmSetMatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbFile As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsddbtnTransactions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsmiNewFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiAddAlias As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiAssignInvoice As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiSplit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiSetMatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsddbtnTools As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsmiAddVendorCust As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiManageAlaises As System.Windows.Forms.ToolStripMenuItem
+End Class

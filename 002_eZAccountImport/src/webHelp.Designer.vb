@@ -1,0 +1,53 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class webHelp
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(webHelp))
+        Me.browserHelp = New System.Windows.Forms.WebBrowser()
+        Me.SuspendLayout()
+        '
+        'browserHelp
+        '
+        Me.browserHelp.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.browserHelp.Location = New System.Drawing.Point(0, 0)
+        Me.browserHelp.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.browserHelp.Name = "browserHelp"
+        Me.browserHelp.Size = New System.Drawing.Size(909, 510)
+        Me.browserHelp.TabIndex = 0
+        '
+        'webHelp
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(909, 510)
+        Me.Controls.Add(Me.browserHelp)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "webHelp"
+        Me.Text = "webHelp"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents browserHelp As System.Windows.Forms.WebBrowser
+End Class
