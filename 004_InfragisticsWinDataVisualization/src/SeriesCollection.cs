@@ -23,7 +23,7 @@ namespace Infragistics.Win.DataVisualization
 		/// </summary>
 		public event EventHandler CollectionResetting
 		{
-			// Attached when a handler is added; several adds can attach the forwarder more than
+			// Attached when a handler is added; detached first, so the forwarder is attached only
 			// once.
 			add
 			{
@@ -32,6 +32,7 @@ namespace Infragistics.Win.DataVisualization
 				{
 					// The forwarder is named for axes, but it raises this collection's series
 					// resetting event.
+					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseAxisCollectionResetting );
 					this.Target.Series.CollectionResetting += new EventHandler<EventArgs>( RaiseAxisCollectionResetting );
 				}
 			}

@@ -26,10 +26,11 @@ namespace Infragistics.Win.DataVisualization
 			add
 			{
 				_seriesCollectionResetting += value;
-				// Attached when a handler is added; several adds can attach the forwarder more
-				// than once.
+				// Attached when a handler is added; detached first, so the forwarder is attached
+				// only once.
 				if ( _seriesCollectionResetting != null )
 				{
+					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseSeriesCollectionResetting );
 					this.Target.Series.CollectionResetting += new EventHandler<EventArgs>( RaiseSeriesCollectionResetting );
 				}
 			}
