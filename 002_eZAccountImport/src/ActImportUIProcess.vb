@@ -1,4 +1,4 @@
-Imports QBClass.Common
+Imports QBClass8.Common
 Imports System.ComponentModel
 Imports Infragistics.Win.UltraWinGrid
 Imports BankAccount
@@ -270,13 +270,15 @@ Module ActImportUIProcess
                 ' Cancel returns False and nothing is saved.
                 If StartUp.GQBCompaniesFile.Rows.Count > 0 Then
                     ' multiple QB add to file
-                    Dim QBinput As New fmAddModQBFile
+                    Dim QBinput As New QBClass5.AddModQBFile
                     QBinput.ShowDialog()
                     If QBinput.DialogResult = Windows.Forms.DialogResult.Cancel Then
                         Return False
                     Else
                         ' add new line to settings file
-                        QBinput.GetData(newrow.CompanyName, newrow.Description, newrow.FullFileName, newrow.Version, newrow.Year, newrow.Country)
+                        Dim conntkt As String = "", installid As String = ""
+                        QBinput.GetData(newrow.CompanyName, newrow.Description, newrow.FullFileName, newrow.Version, newrow.Year, conntkt, installid)
+                        newrow.Country = StartUp._AcctingSoftwareCountry
                     End If
                 Else
                     ' first QB record
@@ -412,7 +414,7 @@ Module ActImportUIProcess
                 Try
                     GAcctSoftProvider.BeginSession()
                 Catch ex2 As Exception
-                    QBClass.Common.log.Error("Error on retry of access.", ex2)
+                    QBClass8.Common.log.Error("Error on retry of access.", ex2)
                     MessageBox.Show("QuickBooks connection failed. Please contact support.", "QuickBooks Connection Error")
                     Throw
                 End Try
@@ -534,7 +536,7 @@ Module ActImportUIProcess
             InitializeConfigSettings(configid)
 
         Catch ex As Exception
-            QBClass.Common.log.Error("Error thrown initializing application", ex)
+            QBClass8.Common.log.Error("Error thrown initializing application", ex)
             Throw
         End Try
         Logger.log.Debug("Exit:" & MethodBase.GetCurrentMethod.Name)
@@ -1980,7 +1982,7 @@ Module ActImportUIProcess
                                 billpayvendors.ImportRow(crow)
                             End If
                         Catch ex As Exception
-                            QBClass.Common.log.Error("There was adding vendor: " & crow.Name, ex)
+                            QBClass8.Common.log.Error("There was adding vendor: " & crow.Name, ex)
                             If Not bkWorker.CancellationPending Then
                                 bkWorker.CancelAsync()
                                 Application.DoEvents()
@@ -2021,7 +2023,7 @@ Module ActImportUIProcess
                                 bkWorker.CancelAsync()
                                 Application.DoEvents()
                             End If
-                            QBClass.Common.log.Error("There was updating existing vendor: " & crow.Name, ex)
+                            QBClass8.Common.log.Error("There was updating existing vendor: " & crow.Name, ex)
                             MessageBox.Show("There was an error updating vendor: " & crow.AccountNumber & ":" & crow.Name & " Error: " & ex.Message)
                             bkWorker.RunWorkerAsync()
                         End Try
@@ -2109,7 +2111,7 @@ Module ActImportUIProcess
                         CustomerList.ImportRow(crow)
 
                     Catch ex As Exception
-                        QBClass.Common.log.Error("There was adding vendor: " & crow.Name, ex)
+                        QBClass8.Common.log.Error("There was adding vendor: " & crow.Name, ex)
                         If Not bkWorker.CancellationPending Then
                             bkWorker.CancelAsync()
                             Application.DoEvents()

@@ -21,7 +21,7 @@ Module StartUp
         ' in the UnhandledExceptionEventHandler (MYExceptionHandler),
         ' in the ThreadExceptionEventHandler (MYThreadHandler)
         Try
-            eZ_Account_Import.StartUp.evretixErrorMode.SetError()
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then eZ_Account_Import.StartUp.evretixErrorMode.SetError()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

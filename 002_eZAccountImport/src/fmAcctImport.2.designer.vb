@@ -353,7 +353,7 @@ Partial Class fmAcctImport
         '
         Me.tsmSetMatch.Name = "tsmSetMatch"
         Me.tsmSetMatch.Size = New System.Drawing.Size(137, 22)
-        Me.tsmSetMatch.Text = "Set Match"
+        Me.tsmSetMatch.Text = "Set Matched"
         Me.tsmSetMatch.ToolTipText = "Set Transaction matched to selected Quickbooks Transaction"
         '
         'tsmSplitTran

@@ -336,9 +336,9 @@ Partial Public Class fmAcctImport
                     If ugImportTransactions.ActiveRow.Cells("Status").Value.ToString = "Unmatched" Or ugImportTransactions.ActiveRow.Cells("Status").Value.ToString = "Multi-Matched" Then
                         ugImportTransactions.ActiveRow.Cells("Status").Value = "Matched"
                         ActImportUIProcess.GMatchNbr = ActImportUIProcess.GMatchNbr + 1
-                        ' Action is False while the row is matched. ClearMatch sets it back to
+                        ' Import is False while the row is matched. ClearMatch sets it back to
                         ' True.
-                        ugImportTransactions.ActiveRow.Cells("Action").Value = False
+                        ugImportTransactions.ActiveRow.Cells("Import").Value = False
                         Me.MatchedNbrLbl.Text = ActImportUIProcess.GMatchNbr.ToString
                     End If
                 Else
@@ -368,7 +368,7 @@ Partial Public Class fmAcctImport
                         ActImportUIProcess.GMatchNbr = ActImportUIProcess.GMatchNbr + 1
                     End If
                     ugImportTransactions.ActiveRow.Cells("Status").Value = "Matched"
-                    ugImportTransactions.ActiveRow.Cells("Action").Value = False
+                    ugImportTransactions.ActiveRow.Cells("Import").Value = False
                     Me.MatchedNbrLbl.Text = ActImportUIProcess.GMatchNbr.ToString
                 End If
             Else
@@ -381,7 +381,7 @@ Partial Public Class fmAcctImport
         Logger.log.Debug("Enter:" & MethodBase.GetCurrentMethod().Name)
         ugImportTransactions.ActiveRow.Cells("AcctSoftID").Value = ""
         ugImportTransactions.ActiveRow.Cells("Status").Value = "Unmatched"
-        ugImportTransactions.ActiveRow.Cells("Action").Value = True
+        ugImportTransactions.ActiveRow.Cells("Import").Value = True
         ActImportUIProcess.GMatchNbr = ActImportUIProcess.GMatchNbr - 1
         Me.MatchedNbrLbl.Text = ActImportUIProcess.GMatchNbr.ToString
         Logger.log.Debug("Exit:" & MethodBase.GetCurrentMethod().Name)

@@ -7,9 +7,8 @@ Partial Public Class fmAcctImport
 
     Private Sub tsmiAssignInvoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiAssignInvoice.Click
         Logger.log.Debug("Enter:" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
-        ' The menu text decides the target: only the exact text "Assign Bill" runs AssignBill, and
-        ' any other text runs AssignInvoice.
-        If tsmiAssignInvoice.Text = "Assign Bill" Then
+        ' A negative amount under the mouse runs AssignBill, any other runs AssignInvoice.
+        If _ugImportTransMouseCell IsNot Nothing AndAlso CDec(_ugImportTransMouseCell.Row.Cells("Amount").Value) < 0 Then
             AssignBill()
         Else
             AssignInvoice()
@@ -20,9 +19,9 @@ Partial Public Class fmAcctImport
 
     Private Sub tsmiSetMatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiSetMatch.Click
         Logger.log.Debug("Enter:" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
-        ' The text of tsmSetMatch holds the toggle state. Both items are relabelled together so
+        ' The item's own text holds the toggle state. Both items are relabelled together so
         ' the two menus always offer the same next action.
-        If tsmSetMatch.Text = "Set Matched" Then
+        If tsmiSetMatch.Text = "Set Matched" Then
             tsmiSetMatch.Text = "Clear Match"
             tsmSetMatch.Text = "Clear Match"
             SetMatch()

@@ -87,6 +87,7 @@ Partial Public Class fmAcctImport
         QBAcctTransactions = New BankTransactionsDataTable
 
         Try
+            ActImportUIProcess.InitializeBankAcctImport(iQIFFileName, iQBAcctName, ImportTransactions, QBAcctTransactions, FileStartDate, FileEndDate, StartUp.GCSVFileFormat)
             ' The counts come from shared values on ActImportUIProcess, not from the tables built
             ' above.
             MatchedNbrLbl.Text = ActImportUIProcess.GMatchNbr 'check if any were matched 

@@ -162,6 +162,11 @@ Public Class webRegistration
         Logger.log.Debug("Showing registration page.")
     End Sub
 
+    Private Sub webRegistration_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Closing the window, rather than the page's Registered or Exit hides, ends the application.
+        ExitApp = True
+    End Sub
+
     Private Sub wbReg_Navigated(sender As Object, e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles wbReg.Navigated
         Dim x As String = ""
 

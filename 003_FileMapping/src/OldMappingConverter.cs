@@ -135,10 +135,9 @@ namespace FileMapping
                             if (Directory.Exists(newFileMappingsPath) == false)
                                 Directory.CreateDirectory(newFileMappingsPath);
                             String fn = Path.GetFileName(f);
-                            // Drops the 6-character "evretix" part without the dot, leaving the
-                            // dot for the new extension, e.g. "Bank.evretix" becomes "Bank." plus
-                            // extension.
-                            fn = fn.Substring(0, fn.Length - 6);
+                            // Drops the 8-character ".evretix", e.g. "Bank.evretix" becomes
+                            // "Bank" plus extension.
+                            fn = fn.Substring(0, fn.Length - 8);
                             string savepath = newFileMappingsPath + "\\" + fn + extension;
                             mappingTable.WriteXml(savepath);
                             // The source is renamed with a tick suffix so it no longer matches

@@ -94,7 +94,7 @@ Partial Public Class QBProvider
                     Dim specialnumber As Decimal = bill.AmountDue.GetValue
                     ' AddBillsRow takes its columns by position; keep this argument order in
                     ' step with BillsDataTable.
-                    bills.AddBillsRow(id, biddate, refnum, specialnumber, special, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty)
+                    bills.AddBillsRow(id, refnum, specialnumber, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, biddate, special)
                 Next
             End If
             Return bills
@@ -156,12 +156,12 @@ Partial Public Class QBProvider
                         refnum = String.Empty
                     End If
 
-                    ' The due-date column receives String.Empty here, where GetBills passes a
-                    ' DateTime.
+                    ' A vendor credit has no due date, so its due-date column gets Nothing
+                    ' (DateTime.MinValue), where GetBills passes the bill's due date.
                     Dim specialnumber As Decimal = vcredit.CreditAmount.GetValue
                     ' Positional arguments must match BillsDataTable, the same as the bill
                     ' rows above.
-                    vendorcredits.AddBillsRow(id, biddate, refnum, specialnumber, String.Empty, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty)
+                    vendorcredits.AddBillsRow(id, refnum, specialnumber, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, biddate, Nothing)
                 Next
             End If
             ' Exit is logged only on the success path; failures log through the Catch block
@@ -474,7 +474,7 @@ Partial Public Class QBProvider
                     rest = remGeld - totGeld
                     ' Every row is marked "SUCCESS" and typed "CreditMemo", which sets it
                     ' apart from invoice rows in the same table shape.
-                    customerCredits.AddInvoiceRow(vend, special, remGeld, totGeld, refnum, po, biddate, apacct, id, cls, vend, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, rest, String.Empty, "CreditMemo")
+                    customerCredits.AddInvoiceRow(vend, special, totGeld, refnum, po, biddate, apacct, id, cls, vend, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, remGeld, rest, String.Empty, "CreditMemo")
 
                 Next
             End If

@@ -385,7 +385,7 @@ Partial Public Class QBProvider
     ''' <summary>
     ''' This sends one payment-deposit request for the row, and requires an open session.
     ''' </summary>
-    Public Sub ReceivePayment(ByRef iBankTran As BankTransactionsRow)
+    Public Overloads Sub ReceivePayment(ByRef iBankTran As BankTransactionsRow)
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Try
             If QBSessionMgr IsNot Nothing Then

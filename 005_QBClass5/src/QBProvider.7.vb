@@ -448,7 +448,7 @@ Partial Public Class QBProvider
     ''' Only active items are requested. A missing response list returns Nothing, and otherwise only
     ''' the first response is parsed.
     ''' </summary>
-    Public Function GetItems() As VelvoTix.CommonClasses.CommonTables.ComboDisplayDataTable
+    Public Overrides Function GetItems() As VelvoTix.CommonClasses.CommonTables.ComboDisplayDataTable
         log.Debug("Enter:" + MethodBase.GetCurrentMethod().Name)
         Try
             If QBSessionMgr Is Nothing Then

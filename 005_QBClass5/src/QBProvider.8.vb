@@ -134,7 +134,7 @@ Partial Public Class QBProvider
                 iVendor.SubLevel = VendorRet.Sublevel.GetValue()
 
                 'for Matching
-                If VendorRet.AccountNumber Is Nothing Then iVendor.AcountNumber = "" Else iVendor.AcountNumber = VendorRet.AccountNumber.GetValue
+                If VendorRet.AccountNumber Is Nothing Then iVendor.AccountNumber = "" Else iVendor.AccountNumber = VendorRet.AccountNumber.GetValue
 
                 'CreateDisplayName
 
@@ -178,8 +178,8 @@ Partial Public Class QBProvider
                 VendorAddRq.CompanyName.SetValue(iVendor.Company)
             End If
 
-            If Not String.IsNullOrEmpty(iVendor.AcountNumber) Then
-                VendorAddRq.AccountNumber.SetValue(iVendor.AcountNumber)
+            If Not String.IsNullOrEmpty(iVendor.AccountNumber) Then
+                VendorAddRq.AccountNumber.SetValue(iVendor.AccountNumber)
             End If
 
             If Not String.IsNullOrEmpty(iVendor.Email) Then

@@ -366,7 +366,7 @@ ErrorHandler:
     ''' Shares the QBTranTypes cache with GetCCTransTypes. Whichever runs first fills the list,
     ''' and the other then returns that same list.
     ''' </summary>
-    Public Function GetBankTransTypes() As ArrayList
+    Public Overrides Function GetBankTransTypes() As ArrayList
         If QBTranTypes Is Nothing Then
             QBTranTypes = New ArrayList
             If QBVersion.Equals("QuickBooks Simple Start") Then
@@ -469,7 +469,7 @@ ErrorHandler:
 
                     ' The queried payee fills the payee column for every row; the unused
                     ' columns are left blank and the flag False.
-                    bills.AddBillsRow(qbtxnid, qbtxndate, refnum, amount, duedate, "", "", iPayee, "", "", "", False, "", acctid, "", "", "")
+                    bills.AddBillsRow(qbtxnid, refnum, amount, "", "", iPayee, "", "", "", False, "", acctid, "", "", "", CDate(qbtxndate), If(duedate = "", Nothing, CDate(duedate)))
                 End If
             Next i
             Return bills

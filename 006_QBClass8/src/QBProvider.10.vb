@@ -36,7 +36,7 @@ Partial Public Class QBProvider
         'Set field value for Name 
         VendorAdd.Name.SetValue(iVendor.Name)
         If Not String.IsNullOrEmpty(iVendor.Company) Then VendorAdd.CompanyName.SetValue(iVendor.Company)
-        If Not String.IsNullOrEmpty(iVendor.AcountNumber) Then VendorAdd.AccountNumber.SetValue(iVendor.AcountNumber)
+        If Not String.IsNullOrEmpty(iVendor.AccountNumber) Then VendorAdd.AccountNumber.SetValue(iVendor.AccountNumber)
         If Not String.IsNullOrEmpty(iVendor.Email) Then VendorAdd.Email.SetValue(iVendor.Email)
         If Not String.IsNullOrEmpty(iVendor.Phone) Then VendorAdd.Phone.SetValue(iVendor.Phone)
         ' Set field value for Address : VendorAddress

@@ -117,7 +117,7 @@ Partial Public Class QBProvider
                 End If
                 ' qbInvoiceCustomer fills two columns and the A/R account name fills another.
                 ' Every row is marked "SUCCESS" and typed as InvoiceTypes.Invoice.
-                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), totalAmount, amountPaid, refNumber, poNumber, txnDate, customer, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, openBalance, "", InvoiceTypes.Invoice.ToString)
+                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), amountPaid, refNumber, poNumber, txnDate, customer, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, totalAmount, openBalance, "", InvoiceTypes.Invoice.ToString)
             Next
             Return customerOpenInvoicesTable
 

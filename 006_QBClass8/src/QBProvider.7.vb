@@ -233,7 +233,7 @@ Partial Public Class QBProvider
     ''' Sends a payment-deposit request built from the row and hands the response to the row's
     ''' status handling.
     ''' </summary>
-    Public Sub ReceivePayment(ByRef iBankTran As CommonTables.BankTransactionsRow)
+    Public Overloads Sub ReceivePayment(ByRef iBankTran As CommonTables.BankTransactionsRow)
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Try
             ' With no session, ConnectionFailure is raised, logged by the handler below and passed

@@ -719,9 +719,9 @@ Partial Public Class QBProvider
                 ' top-level.
                 iVendor.SubLevel = 0
                 If lVendor.AccountNumber Is Nothing Then
-                    iVendor.AcountNumber = ""
+                    iVendor.AccountNumber = ""
                 Else
-                    iVendor.AcountNumber = lVendor.AccountNumber.GetValue
+                    iVendor.AccountNumber = lVendor.AccountNumber.GetValue
                 End If
                 iVendor.DisplayName = AcctSoftBaseClass.CreateDisplayName(iVendor.Name, iVendor.SubLevel, "Vendor")
 

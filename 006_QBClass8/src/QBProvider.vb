@@ -436,7 +436,7 @@ ErrorHandler:
 		Return ret
 	End Function
 
-    Public Function GetBankTransTypes() As ArrayList
+    Public Overrides Function GetBankTransTypes() As ArrayList
         ' The list is built once and kept in QBTranTypes, and GetCCTransTypes fills and returns
         ' that same field. Whichever method runs first sets the list both return. Callers get the
         ' cached instance itself, so any change they make shows in later calls.

@@ -1,0 +1,240 @@
+Imports System.IO
+Imports Xunit
+Imports eZ_Account_Import
+Imports RegCommon
+Imports EVRETIX.DataMap
+Imports VelvoTix.CommonClasses
+
+''' <summary>The start-up flow of StartUp.Main and the steps after the key check, each through the
+''' code StartUp calls.</summary>
+Public Class StartUpTests
+    Implements IDisposable
+
+    Private ReadOnly _Dir As String = Path.Combine(Path.GetTempPath(), "ezt" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _Product As String
+
+    Public Sub New()
+        TestEnv.Init()
+        Directory.CreateDirectory(_Dir)
+        _Product = Application.ProductName
+        StartUp.ExitApp = False
+        StartUp.ShowDemo = False
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(_Dir, True)
+    End Sub
+
+    ''' <summary>The data folder StartUp.Main works in: two levels above the application data folder.</summary>
+    Private Shared Function StartDataPath() As String
+        Dim cfg As New AppConfig
+        cfg.GetConfiguration()
+        Dim comData As String = If(AppConfig.GFIConfig.IsUserDataStore, Application.UserAppDataPath, Application.CommonAppDataPath)
+        Return Directory.GetParent(Directory.GetParent(comData).FullName).FullName
+    End Function
+
+    Private Function Registration(ByVal path As String) As RegConfiguration.RegistrationConfig
+        Dim reg As New RegConfiguration.RegistrationConfig
+        Dim info As CommonStructs.BusinessRegInfo = Nothing
+        info.BusinessName = "Sample Company"
+        info.SoftwareVersion = "QuickBooks Pro"
+        info.SoftwareYear = "2009"
+        reg.BusRegInfo = info
+        reg.Addr = New Address
+        reg.Addr.SetFullAddress("1 Main St", "", "Springfield", "IL", "62701", "US")
+        reg.BusinessID = 42
+        reg.CountryCode = "US"
+        reg.ProductName = _Product
+        reg.SetPath(path)
+        Return reg
+    End Function
+
+    <Fact>
+    Public Sub Start_WithoutRegistration_ShowsRegistrationWindow_AndClosingItEnds()
+        Dim dataPath As String = StartDataPath()
+        For Each ext As String In {".reg", ".key"}
+            File.Delete(Path.Combine(dataPath, _Product.Replace(" ", "") & ext))
+        Next
+
+        Using w As New FormWatcher()
+            StartUp.Main()
+            Assert.True(w.Saw("webRegistration"), String.Join(", ", w.Seen))
+            Assert.False(w.Saw("webSoftwareKey"))
+        End Using
+
+        Assert.True(StartUp.ExitApp)
+        Assert.Contains("Started Application", ReadShared(Path.Combine(StartUp._MyAppDataPath, "acctImport-Log.log")))
+        Assert.True(File.Exists(Path.Combine(StartUp._MyAppDataPath, "AuditLog.log")))
+    End Sub
+
+    <Fact>
+    Public Sub Start_Registered_WithoutValidKey_ShowsKeyWindow()
+        Dim dataPath As String = StartDataPath()
+        Dim reg As RegConfiguration.RegistrationConfig = Registration(dataPath)
+        reg.Write()
+        Try
+            Using w As New FormWatcher()
+                StartUp.Main()
+                Assert.True(w.Saw("webSoftwareKey"), String.Join(", ", w.Seen))
+                Assert.False(w.Saw("webRegistration"))
+            End Using
+            Assert.True(StartUp.ExitApp)
+            Assert.Equal("QuickBooks Pro", StartUp._AcctingSoftwareVersion)
+        Finally
+            File.Delete(RegConfiguration.RegFileName(_Product, dataPath))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Registration_WrittenFile_IsReadBack()
+        Dim version As String = "", year As String = ""
+        Assert.False(HasRegistered(_Product, _Dir, version, year))
+        Registration(_Dir).Write()
+
+        Assert.True(HasRegistered(_Product, _Dir, version, year))
+        Assert.Equal({"QuickBooks Pro", "2009"}, {version, year})
+        Dim back As RegConfiguration.RegistrationConfig = RegConfiguration.ReadRegistrationConfigFromFile(_Product, _Dir)
+        Assert.Equal({"Sample Company", "Springfield", "US"}, {back.BusRegInfo.BusinessName, back.Addr.City, back.CountryCode})
+        Assert.Equal(42, back.BusinessID)
+        Assert.False(String.IsNullOrEmpty(back.MAC))
+    End Sub
+
+    <Fact>
+    Public Sub GetConfiguration_WithoutConfigFiles_ShowsMessage_AndThrows()
+        Dim shipped As String = Path.GetDirectoryName(GetType(Configuration).Assembly.Location)
+        Dim moved As New List(Of String)
+        For Each name As String In {Configuration.FIBrandingFile, Configuration.AcctImportFile}
+            For Each folder As String In {shipped, Directory.GetParent(Application.CommonAppDataPath).FullName}
+                Dim f As String = Path.Combine(folder, name)
+                If File.Exists(f) Then
+                    File.Move(f, f & ".hidden")
+                    moved.Add(f)
+                End If
+            Next
+        Next
+        Try
+            Using w As New FormWatcher()
+                Assert.ThrowsAny(Of IOException)(Sub() Call New AppConfig().GetConfiguration())
+                Assert.True(w.Seen.Count = 1, String.Join(", ", w.Seen))
+            End Using
+        Finally
+            For Each f As String In moved
+                File.Move(f & ".hidden", f)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Subscription_IsRefused_BySubscriptionService()
+        Dim key As New SoftwareKey(_Product, _Dir, False)
+        Assert.Equal(wsEVRETIX.SubscriptionStatus.FailVerification, key.VerifySubscription(7, _Product, 42))
+        Assert.False(key.IsValidSoftwareKey(_Product))
+    End Sub
+
+    <Fact>
+    Public Sub DemoUses_CountDownToNone()
+        Dim key As New SoftwareKey(_Product, _Dir, False)
+        Dim left As Integer() = Enumerable.Range(0, 5).Select(Function(i) key.DemoUsesLeft(_Product)).ToArray()
+        Assert.Equal({4, 3, 2, 1, 0}, left)
+    End Sub
+
+    <Fact>
+    Public Sub OldLayoutMappings_AreConvertedIntoFileMappings()
+        Dim old As String = Path.Combine(_Dir, "eZ Account Import", "Formats")
+        Directory.CreateDirectory(old)
+        Dim t As New EVRETIXCommon.TranMappings.ExcelCSVMappingDataTable
+        Dim r As EVRETIXCommon.TranMappings.ExcelCSVMappingRow = t.NewExcelCSVMappingRow()
+        r.MappingName = "Amount" : r.QBItemName = "Amount" : r.ColumnName = "A2" : r.IsVisible = True
+        t.AddExcelCSVMappingRow(r)
+        t.WriteXml(Path.Combine(old, "Bank.evretix"))
+
+        FileMapping.OldMappingConverter.ConvertOldFileMappings(_Dir & "\\eZ Account Import\\Formats\\", _Dir & "\\FileMappings\\", ".evretix_f_ba")
+
+        Assert.True(File.Exists(Path.Combine(_Dir, "FileMappings", "Bank.evretix_f_ba")))
+    End Sub
+
+    <Fact>
+    Public Sub Messages_NewOnesAreShownOnce()
+        Dim folder As String = Path.Combine(_Dir, "messages")
+        Directory.CreateDirectory(Path.Combine(folder, "4242"))
+        File.WriteAllLines(Path.Combine(folder, "4242", "m1.txt"), {"Notice", "Maintenance tonight."})
+        Environment.SetEnvironmentVariable(MessageClass.wsMessages.MessageService.FolderSetting, folder)
+        Dim msgs As New MessageClass.Messages(4242, "")
+        File.Delete(msgs.ShownFile)
+        Try
+            Using w As New FormWatcher()
+                msgs.ShowMessages()
+                msgs.ShowMessages()
+                Assert.Equal(1, w.Seen.Count(Function(s) s.EndsWith(": Notice")))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable(MessageClass.wsMessages.MessageService.FolderSetting, Nothing)
+            File.Delete(msgs.ShownFile)
+        End Try
+    End Sub
+
+    Private Function TwoCompanies() As DataMapper
+        Dim dm As New DataMapper(_Dir, "")
+        dm.UpdateDescription(0, "Alpha")
+        dm.UpdateDescription(3, "Beta")
+        dm.ReadDataMapFile("3")
+        dm.DataMap_TB.AddDataMapsRow("COFFEE", "Corner Cafe", "Meals", "", "", "Contains", "", "", "", "", "")
+        dm.SaveDataMap()
+        AppConfig.GFIConfig = New Configuration.FIBrandingConfig
+        Return New DataMapper(_Dir, "")
+    End Function
+
+    <Fact>
+    Public Sub CompanySelect_Cancel_ConfirmedExit_SetsNoConfig()
+        StartUp.GDataMapper = TwoCompanies()
+        Assert.Equal(2, StartUp.GDataMapper.DataMapFile_TB.Count)
+        StartUp.GConfigFileID = 0
+        Using w As New FormWatcher(Function(f)
+                                       If TypeOf f Is fmcompanyselect Then Return FormWatcher.Click(f, "Cancel")
+                                       Return f.Text = "Missing Required Information" AndAlso FormWatcher.Click(f, "Yes")
+                                   End Function)
+            Dim fm As New fmcompanyselect(StartUp.GDataMapper.DataMapFile_TB)
+            Assert.Equal(DialogResult.Cancel, fm.ShowDialog())
+        End Using
+        Assert.Equal(-1, StartUp.GConfigFileID)
+    End Sub
+
+    <Fact>
+    Public Sub CompanySelect_OK_ReadsThatCompanysAliases()
+        StartUp.GDataMapper = TwoCompanies()
+        Assert.Equal(0, StartUp.GDataMapper.DataMap_TB.Rows.Count)
+        Using w As New FormWatcher(Function(f)
+                                       Dim fm As fmcompanyselect = TryCast(f, fmcompanyselect)
+                                       If fm Is Nothing Then Return False
+                                       fm.cbCompanyFile.SelectedValue = 3
+                                       Return FormWatcher.Click(f, "OK")
+                                   End Function)
+            Call New fmcompanyselect(StartUp.GDataMapper.DataMapFile_TB).ShowDialog()
+        End Using
+        Assert.Equal(3, StartUp.GConfigFileID)
+        Assert.Equal("Corner Cafe", StartUp.GDataMapper.DataMap_TB.Rows(0)("Payee"))
+    End Sub
+
+    <Fact>
+    Public Sub MatchTransactions_AppliesFirstFittingAlias_ThenDefaults()
+        Dim dm As New DataMapper(_Dir, "")
+        dm.DataMap_TB.AddDataMapsRow("coffee", "Corner Cafe", "Meals", "Travel", "", "Contains", "", "", "", "", "")
+        dm.DataMap_TB.AddDataMapsRow("RENT", "Landlord", "Rent", "", "", "Exact", "", "", "", "", "")
+        Dim t As New CommonTables.BankTransactionsDataTable
+        For Each v As Object() In {New Object() {"COFFEE SHOP 12", -4.5D}, New Object() {"RENT MAY", -900D}, New Object() {"PAYROLL", 1200D}}
+            t.AddBankTransactionsRow(Date.Today, "Check", CDec(v(1)), "", "", "", "Checking", False, "", CStr(v(0)), "", "", "", "", "", "", "", "", "", False, False, False, "")
+        Next
+
+        dm.MatchTransactions(t, "", "Ask My Accountant", "Sales", "", False)
+
+        Assert.Equal({"Corner Cafe", "Meals", ""}, {t(0).Payee, t(0).Account, t.Rows(0)("TranClass").ToString()})
+        Assert.Equal({"", "Ask My Accountant"}, {t(1).Payee, t(1).Account})
+        Assert.Equal("Sales", t(2).Account)
+    End Sub
+
+    Private Shared Function ReadShared(ByVal file As String) As String
+        Using s As New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r As New StreamReader(s)
+            Return r.ReadToEnd()
+        End Using
+    End Function
+End Class
