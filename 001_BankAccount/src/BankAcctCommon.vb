@@ -1,3 +1,4 @@
+Imports VelvoTix.CommonClasses
 Imports System.Globalization
 
 ''' <summary>Types and helpers shared by the statement parsers.</summary>
@@ -79,7 +80,7 @@ Public Class BankAcctCommon
             m = n(0) : d = n(1) : y = n(2)
         End If
         If y < 100 Then y = CultureInfo.InvariantCulture.Calendar.ToFourDigitYear(y)
-        If m < 1 OrElse m > 12 OrElse d < 1 OrElse y > 9999 OrElse d > Date.DaysInMonth(y, m) Then Throw New FormatException("Unreadable date: " & text)
+        If m < 1 OrElse m > 12 OrElse d < 1 OrElse y < 1 OrElse y > 9999 OrElse d > Date.DaysInMonth(y, m) Then Throw New FormatException("Unreadable date: " & text)
         Return New Date(y, m, d)
     End Function
 

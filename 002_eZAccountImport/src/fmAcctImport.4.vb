@@ -187,10 +187,9 @@ Partial Public Class fmAcctImport
         Next
         ActImportUIProcess.MatchSavedTransactions(pending)
         For i As Integer = 0 To rows.Count - 1
-            rows(i).Payee = pending(i).Payee
-            rows(i).Account = pending(i).Account
-            rows(i).TranClass = pending(i).TranClass
-            rows(i).CustomerJob = pending(i).CustomerJob
+            For Each col As String In New String() {"Payee", "Account", "TranClass", "CustomerJob"}
+                rows(i)(col) = pending(i)(col)
+            Next
             ActImportUIProcess.CheckforQBMatch(rows(i), QBAcctTransactions)
         Next
         ClearTransactionFilter()

@@ -173,7 +173,7 @@ Partial Public Class fmPreferences
             Me.ugdCompanyFiles.DataSource = GDataMapper.DataMapFile_TB
 
             Me.rbDeDupYes.Checked = My.Settings.DeDup
-            Me.rbPayeeYes.Checked = My.Settings.UsePayee
+            Me.rbUsePayeeYes.Checked = My.Settings.UsePayee
             Me.rbUseAccountYes.Checked = My.Settings.UseAccount
             Me.rbCreatePayeeYes.Checked = My.Settings.CreatePayee
             Me.rbCreateCustomerYes.Checked = My.Settings.CreateCustomer
@@ -185,12 +185,11 @@ Partial Public Class fmPreferences
             ' path below are left unset.
             Me.MatchDays.Value = Decimal.Parse(CurrentSettings.MatchRange)
 
-            ' The combo's bound values must line up with this mapping: "Pending" is 1, "Cleared"
-            ' is 2, and any other status, including an empty one, is 0. The comparison is ordinal
-            ' and case-sensitive.
-            If CurrentSettings.CleaingStatus.Equals("Pending") Then
+            ' The combo's bound values must line up with this mapping: "Pending" or "1" is 1,
+            ' "Cleared" or "2" is 2, and any other status, including an empty one, is 0.
+            If CurrentSettings.CleaingStatus.Equals("Pending") Or CurrentSettings.CleaingStatus.Equals("1") Then
                 Me.Cleared_CB.SelectedValue = 1
-            ElseIf CurrentSettings.CleaingStatus.Equals("Cleared") Then
+            ElseIf CurrentSettings.CleaingStatus.Equals("Cleared") Or CurrentSettings.CleaingStatus.Equals("2") Then
                 Me.Cleared_CB.SelectedValue = 2
             Else
                 Me.Cleared_CB.SelectedValue = 0
@@ -210,8 +209,6 @@ Partial Public Class fmPreferences
                 Me.rbtnExactYes.Checked = False
             End If
 
-            ' This runs after the My.Settings block above, so rbPayeeYes ends up reflecting
-            ' MatchPayee, not UsePayee.
             If CurrentSettings.MatchPayee Then
                 Me.rbPayeeYes.Checked = True
             Else

@@ -1,6 +1,7 @@
 Imports VelvoTix.CommonClasses
 Imports BankAccount
 Imports AcctingBaseClass
+Imports VelvoTix.CommonClasses.Logger
 
 Partial Public Class fmPreferences
     Inherits System.Windows.Forms.Form
@@ -107,26 +108,26 @@ Partial Public Class fmPreferences
             ' Each radio button stores an enum name as text. If none is checked, QIFFormat keeps
             ' its previous value.
             If DefaultDateRB.Checked = True Then
-                GActImportPreferences.QIFFormat = BankAcctCommon.QIFDateFormat.MMDDYYYY.ToString
+                ActImportUIProcess.CurrentSettings.QIFFormat = BankAcctCommon.QIFDateFormat.DEFAULT.ToString
             ElseIf USFormatRB.Checked = True Then
-                GActImportPreferences.QIFFormat = BankAcctCommon.QIFDateFormat.MMDDYY.ToString
+                ActImportUIProcess.CurrentSettings.QIFFormat = BankAcctCommon.QIFDateFormat.US.ToString
             ElseIf UKFormatRB.Checked = True Then
-                GActImportPreferences.QIFFormat = BankAcctCommon.QIFDateFormat.DDMMYY.ToString
+                ActImportUIProcess.CurrentSettings.QIFFormat = BankAcctCommon.QIFDateFormat.UK.ToString
             ElseIf SAFormatRB.Checked = True Then
-                GActImportPreferences.QIFFormat = BankAcctCommon.QIFDateFormat.DDMMYYYY.ToString
+                ActImportUIProcess.CurrentSettings.QIFFormat = BankAcctCommon.QIFDateFormat.SouthAfrica.ToString
             End If
 
             ' The match is exact and case-sensitive against the combo text. Any other text,
             ' including empty, stores the NULL status, so renaming an item silently changes what
             ' is saved.
             If Cleared_CB.Text.Equals("Pending") Then
-                GActImportPreferences.CleaingStatus = AcctSoftCommon.ClearStatus.Pending.ToString
+                ActImportUIProcess.CurrentSettings.CleaingStatus = AcctSoftCommon.ClearStatus.Pending.ToString
             ElseIf Cleared_CB.Text.Equals("Cleared") Then
-                GActImportPreferences.CleaingStatus = AcctSoftCommon.ClearStatus.Cleared.ToString
+                ActImportUIProcess.CurrentSettings.CleaingStatus = AcctSoftCommon.ClearStatus.Cleared.ToString
             ElseIf Cleared_CB.Text.Equals("Update Transaction") Then
-                GActImportPreferences.CleaingStatus = AcctSoftCommon.ClearStatus.UpdateTransaction.ToString
+                ActImportUIProcess.CurrentSettings.CleaingStatus = AcctSoftCommon.ClearStatus.UpdateTransaction.ToString
             Else
-                GActImportPreferences.CleaingStatus = AcctSoftCommon.ClearStatus.NULL.ToString
+                ActImportUIProcess.CurrentSettings.CleaingStatus = AcctSoftCommon.ClearStatus.NULL.ToString
             End If
 
             ActImportUIProcess.CurrentSettings.ShowClasses = rbClassYes.Checked

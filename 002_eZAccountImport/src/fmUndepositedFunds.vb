@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports VelvoTix.CommonClasses.CommonTables
 Imports VelvoTix.CommonClasses
+Imports VelvoTix.CommonClasses.Logger
 
 Public Class fmUndepositedFunds
     Inherits System.Windows.Forms.Form

@@ -316,10 +316,9 @@ namespace Infragistics.Win.UltraWinGrid
 
         public UltraGridColumn(string key) { Key = key; Header = new ColumnHeader(this); }
         public UltraGridColumn(string key, int index) : this(key) { }
-        public UltraGridColumn(string key, int index, object valueList, int sortIndex, SortIndicator sortIndicator, bool hidden) : this(key)
+        public UltraGridColumn(string key, int index, object valueList, int sortIndex, SortIndicator sortIndicator, bool hiddenWhenGroupBy) : this(key)
         {
             SortIndicator = sortIndicator;
-            _hidden = hidden;
         }
 
         public string Key { get; }

@@ -104,6 +104,7 @@ namespace Infragistics.Win.UltraWinGrid
             set
             {
                 value = value ?? "";
+                if (_filling) { base.Text = value; return; }
                 _pendingText = value;
                 int i = Find(value);
                 if (i >= 0) { SelectedIndex = i; return; }

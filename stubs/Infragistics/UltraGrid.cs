@@ -15,6 +15,7 @@ namespace Infragistics.Win.UltraWinGrid
         private readonly GridData _data;
         private string _footer = "";
         private bool _initializing;
+        private UltraGridRow _active;
 
         public UltraGrid()
         {
@@ -41,22 +42,24 @@ namespace Infragistics.Win.UltraWinGrid
             set
             {
                 _data.Bind(value);
+                _active = null;
                 Rebind();
                 InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
             }
         }
 
-        /// <summary>The row of the current cell, or Nothing.</summary>
+        /// <summary>The row of the current cell (or the row last made active while the grid shows no rows), or Nothing.</summary>
         public UltraGridRow ActiveRow
         {
             get
             {
                 var r = CurrentRow;
-                if (r == null || r.IsNewRow || r.Index >= _data.Count) return null;
-                return _data.RowAt(r.Index);
+                if (r != null && !r.IsNewRow && r.Index < _data.Count) return _data.RowAt(r.Index);
+                return _active != null && _active.Index >= 0 ? _active : null;
             }
             set
             {
+                _active = value;
                 if (value == null) { CurrentCell = null; return; }
                 int i = value.Index;
                 if (i < 0 || i >= base.Rows.Count) return;
@@ -82,6 +85,7 @@ namespace Infragistics.Win.UltraWinGrid
                 else dc = new DataGridViewTextBoxColumn();
                 dc.Name = c.Key;
                 if (p != null) dc.DataPropertyName = p.Name;
+                else dc.SortMode = DataGridViewColumnSortMode.NotSortable;
                 if (c.Format != null) dc.DefaultCellStyle.Format = c.Format;
                 if (c.CellAppearance?.TextHAlignAsString == "Right") dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
                 if (c.CellAppearance?.TextHAlignAsString == "Center") dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
@@ -111,7 +115,6 @@ namespace Infragistics.Win.UltraWinGrid
             dc.HeaderText = c.Header.Caption;
             dc.Visible = !c.Hidden;
             if (c.Width > 0) dc.Width = c.Width;
-            dc.ReadOnly = c.CellActivation != Activation.AllowEdit;
             if (c.CellActivation == Activation.Disabled) dc.DefaultCellStyle.ForeColor = SystemColors.GrayText;
         }
 
@@ -166,6 +169,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             int i = row.Index;
             if (i >= 0 && i < base.Rows.Count) InvalidateRow(i);
+            if (CurrentCell != null && CurrentCell.RowIndex == i) LockCell(i, CurrentCell.ColumnIndex);
             UpdateFooter();
         }
 
@@ -192,6 +196,19 @@ namespace Infragistics.Win.UltraWinGrid
             if (e.RowIndex < _data.Count && Columns[e.ColumnIndex].DataPropertyName.Length == 0)
                 _data.RowAt(e.RowIndex).Cells[Columns[e.ColumnIndex].Name].Value = e.Value;
             base.OnCellValuePushed(e);
+        }
+
+        // NoEdit/Disabled (of the column or of the one cell) make the cell read-only while it is current.
+        private void LockCell(int row, int col)
+        {
+            if (row >= 0 && row < _data.Count && row < base.Rows.Count && col >= 0)
+                base.Rows[row].Cells[col].ReadOnly = _data.RowAt(row).Cells[Columns[col].Name].Activation != Activation.AllowEdit;
+        }
+
+        protected override void OnCellEnter(DataGridViewCellEventArgs e)
+        {
+            LockCell(e.RowIndex, e.ColumnIndex);
+            base.OnCellEnter(e);
         }
 
         protected override void OnCellBeginEdit(DataGridViewCellCancelEventArgs e)

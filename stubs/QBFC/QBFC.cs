@@ -186,7 +186,7 @@ namespace QBFC8Lib
         public void Add(T value) => L.Add(value);
         public int Count => L.Count;
         public T GetAt(int index) => L[index];
-        internal override void AddLoaded(XElement e) => L.Add((T)ParseAs(typeof(T), e.Value));
+        internal override void AddLoaded(XElement e) => L.Add((T)QBValueBase.ParseAs(typeof(T), e.Value));
     }
 
     public class IQBAuthPreferences

@@ -1,0 +1,17 @@
+Namespace My
+
+    ' The program starts with the BankAcctDriver window and ends when it closes.
+    Partial Friend Class MyApplication
+
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.EnableVisualStyles = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.BankAccount.BankAcctDriver
+        End Sub
+    End Class
+
+End Namespace

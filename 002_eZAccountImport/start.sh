@@ -1,0 +1,11 @@
+#!/bin/sh
+# Starts eZ Account Import under Mono (build it first: dotnet build 002_eZAccountImport/src).
+# AppConfig reads its configuration from the parent of the all-users application data folder
+# (/usr/share/<company>/<product> under Mono): the shipped configuration files are installed there.
+set -e
+bin="$(cd "$(dirname "$0")/src/bin/Debug" && pwd)"
+cfg="/usr/share/EVRETIX/eZ Account Import"
+mkdir -p "$cfg"
+cp -n "$bin/FIBrandingConfig.xml" "$bin/AcctImportConfig.xml" "$cfg/"
+cd "$bin"
+MONO_IOMAP=all exec mono "eZ Account Import.exe"
