@@ -30,7 +30,9 @@ Public Class ExcelFile
                       reader As IExcelDataReader = ExcelReaderFactory.CreateReader(stream)
                     While reader.Read
                         Dim line(reader.FieldCount - 1) As Object
-                        reader.GetValues(line)
+                        For i As Integer = 0 To line.Length - 1
+                            line(i) = reader.GetValue(i)
+                        Next
                         rows.Add(line)
                     End While
                 End Using

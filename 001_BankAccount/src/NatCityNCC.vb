@@ -24,7 +24,7 @@ Public Class NatCityNCC
         For i As Integer = 1 To lines.Count - 1
             Dim line As Object() = lines(i)
             If Cell(line, dateCol) = "" Then Continue For
-            Dim amount As Decimal
+            Dim amount As Decimal = 0
             If amountCol >= 0 Then
                 amount = BankAcctCommon.ParseAmount(Cell(line, amountCol))
             Else

@@ -1611,9 +1611,9 @@ Module ActImportUIProcess
         Logger.log.Debug("Enter:" & MethodBase.GetCurrentMethod.Name)
 
         fmAcctImport.ShowCustomers()
-        fmAliases.ShowCustomerJobs()
-        fmAddAlias.ShowCustomerJob()
-        fmAddVendorCust.ShowCustomerJob()
+        fmAliases.ShowCustomers()
+        fmAddAlias.ShowCustomers()
+        fmAddVendorCust.ShowCustomers()
 
         Logger.log.Debug("Exit:" & MethodBase.GetCurrentMethod.Name)
     End Sub

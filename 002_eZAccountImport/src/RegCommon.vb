@@ -61,7 +61,7 @@ Namespace Global.RegCommon
             cfg.BusinessID = CInt(x.Element("BusinessID"))
             cfg.FSPID = CInt(x.Element("FSPID"))
             cfg.RegStatus = CType([Enum].Parse(GetType(RegCommon.ClientStatus), CStr(x.Element("RegStatus"))), RegCommon.ClientStatus)
-            Dim info As Object = New CommonStructs.BusinessRegInfo
+            Dim info As ValueType = New CommonStructs.BusinessRegInfo
             For Each f As Reflection.FieldInfo In GetType(CommonStructs.BusinessRegInfo).GetFields()
                 f.SetValue(info, CStr(x.Element("BusRegInfo").Element(f.Name)))
             Next

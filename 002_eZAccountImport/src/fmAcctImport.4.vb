@@ -387,7 +387,7 @@ Partial Public Class fmAcctImport
             row.TranType = "Payment"
             row.Payee = fmInvoice.Customer
             row.Account = fmInvoice.ARAccount
-            row.TranItems = fmInvoice.TranItems
+            row("TranItems") = fmInvoice.TranItems
         End If
     End Sub
 
@@ -403,7 +403,7 @@ Partial Public Class fmAcctImport
         If fmBill.ShowDialog(row) = DialogResult.OK Then
             row.TranType = "Bill Payment"
             row.Payee = fmBill.Vendor
-            row.TranItems = fmBill.TranItems
+            row("TranItems") = fmBill.TranItems
         End If
     End Sub
 

@@ -7,6 +7,7 @@ Imports VelvoTix.CommonClasses.CommonTables
 ''' payments waiting in undeposited funds. The lines must add up to the deposit.
 ''' </summary>
 Public Class fmSplit
+    Inherits System.Windows.Forms.Form
 
     Public dtSplits As New BankTransactionsDataTable
     Private _ClearSplit As Boolean

@@ -50,7 +50,7 @@ Public Class webGSImport
         ' GetElementById returns Nothing for a missing id.
         If (htmlDoc.GetElementById("hdnStatus").GetAttribute("Value") = "Success") Then
             If htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "DontShow" Then
-                My.Settings.DisplaygsReview = False
+                My.Settings.DisplayImport = False
                 My.Settings.Save()
             End If
             ' Settings are saved before Dispose so the choice is kept.
@@ -65,7 +65,7 @@ Public Class webGSImport
             If Not wbImport.Document.GetElementById("cbxDontShow") Is Nothing Then
                 If wbImport.Document.GetElementById("cbxDontShow").GetAttribute("Value") = "on" Then
                     'Set user option to not show form.
-                    My.Settings.DisplaygsReview = False
+                    My.Settings.DisplayImport = False
                     My.Settings.Save()
                 End If
             End If

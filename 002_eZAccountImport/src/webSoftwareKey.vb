@@ -1,4 +1,5 @@
 Imports VelvoTix.CommonClasses
+Imports eZ_Account_Import.AppConfig
 
 Public Class webSoftwareKey
 

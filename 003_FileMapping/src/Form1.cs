@@ -21,12 +21,12 @@ namespace FileMapping
         {
             Text = "File Mapping";
             ClientSize = new System.Drawing.Size(520, 150);
-            txtDataPath.Text = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "FileMapping");
+            txtDataPath.Text = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "FileMapping");
             AddRow(10, "Sample file:", txtSample, () => { using (OpenFileDialog d = new OpenFileDialog { Filter = "CSV/Excel|*.csv;*.xls;*.xlsx" }) if (d.ShowDialog() == DialogResult.OK) txtSample.Text = d.FileName; });
             AddRow(40, "Data path:", txtDataPath, () => { using (FolderBrowserDialog d = new FolderBrowserDialog()) if (d.ShowDialog() == DialogResult.OK) txtDataPath.Text = d.SelectedPath; });
             AddButton(10, "Select layout", () => FileMappingProcessing.SelectFileMapping(txtSample.Text, AcctSoftCommon.AccountingDataTypes.Entity, AcctSoftCommon.AccountingSoftwareTypes.NotSet, txtDataPath.Text));
-            AddButton(130, "Create layout", () => FileMappingProcessing.CreateFileMapping(new MappingContainer("", AcctSoftCommon.AccountingDataTypes.Entity, txtSample.Text, AcctSoftCommon.AccountingDataTypes.Entity, false), txtDataPath.Text));
-            AddButton(250, "Convert old layouts", () =>
+            AddButton(165, "Create layout", () => FileMappingProcessing.CreateFileMapping(new MappingContainer("", AcctSoftCommon.AccountingDataTypes.Entity, txtSample.Text, AcctSoftCommon.AccountingDataTypes.Entity, false), txtDataPath.Text));
+            AddButton(320, "Convert old layouts", () =>
             {
                 using (FolderBrowserDialog d = new FolderBrowserDialog { Description = "Folder of the old .evretix layouts" })
                     if (d.ShowDialog() != DialogResult.OK) return "";
@@ -47,7 +47,7 @@ namespace FileMapping
 
         void AddButton(int left, string caption, Func<string> job)
         {
-            Button b = new Button { Text = caption, Bounds = new System.Drawing.Rectangle(left, 75, 115, 28) };
+            Button b = new Button { Text = caption, Bounds = new System.Drawing.Rectangle(left, 75, 150, 28) };
             b.Click += (s, e) =>
             {
                 try { lblResult.Text = "Result: " + job(); }

@@ -24,6 +24,7 @@ namespace FileMapping
         internal Button btnCancel = new Button();
         internal DataTable fields = new DataTable();
         internal MappingContainer container;
+        List<string> choices = new List<string>();
         string fileName;
 
         public string MappingFileName { get; private set; }
@@ -33,7 +34,7 @@ namespace FileMapping
             ClientSize = new System.Drawing.Size(700, 420);
             fields.Columns.Add("Field", typeof(string));
             fields.Columns.Add("Required", typeof(bool));
-            fields.Columns.Add("Column", typeof(int));
+            fields.Columns.Add("Column", typeof(string));
             dgvFields.SetBounds(10, 10, 330, 360);
             dgvSample.SetBounds(350, 10, 340, 360);
             dgvFields.AutoGenerateColumns = false;
@@ -41,7 +42,7 @@ namespace FileMapping
             dgvSample.ReadOnly = true;
             dgvFields.Columns.Add(new DataGridViewTextBoxColumn { DataPropertyName = "Field", HeaderText = "Field", ReadOnly = true });
             dgvFields.Columns.Add(new DataGridViewCheckBoxColumn { DataPropertyName = "Required", HeaderText = "Required", ReadOnly = true, Width = 60 });
-            dgvFields.Columns.Add(new DataGridViewComboBoxColumn { DataPropertyName = "Column", HeaderText = "File column", ValueMember = "Nbr", DisplayMember = "Text", Width = 150 });
+            dgvFields.Columns.Add(new DataGridViewComboBoxColumn { DataPropertyName = "Column", HeaderText = "File column", Width = 150 });
             chkHasHeader.SetBounds(10, 380, 180, 24);
             chkHasHeader.Text = "First row is a heading";
             chkHasHeader.Checked = true;
@@ -65,13 +66,13 @@ namespace FileMapping
             container.AccountingSoftwareType = acctSoftType;
             Text = "File Layout: " + mappingName;
 
-            DataTable choices = new DataTable();
-            choices.Columns.Add("Nbr", typeof(int));
-            choices.Columns.Add("Text", typeof(string));
-            choices.Rows.Add(-1, "");
+            // Choice i + 1 is the file's column i, shown as "i + 1: heading"; choice 0 is none.
+            choices.Clear();
+            choices.Add("");
             foreach (DataRow r in container.MappingTable.Rows)
-                choices.Rows.Add(Convert.ToInt32(r["ColumnNbr"]), (Convert.ToInt32(r["ColumnNbr"]) + 1) + ": " + r["CSVHeader"]);
-            ((DataGridViewComboBoxColumn)dgvFields.Columns[2]).DataSource = choices;
+                choices.Add((Convert.ToInt32(r["ColumnNbr"]) + 1) + ": " + r["CSVHeader"]);
+            ((DataGridViewComboBoxColumn)dgvFields.Columns[2]).Items.Clear();
+            ((DataGridViewComboBoxColumn)dgvFields.Columns[2]).Items.AddRange(choices.ToArray());
 
             fields.Clear();
             foreach (ExcelCSVMappingRow t in container.TemplateMapping.FileMappings.Rows)
@@ -82,7 +83,7 @@ namespace FileMapping
                     if (m.DataItemName == "HasHeader") chkHasHeader.Checked = m.Value != "0";
                     else if (m.DataItemName == t.DataItemName && !m.IsColumnNameNull()) column = int.Parse(m.ColumnName.Split(',')[0]);
                 }
-                fields.Rows.Add(t.ColumnHeading, t.IsRequired, column);
+                fields.Rows.Add(t.ColumnHeading, t.IsRequired, column >= 0 && column + 1 < choices.Count ? choices[column + 1] : "");
             }
             dgvFields.DataSource = fields;
             dgvSample.DataSource = container.MappingTable;
@@ -94,7 +95,7 @@ namespace FileMapping
             dgvFields.EndEdit();
             List<string> missing = new List<string>();
             foreach (DataRow f in fields.Rows)
-                if ((bool)f["Required"] && (int)f["Column"] < 0) missing.Add((string)f["Field"]);
+                if ((bool)f["Required"] && choices.IndexOf(f["Column"].ToString()) < 1) missing.Add((string)f["Field"]);
             if (missing.Count > 0)
             {
                 lblMessage.Text = "Required: " + string.Join(", ", missing);
@@ -104,7 +105,7 @@ namespace FileMapping
             FileDataMapping mapping = new FileDataMapping("");
             for (int i = 0; i < fields.Rows.Count; i++)
             {
-                int column = (int)fields.Rows[i]["Column"];
+                int column = choices.IndexOf(fields.Rows[i]["Column"].ToString()) - 1;
                 if (column < 0) continue;
                 ExcelCSVMappingRow t = (ExcelCSVMappingRow)container.TemplateMapping.FileMappings.Rows[i];
                 ExcelCSVMappingRow row = mapping.FileMappings.NewExcelCSVMappingRow();

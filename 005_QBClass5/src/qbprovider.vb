@@ -257,6 +257,11 @@ ErrorHandler:
         MyBase.BeginSession()
         log.Debug("Enter:" & Reflection.MethodBase.GetCurrentMethod().Name)
 
+        ' A session the constructor began is ended first; ending when none is open raises, which is ignored.
+        Try
+            QBSessionMgr.EndSession()
+        Catch ex As Exception
+        End Try
         QBSessionMgr.BeginSession("", QBFC5.ENOpenMode.omDontCare)
         QBXMLVersion = QBFCLatestVersion(QBSessionMgr)
         QBConnected = True

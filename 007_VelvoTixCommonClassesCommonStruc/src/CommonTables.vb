@@ -169,10 +169,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Get
             End Property
 
-            Public ReadOnly Property BankAcct As String
+            Public Property BankAcct As String
                 Get
                     Return GetV(Of String)("BankAcct")
                 End Get
+                Set(value As String)
+                    Me("BankAcct") = value
+                End Set
             End Property
 
             Public Property Billable As Boolean
@@ -211,10 +214,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Memo As String
+            Public Property Memo As String
                 Get
                     Return GetV(Of String)("Memo")
                 End Get
+                Set(value As String)
+                    Me("Memo") = value
+                End Set
             End Property
 
             Public Property Message As String
@@ -286,10 +292,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property TranDate As Date
+            Public Property TranDate As Date
                 Get
                     Return GetV(Of Date)("TranDate")
                 End Get
+                Set(value As Date)
+                    Me("TranDate") = value
+                End Set
             End Property
 
             Public ReadOnly Property TranItems As String
@@ -307,10 +316,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property TxnID As String
+            Public Property TxnID As String
                 Get
                     Return GetV(Of String)("TxnID")
                 End Get
+                Set(value As String)
+                    Me("TxnID") = value
+                End Set
             End Property
         End Class
 
@@ -796,10 +808,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Balance As Decimal
+            Public Property Balance As Decimal
                 Get
                     Return GetV(Of Decimal)("Balance")
                 End Get
+                Set(value As Decimal)
+                    Me("Balance") = value
+                End Set
             End Property
 
             Public Property BillAddr1 As String
@@ -871,10 +886,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property DisplayName As String
+            Public Property DisplayName As String
                 Get
                     Return GetV(Of String)("DisplayName")
                 End Get
+                Set(value As String)
+                    Me("DisplayName") = value
+                End Set
             End Property
 
             Public ReadOnly Property Email As String
@@ -907,16 +925,22 @@ Namespace Global.VelvoTix.CommonClasses
                 End Get
             End Property
 
-            Public ReadOnly Property SubLevel As Integer
+            Public Property SubLevel As Integer
                 Get
                     Return GetV(Of Integer)("SubLevel")
                 End Get
+                Set(value As Integer)
+                    Me("SubLevel") = value
+                End Set
             End Property
 
-            Public ReadOnly Property TotalBalance As String
+            Public Property TotalBalance As String
                 Get
                     Return GetV(Of String)("TotalBalance")
                 End Get
+                Set(value As String)
+                    Me("TotalBalance") = value
+                End Set
             End Property
         End Class
 
@@ -1025,10 +1049,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Company As String
+            Public Property Company As String
                 Get
                     Return GetV(Of String)("Company")
                 End Get
+                Set(value As String)
+                    Me("Company") = value
+                End Set
             End Property
 
             Public Property Country As String
@@ -1049,10 +1076,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property DisplayName As String
+            Public Property DisplayName As String
                 Get
                     Return GetV(Of String)("DisplayName")
                 End Get
+                Set(value As String)
+                    Me("DisplayName") = value
+                End Set
             End Property
 
             Public Property EditSequence As String
@@ -1064,10 +1094,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Email As String
+            Public Property Email As String
                 Get
                     Return GetV(Of String)("Email")
                 End Get
+                Set(value As String)
+                    Me("Email") = value
+                End Set
             End Property
 
             Public Property FullName As String
@@ -1112,10 +1145,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Phone As String
+            Public Property Phone As String
                 Get
                     Return GetV(Of String)("Phone")
                 End Get
+                Set(value As String)
+                    Me("Phone") = value
+                End Set
             End Property
 
             Public ReadOnly Property RoutingNumber As String
@@ -1212,10 +1248,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Get
             End Property
 
-            Public ReadOnly Property Memo As String
+            Public Property Memo As String
                 Get
                     Return GetV(Of String)("Memo")
                 End Get
+                Set(value As String)
+                    Me("Memo") = value
+                End Set
             End Property
 
             Public ReadOnly Property RefNo As String
@@ -1288,10 +1327,13 @@ Namespace Global.VelvoTix.CommonClasses
                 MyBase.New(builder)
             End Sub
 
-            Public ReadOnly Property ARAccount As String
+            Public Property ARAccount As String
                 Get
                     Return GetV(Of String)("ARAccount")
                 End Get
+                Set(value As String)
+                    Me("ARAccount") = value
+                End Set
             End Property
 
             Public Property AppliedAmt As Decimal
@@ -1312,10 +1354,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property Customer As String
+            Public Property Customer As String
                 Get
                     Return GetV(Of String)("Customer")
                 End Get
+                Set(value As String)
+                    Me("Customer") = value
+                End Set
             End Property
 
             Public Property CustomerRef As String
@@ -1354,10 +1399,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property OrigAmt As Decimal
+            Public Property OrigAmt As Decimal
                 Get
                     Return GetV(Of Decimal)("OrigAmt")
                 End Get
+                Set(value As Decimal)
+                    Me("OrigAmt") = value
+                End Set
             End Property
 
             Public Property PONumber As String
@@ -1417,16 +1465,22 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property TxnDate As String
+            Public Property TxnDate As String
                 Get
                     Return GetV(Of String)("TxnDate")
                 End Get
+                Set(value As String)
+                    Me("TxnDate") = value
+                End Set
             End Property
 
-            Public ReadOnly Property TxnID As String
+            Public Property TxnID As String
                 Get
                     Return GetV(Of String)("TxnID")
                 End Get
+                Set(value As String)
+                    Me("TxnID") = value
+                End Set
             End Property
         End Class
 
@@ -1697,10 +1751,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Get
             End Property
 
-            Public ReadOnly Property Memo As String
+            Public Property Memo As String
                 Get
                     Return GetV(Of String)("Memo")
                 End Get
+                Set(value As String)
+                    Me("Memo") = value
+                End Set
             End Property
         End Class
 

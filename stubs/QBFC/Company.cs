@@ -37,11 +37,20 @@ namespace QBFC8Lib
 
         internal static Company Open(string path)
         {
-            try { return new Company { path = path, doc = XDocument.Load(path) }; }
+            var c = new Company { path = path };
+            c.Load();
+            return c;
+        }
+
+        // the file is read again for every request set, so sessions on the same file see each other's changes
+        private void Load()
+        {
+            try { doc = XDocument.Load(path); }
             catch (Exception e)
             { throw new COMException("\"" + path + "\" is not a QuickBooks company file: " + e.Message, QBSessionManager.HrGeneral); }
         }
 
+        // the qbXML versions the company's QuickBooks speaks; a Versions attribute overrides them (e.g. "CA2.0 CA3.0")
         internal string[] Versions() =>
             ((string)Root.Attribute("Versions") ?? "1.0 1.1 2.0 2.1 3.0 4.0 4.1 5.0 6.0 7.0 8.0").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
 
@@ -49,7 +58,7 @@ namespace QBFC8Lib
         internal IMsgSetResponse Run(IMsgSetRequest rq)
         {
             var res = new IMsgSetResponse();
-            var before = new XElement(Root);
+            Load();
             bool changed = false;
             foreach (var r in rq.Requests)
             {
@@ -64,7 +73,7 @@ namespace QBFC8Lib
                 res.ResponseList.L.Add(resp);
                 if (resp.StatusCode >= 3000 && rq.Attributes.OnError != ENRqOnError.roeContinue)
                 {
-                    if (rq.Attributes.OnError == ENRqOnError.roeRollback) { Root.ReplaceWith(before); changed = false; }
+                    if (rq.Attributes.OnError == ENRqOnError.roeRollback) { Load(); changed = false; }
                     break;
                 }
             }
@@ -123,6 +132,23 @@ namespace QBFC8Lib
                     Set(txn, "ClearedStatus", S(x, "ClearedStatus") ?? "Cleared");
                     Touch(txn);
                     return null;
+                case "VendorMod":
+                    var v = Root.Elements("VendorRet").FirstOrDefault(e => S(e, "ListID") == S(x, "ListID"))
+                        ?? throw new QBError(3120, "Object \"" + S(x, "ListID") + "\" specified in the request cannot be found.");
+                    if (S(v, "EditSequence") != S(x, "EditSequence"))
+                        throw new QBError(3200, "The provided edit sequence \"" + S(x, "EditSequence") + "\" is out-of-date.");
+                    var mod = new XElement("VendorRet", x.Elements().Where(e => e.Name != "ListID" && e.Name != "EditSequence"));
+                    Resolve(mod, "Vendor");
+                    foreach (var e in mod.Elements())
+                    {
+                        var old = v.Element(e.Name);
+                        if (old == null) v.Add(e);
+                        else if (!e.HasElements) old.Value = e.Value;
+                        else foreach (var c in e.Elements()) Set(old, c.Name.LocalName, c.Value);
+                    }
+                    if (mod.Element("Name") != null) Set(v, "FullName", S(v, "Name"));
+                    Touch(v);
+                    return QBNode.Load(typeof(IVendorRet), v);
                 default:
                     if (kind.EndsWith("Add")) return Add(kind.Substring(0, kind.Length - 3), x);
                     throw new QBError(3000, "The request " + kind + " is not supported by this company file.");
@@ -352,9 +378,11 @@ namespace QBFC8Lib
                 case "SalesReceipt":
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
                     if (r.Element("DepositToAccountRef") == null) r.Add(Ref("DepositToAccountRef", DefaultAccount("OtherCurrentAsset", "Undeposited Funds")));
+                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
                     break;
                 case "CreditMemo":
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
+                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
                     Set(r, "CreditRemaining", S(r, "TotalAmount")); break;
                 case "Bill": case "VendorCredit":
                     if (r.Element("VendorRef") == null) throw Required(label, "VendorRef");

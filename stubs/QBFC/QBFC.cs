@@ -266,7 +266,7 @@ namespace QBFC8Lib
     }
 
     /// <summary>A set of requests; each Append…Rq adds one request and returns its builder.</summary>
-    public partial class IMsgSetRequest
+    public class IMsgSetRequest
     {
         internal readonly List<KeyValuePair<string, QBNode>> Requests = new List<KeyValuePair<string, QBNode>>();
         internal readonly string Country, Version;
@@ -307,6 +307,7 @@ namespace QBFC8Lib
         public IJournalEntryAdd AppendJournalEntryAddRq() => Rq<IJournalEntryAdd>();
         public ICustomerAdd AppendCustomerAddRq() => Rq<ICustomerAdd>();
         public IVendorAdd AppendVendorAddRq() => Rq<IVendorAdd>();
+        public IVendorMod AppendVendorModRq() => Rq<IVendorMod>();
         public IBillAdd AppendBillAddRq() => Rq<IBillAdd>();
         public IVendorCreditAdd AppendVendorCreditAddRq() => Rq<IVendorCreditAdd>();
 

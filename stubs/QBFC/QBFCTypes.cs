@@ -45,7 +45,7 @@ namespace QBFC8Lib
         rtCreditCardCreditAddRs, rtCreditCardCreditQueryRs, rtCreditMemoAddRs, rtCreditMemoQueryRs, rtCustomerAddRs, rtCustomerQueryRs,
         rtDepositAddRs, rtDepositQueryRs, rtEmployeeQueryRs, rtGeneralDetailReportQueryRs, rtInvoiceAddRs, rtInvoiceQueryRs, rtItemQueryRs,
         rtJournalEntryAddRs, rtJournalEntryQueryRs, rtOtherNameQueryRs, rtReceivePaymentAddRs, rtReceivePaymentToDepositQueryRs,
-        rtSalesReceiptAddRs, rtSalesReceiptQueryRs, rtVendorAddRs, rtVendorCreditAddRs, rtVendorCreditQueryRs, rtVendorQueryRs
+        rtSalesReceiptAddRs, rtSalesReceiptQueryRs, rtVendorAddRs, rtVendorCreditAddRs, rtVendorCreditQueryRs, rtVendorQueryRs, rtVendorModRs
     }
 
     public class QEn<T> : QBValue<T> where T : struct { }
@@ -263,6 +263,7 @@ namespace QBFC8Lib
     }
     public class ICustomerAdd : QBNameAdd { public QBRef ParentRef => N<QBRef>(); public QBAddress BillAddress => N<QBAddress>(); }
     public class IVendorAdd : QBNameAdd { public QBAddress VendorAddress => N<QBAddress>(); }
+    public class IVendorMod : IVendorAdd { public QStr ListID => N<QStr>(); public QStr EditSequence => N<QStr>(); }
 
     public class QBBillAdd : QBNode
     {
@@ -287,7 +288,8 @@ namespace QBFC8Lib
     public class IOtherNameRet : QBNode { public QStr ListID => N<QStr>(); public QStr Name => N<QStr>(); public QStr AccountNumber => N<QStr>(); }
     public class IVendorRet : QBListRet
     {
-        public QStr AccountNumber => N<QStr>();
+        public QStr AccountNumber => N<QStr>(); public QStr EditSequence => N<QStr>(); public QStr CompanyName => N<QStr>();
+        public QStr Email => N<QStr>(); public QStr Phone => N<QStr>(); public QBAddress VendorAddress => N<QBAddress>();
         public QBList<QBRef> PrefillAccountRefList => N<QBList<QBRef>>();
     }
     public class IDataExtRet : QBNode { public QStr OwnerID => N<QStr>(); public QStr DataExtName => N<QStr>(); public QStr DataExtValue => N<QStr>(); }

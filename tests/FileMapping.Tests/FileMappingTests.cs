@@ -78,9 +78,9 @@ public class FileMappingTests : IDisposable
     [Fact]
     public void MappingContainer_Excel_SummaryRows()
     {
-        MappingContainer c = new MappingContainer("", Types.Entity, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.xlsx"), Types.Entity, false);
-        Assert.Equal(4, c.MappingTable.Rows.Count);
-        Assert.Equal(new object[] { "Amount", "-4.5", "1200" }, new[] { c.MappingTable.Rows[2]["CSVHeader"], c.MappingTable.Rows[2]["Sample Row 1"], c.MappingTable.Rows[2]["Sample Row 2"] });
+        MappingContainer c = new MappingContainer("", Types.Entity, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Statement.xlsx"), Types.Entity, false);
+        Assert.Equal(5, c.MappingTable.Rows.Count);
+        Assert.Equal(new object[] { "Amount", "-4.5", "1200" }, new[] { c.MappingTable.Rows[1]["CSVHeader"], c.MappingTable.Rows[1]["Sample Row 1"], c.MappingTable.Rows[1]["Sample Row 2"] });
     }
 
     // Runs each step on the first shown form of its type, in order, while the dialogs are modal.
@@ -119,10 +119,10 @@ public class FileMappingTests : IDisposable
               On<fmEnterFileMappingName>(f => { f.txtName.Text = "Chase"; f.btnNext.PerformClick(); }),
               On<fmFileMappings>(f =>
               {
-                  f.fields.Rows[1]["Column"] = 2;
+                  f.fields.Rows[1]["Column"] = "3: Amount";
                   f.btnSave.PerformClick();
                   message = f.lblMessage.Text;
-                  f.fields.Rows[0]["Column"] = 0;
+                  f.fields.Rows[0]["Column"] = "1: Date";
                   f.btnSave.PerformClick();
               }));
         string file = FileMappingProcessing.SelectFileMapping(Csv(), Types.Entity, Soft.NotSet, dir);

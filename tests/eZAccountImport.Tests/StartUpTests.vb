@@ -165,7 +165,7 @@ Public Class StartUpTests
             Using w As New FormWatcher()
                 msgs.ShowMessages()
                 msgs.ShowMessages()
-                Assert.Equal(1, w.Seen.Count(Function(s) s.EndsWith(": Notice")))
+                Assert.Equal(1, w.Seen.Where(Function(s) s.EndsWith(": Notice")).Count())
             End Using
         Finally
             Environment.SetEnvironmentVariable(MessageClass.wsMessages.MessageService.FolderSetting, Nothing)
@@ -195,8 +195,8 @@ Public Class StartUpTests
                                    End Function)
             Dim fm As New fmcompanyselect(StartUp.GDataMapper.DataMapFile_TB)
             Assert.Equal(DialogResult.Cancel, fm.ShowDialog())
+            Assert.True(StartUp.GConfigFileID = -1, String.Join(", ", w.Seen))
         End Using
-        Assert.Equal(-1, StartUp.GConfigFileID)
     End Sub
 
     <Fact>
@@ -227,9 +227,10 @@ Public Class StartUpTests
 
         dm.MatchTransactions(t, "", "Ask My Accountant", "Sales", "", False)
 
-        Assert.Equal({"Corner Cafe", "Meals", ""}, {t(0).Payee, t(0).Account, t.Rows(0)("TranClass").ToString()})
-        Assert.Equal({"", "Ask My Accountant"}, {t(1).Payee, t(1).Account})
-        Assert.Equal("Sales", t(2).Account)
+        Dim cell = Function(i As Integer, c As String) t.Rows(i)(c).ToString()
+        Assert.Equal({"Corner Cafe", "Meals", ""}, {cell(0, "Payee"), cell(0, "Account"), cell(0, "TranClass")})
+        Assert.Equal({"", "Ask My Accountant"}, {cell(1, "Payee"), cell(1, "Account")})
+        Assert.Equal("Sales", cell(2, "Account"))
     End Sub
 
     Private Shared Function ReadShared(ByVal file As String) As String

@@ -7,3 +7,4 @@ Imports System.Reflection
 <Assembly: AssemblyCopyright("EVRETIX")>
 <Assembly: AssemblyVersion("1.0.0.0")>
 <Assembly: AssemblyFileVersion("1.0.0.0")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("eZAccountImport.Tests")>
