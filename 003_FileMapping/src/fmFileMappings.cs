@@ -54,6 +54,12 @@ namespace FileMapping
             btnCancel.Text = "Cancel";
             btnCancel.DialogResult = DialogResult.Cancel;
             btnSave.Click += btnSave_Click;
+            // The sample grid shows only each column's heading and sample rows.
+            dgvSample.DataBindingComplete += (s, e) =>
+            {
+                foreach (string c in new[] { "QBObject", "Value", "Separator", "ColumnNbr", "OrderNumber", "IsAdded" })
+                    if (dgvSample.Columns.Contains(c)) dgvSample.Columns[c].Visible = false;
+            };
             Controls.AddRange(new Control[] { dgvFields, dgvSample, chkHasHeader, lblMessage, btnSave, btnCancel });
             CancelButton = btnCancel;
         }

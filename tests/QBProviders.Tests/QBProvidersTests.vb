@@ -164,4 +164,28 @@ Public Class QBProvidersTests
         Assert.Throws(Of NoCompanyFileException)(Function() AcctSoftFactory.AcctSoftFactory.GetAcctSoftFactory("QBProviders.Tests", "QuickBooks Pro", year, "US"))
     End Sub
 
+    <Fact>
+    Public Sub QBClass5ChecksAreKeptForTheirBankAccount()
+        Dim p = Open("2006")
+        Try
+            Assert.Contains("10-1767225600", TxnIDs(p.GetChecks(New BankTransactionsDataTable, "Checking", #1/1/2026#, #1/31/2026#)))
+        Finally
+            p.Dispose()
+        End Try
+    End Sub
+
+    <Theory, InlineData("2006"), InlineData("2009")>
+    Public Sub InvoicesAndCreditsWithoutADueDateAreRead(year As String)
+        Dim doc = XDocument.Load(companyFile)
+        doc.Root.Descendants("DueDate").Remove()
+        doc.Save(companyFile)
+        Dim p = Open(year)
+        Try
+            Assert.Equal(Date.MinValue, p.GetInvoices("", "").Single(Function(r) r.RefNumber = "INV-1001").DueDate)
+            Assert.Equal(Date.MinValue, p.GetCustomerCredits("", "").Single(Function(r) r.RefNumber = "CM-1").DueDate)
+        Finally
+            p.Dispose()
+        End Try
+    End Sub
+
 End Class
