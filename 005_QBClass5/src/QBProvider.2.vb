@@ -206,9 +206,7 @@ Partial Public Class QBProvider
                 If Not invoiceret.Memo Is Nothing Then memo = invoiceret.Memo.GetValue Else memo = ""
                 If Not invoiceret.ShipMethodRef Is Nothing Then shipmethod = invoiceret.ShipMethodRef.FullName.GetValue Else shipmethod = ""
 
-                ' CDate("") throws, so a single invoice without a due date makes the whole call
-                ' fail through the Catch below.
-                invoiceList.AddInvoiceRow(customer, CDate(duedate), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
+                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
                 [class], customer, "SUCCESS", "", memo, False, _
                 False, "", shipmethod, invoicebalance, amountpaying, "", InvoiceTypes.Invoice.ToString)
 
@@ -292,7 +290,7 @@ Partial Public Class QBProvider
 
                 ' Memo, ship method and status are passed as "" here, unlike the filtered
                 ' overload.
-                invoiceList.AddInvoiceRow(customer, CDate(duedate), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
+                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
                 [class], customer, "", "", "", False, _
                 False, "", "", invoicebalance, amountpaying, "", InvoiceTypes.Invoice.ToString)
 

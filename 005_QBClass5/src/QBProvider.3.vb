@@ -474,7 +474,7 @@ Partial Public Class QBProvider
                     rest = remGeld - totGeld
                     ' Every row is marked "SUCCESS" and typed "CreditMemo", which sets it
                     ' apart from invoice rows in the same table shape.
-                    customerCredits.AddInvoiceRow(vend, special, totGeld, refnum, po, biddate, apacct, id, cls, vend, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, remGeld, rest, String.Empty, "CreditMemo")
+                    customerCredits.AddInvoiceRow(vend, If(special = "", Nothing, CDate(special)), totGeld, refnum, po, biddate, apacct, id, cls, vend, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, remGeld, rest, String.Empty, "CreditMemo")
 
                 Next
             End If

@@ -316,7 +316,7 @@ Partial Public Class QBProvider
             Dim BankTran As New VelvoTix.CommonClasses.CommonStructs.BankTransaction
             BankTran.ClearBankTran()
 
-            If iCheckRet.AccountRef.FullName IsNot Nothing Then tran.RefNo = iCheckRet.AccountRef.FullName.GetValue
+            If iCheckRet.AccountRef.FullName IsNot Nothing Then tran.BankAcct = iCheckRet.AccountRef.FullName.GetValue
             tran.TranType = "Check"
             If iCheckRet.PayeeEntityRef IsNot Nothing Then tran.Payee = iCheckRet.PayeeEntityRef.FullName.GetValue
             ' Checks are stored negative, e.g. 40.00 becomes -40.00.
@@ -353,9 +353,7 @@ Partial Public Class QBProvider
             Dim BankTran As New VelvoTix.CommonClasses.CommonStructs.BankTransaction
             BankTran.ClearBankTran()
 
-            ' RefNo is first set to the account name, and RefNumber replaces it whenever it is
-            ' present.
-            If depositRet.AccountRef.FullName IsNot Nothing Then tran.RefNo = depositRet.AccountRef.FullName.GetValue
+            If depositRet.AccountRef.FullName IsNot Nothing Then tran.BankAcct = depositRet.AccountRef.FullName.GetValue
             tran.TranType = "Deposit"
             If depositRet.PayeeEntityRef IsNot Nothing Then tran.Payee = depositRet.PayeeEntityRef.FullName.GetValue
             ' The stored amount is the negative of the package amount, e.g. a deposit of

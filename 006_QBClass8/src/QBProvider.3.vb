@@ -153,7 +153,7 @@ Partial Public Class QBProvider
                     ' Arguments are positional and follow InvoiceDataTable's column order. The
                     ' customer name is passed twice, once in the customer slot and again after
                     ' classref.
-                    invoiceDS.AddInvoiceRow(customer, duedate, originalamount, refnumber, ponumber, txndate, vendor,
+                    invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), originalamount, refnumber, ponumber, txndate, vendor,
                                             txnid, classref, customer,
                                             "SUCCESS", "",
                                             memo, False, False, "",
@@ -490,7 +490,7 @@ Partial Public Class QBProvider
                 Dim newinvoicerow As CommonTables.InvoiceRow
                 newinvoicerow = invoiceDS.NewInvoiceRow
 
-                invoiceDS.AddInvoiceRow(customer, duedate, appliedamoutn, refnumber, ponumber,
+                invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
                                         txndate, vendor, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",
@@ -634,7 +634,7 @@ Partial Public Class QBProvider
                 End If
 
 
-                invoiceDS.AddInvoiceRow(customer, duedate, appliedamoutn, refnumber, ponumber,
+                invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
                                         txndate, vendor, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",
@@ -777,7 +777,7 @@ Partial Public Class QBProvider
                 ' AddInvoiceRow is positional and must follow the column order of
                 ' InvoiceDataTable. The third slot gets the applied amount here, but the
                 ' original total in the credit memo mapping.
-                invoiceDS.AddInvoiceRow(customer, duedate, appliedamoutn, refnumber, ponumber,
+                invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
                                         txndate, vendor, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",

@@ -550,7 +550,7 @@ ErrorHandler:
                         BillDueDate = ""
                     End If
                     BillAmt = bilRet.ORBillToPayRet.BillToPay.AmountDue.GetValue
-                    tbl.AddBillsRow(BillQBTxnID, BillReferenceNum, BillAmt, "", "", iPayee, "", "", "", False, "", BillAccount, "", "", "", CDate(BillDate), CDate(BillDueDate))
+                    tbl.AddBillsRow(BillQBTxnID, BillReferenceNum, BillAmt, "", "", iPayee, "", "", "", False, "", BillAccount, "", "", "", CDate(BillDate), If(BillDueDate = "", Nothing, CDate(BillDueDate)))
                 End If
 
             Next i
