@@ -103,6 +103,9 @@ Public MustInherit Class fmAssignBase
     ''' </summary>
     Public Function ApplyPicked() As String
         dgvDocs.EndEdit()
+        For Each drv As DataRowView In _Docs.DefaultView
+            drv.EndEdit()
+        Next
         If _Docs.Rows.Count = 0 Then Return "There are no open " & DocKind.ToLower & "s for " & NameKind.ToLower & " '" & cboName.Text & "'."
         Dim picked As DataRow() = _Docs.Select("Apply = True")
         If picked.Length = 0 Then Return "Please tick the " & DocKind.ToLower & "(s) that this transaction pays."

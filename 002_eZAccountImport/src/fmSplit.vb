@@ -102,6 +102,9 @@ Public Class fmSplit
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
         dgvSplits.EndEdit()
+        For Each drv As DataRowView In dtSplits.DefaultView
+            drv.EndEdit()
+        Next
         Dim problem As String = CheckSplits()
         If problem.Length > 0 Then
             MessageBox.Show(problem, "Split", MessageBoxButtons.OK, MessageBoxIcon.Warning)

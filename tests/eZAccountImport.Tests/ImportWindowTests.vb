@@ -97,6 +97,8 @@ Public Class ImportWindowTests
         For Each amount As Decimal In {-1500D, -180D}
             Row(amount).Cells("Import").Value = False
         Next
+        ' The file gives no account; the user picks one for the check and none for the deposit.
+        Row(-42D).Cells("Account").Value = "Office Supplies"
         Using watcher As New FormWatcher()
             w.btnAddtoQB.PerformClick()
             Assert.Contains(watcher.Seen, Function(s) s.EndsWith(": QuickBooks Error"))
@@ -184,10 +186,11 @@ Public Class ImportWindowTests
         For Each amount As Decimal In {-1500D, -180D, -42D}
             Row(amount).Cells("Import").Value = False
         Next
+        Row(600D).Cells("TranType").Value = "Deposit"
         Using w As New FormWatcher()
             fm.btnAddtoQB.PerformClick()
         End Using
-        Assert.Equal("Imported", Row(600D).Cells("Status").Value)
+        Assert.True("Imported".Equals(Row(600D).Cells("Status").Value), Row(600D).Cells("Message").Value.ToString() & "|" & Row(600D).Cells("TranItems").Value.ToString())
         Assert.Contains(QBChecking().Rows.Cast(Of DataRow), Function(r) CDec(r("Amount")) = 600D AndAlso CDate(r("TranDate")) = #1/21/2026#)
     End Sub
 
@@ -213,7 +216,7 @@ Public Class ImportWindowTests
         Using w As New FormWatcher()
             fm.btnAddtoQB.PerformClick()
         End Using
-        Assert.Equal("Imported", Row(600D).Cells("Status").Value)
+        Assert.True("Imported".Equals(Row(600D).Cells("Status").Value), Row(600D).Cells("Message").Value.ToString() & "|" & Row(600D).Cells("TranItems").Value.ToString())
         Assert.Equal("Imported", Row(-180D).Cells("Status").Value)
         Dim inv As InvoiceDataTable = ActImportUIProcess.GetInvoices()
         Assert.DoesNotContain(inv.Rows.Cast(Of DataRow), Function(r) r("RefNumber").ToString() = "INV-1003" AndAlso CDec(r("DueAmt")) > 0)

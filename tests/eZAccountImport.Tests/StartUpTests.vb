@@ -33,6 +33,25 @@ Public Class StartUpTests
         Return Directory.GetParent(Directory.GetParent(comData).FullName).FullName
     End Function
 
+    ''' <summary>Runs StartUp.Main on a thread of its own (its closing Application.Exit ends only that
+    ''' thread's loops), closing each window it opens; returns the windows seen.</summary>
+    Private Shared Function RunStart() As List(Of String)
+        Dim seen As New List(Of String)
+        Dim t As New Threading.Thread(Sub()
+                                          Using w As New FormWatcher()
+                                              StartUp.Main()
+                                              seen.AddRange(w.Seen)
+                                          End Using
+                                      End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        t.Join()
+        ' Under Mono the closing Application.Exit also posts a quit to the first window thread; it is
+        ' taken here so the next window opened on that thread is not closed by it.
+        Application.DoEvents()
+        Return seen
+    End Function
+
     Private Function Registration(ByVal path As String) As RegConfiguration.RegistrationConfig
         Dim reg As New RegConfiguration.RegistrationConfig
         Dim info As CommonStructs.BusinessRegInfo = Nothing
@@ -56,11 +75,9 @@ Public Class StartUpTests
             File.Delete(Path.Combine(dataPath, _Product.Replace(" ", "") & ext))
         Next
 
-        Using w As New FormWatcher()
-            StartUp.Main()
-            Assert.True(w.Saw("webRegistration"), String.Join(", ", w.Seen))
-            Assert.False(w.Saw("webSoftwareKey"))
-        End Using
+        Dim seen As List(Of String) = RunStart()
+        Assert.True(seen.Any(Function(n) n.StartsWith("webRegistration:")), String.Join(", ", seen))
+        Assert.False(seen.Any(Function(n) n.StartsWith("webSoftwareKey:")))
 
         Assert.True(StartUp.ExitApp)
         Assert.Contains("Started Application", ReadShared(Path.Combine(StartUp._MyAppDataPath, "acctImport-Log.log")))
@@ -73,11 +90,9 @@ Public Class StartUpTests
         Dim reg As RegConfiguration.RegistrationConfig = Registration(dataPath)
         reg.Write()
         Try
-            Using w As New FormWatcher()
-                StartUp.Main()
-                Assert.True(w.Saw("webSoftwareKey"), String.Join(", ", w.Seen))
-                Assert.False(w.Saw("webRegistration"))
-            End Using
+            Dim seen As List(Of String) = RunStart()
+            Assert.True(seen.Any(Function(n) n.StartsWith("webSoftwareKey:")), String.Join(", ", seen))
+            Assert.False(seen.Any(Function(n) n.StartsWith("webRegistration:")))
             Assert.True(StartUp.ExitApp)
             Assert.Equal("QuickBooks Pro", StartUp._AcctingSoftwareVersion)
         Finally
@@ -231,6 +246,90 @@ Public Class StartUpTests
         Assert.Equal({"Corner Cafe", "Meals", ""}, {cell(0, "Payee"), cell(0, "Account"), cell(0, "TranClass")})
         Assert.Equal({"", "Ask My Accountant"}, {cell(1, "Payee"), cell(1, "Account")})
         Assert.Equal("Sales", cell(2, "Account"))
+    End Sub
+
+    ''' <summary>Behind the key check, as StartUp leaves it: registration read, QuickBooks release known,
+    ''' data maps loaded; QuickBooks is the QBFC stand-in over a copy of its sample company (or a
+    ''' missing file).</summary>
+    Private Sub BehindTheKeyCheck(ByVal companyFile As String)
+        Call New AppConfig().GetConfiguration()
+        If companyFile IsNot Nothing Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleCompany.xml"), companyFile)
+        Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", If(companyFile, Path.Combine(_Dir, "none.xml")))
+        Global.eZ_Account_Import.My.MySettings.Default.SharedDataPath = _Dir
+        StartUp.GRegConfig = Registration(_Dir)
+        StartUp._AcctingSoftwareVersion = "QuickBooks Pro"
+        StartUp._AcctingSoftwareYear = "2009"
+        StartUp._AcctingSoftwareCountry = "US"
+        StartUp.GDataMapper = New DataMapper(_Dir, "")
+        ActImportUIProcess.GAcctSoftProvider = Nothing
+        ActImportUIProcess.BankAcctList = Nothing
+    End Sub
+
+    Private Shared Function AnswerAccessPrompt(ByVal f As Form) As Boolean
+        Return f.Text = "Information" AndAlso FormWatcher.Click(f, "OK")
+    End Function
+
+    <Fact>
+    Public Sub InitializeSettings_FirstCompany_ConnectsThroughFactory_AndWritesDefaults()
+        BehindTheKeyCheck(Path.Combine(_Dir, "company.xml"))
+        Try
+            Using w As New FormWatcher(AddressOf AnswerAccessPrompt)
+                ActImportUIProcess.InitializeSettings(0)
+                Assert.False(w.Saw("webQBError"), String.Join(", ", w.Seen))
+            End Using
+            Dim company As DataRow = Configuration.ReadQBSettings(_Dir).Rows(0)
+            Assert.Equal({"0", "Sample Company", "QuickBooks Pro", "2009"}, {company("ConfigID").ToString(), company("CompanyName").ToString(), company("Version").ToString(), company("Year").ToString()})
+            Assert.Equal("Sample Company", StartUp.GDataMapper.DataMapFile_TB.Rows.Find(0)("DisplayName"))
+            Dim settings As DataRow = Configuration.ReadImportSettings(_Dir).Rows(0)
+            Assert.Equal({"21", "False", "True"}, {settings("MatchRange").ToString(), settings("UseVAT").ToString(), settings("MatchRefNo").ToString()})
+            Dim accounts As IEnumerable(Of String) = ActImportUIProcess.GetBankAccts().Rows.Cast(Of DataRow)().Select(Function(r) r("FullName").ToString())
+            Assert.Equal({"Checking", "Savings"}, accounts)
+        Finally
+            ActImportUIProcess.CloseAcctSoftware()
+            Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InitializeSettings_FurtherCompany_IsAddedThroughAddModQBFile()
+        BehindTheKeyCheck(Path.Combine(_Dir, "company.xml"))
+        Try
+            Using w As New FormWatcher(AddressOf AnswerAccessPrompt)
+                ActImportUIProcess.InitializeSettings(0)
+            End Using
+            ActImportUIProcess.CloseAcctSoftware()
+            Using w As New FormWatcher(Function(f)
+                                           If f.GetType().Name <> "AddModQBFile" Then Return AnswerAccessPrompt(f) OrElse (f.Text = "Information" AndAlso FormWatcher.Click(f, "OK"))
+                                           For Each field As String() In {({"TB_CompanyName", "Second Shop"}), ({"TB_description", "Second shop's books"}), ({"CB_QBVersion", "QuickBooks Pro"}), ({"CB_QBYear", "2010"}), ({"TB_File", Path.Combine(_Dir, "company.xml")})}
+                                               f.Controls.Find(field(0), True)(0).Text = field(1)
+                                           Next
+                                           Return FormWatcher.Click(f, "OK")
+                                       End Function)
+                ActImportUIProcess.InitializeSettings(1)
+                Assert.True(w.Saw("AddModQBFile"), String.Join(", ", w.Seen))
+            End Using
+            Dim added As DataRow() = Configuration.ReadQBSettings(_Dir).Select("ConfigID = 1")
+            Assert.Equal({"Second Shop", "QuickBooks Pro", "2010", "US"}, {added(0)("CompanyName").ToString(), added(0)("Version").ToString(), added(0)("Year").ToString(), added(0)("Country").ToString()})
+            Assert.Equal("Second Shop", StartUp.GDataMapper.DataMapFile_TB.Rows.Find(1)("DisplayName"))
+        Finally
+            ActImportUIProcess.CloseAcctSoftware()
+            Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InitializeSettings_QuickBooksNotReachable_ShowsErrorPage_AndSavesNothing()
+        BehindTheKeyCheck(Nothing)
+        Try
+            Using w As New FormWatcher(AddressOf AnswerAccessPrompt)
+                Assert.ThrowsAny(Of Exception)(Sub() ActImportUIProcess.InitializeSettings(0))
+                Assert.True(w.Saw("webQBError"), String.Join(", ", w.Seen))
+            End Using
+            Assert.Equal(0, Configuration.ReadQBSettings(_Dir).Rows.Count)
+            Assert.False(File.Exists(Path.Combine(_Dir, Configuration.ImportSettingsFile)))
+        Finally
+            Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
+        End Try
     End Sub
 
     Private Shared Function ReadShared(ByVal file As String) As String

@@ -63,7 +63,8 @@ Public Class FormWatcher
     Public Shared Function Click(ByVal f As Form, ByVal buttonText As String) As Boolean
         For Each b As Button In AllControls(f).OfType(Of Button)().ToList()
             If b.Text.Replace("&", "") = buttonText Then
-                b.PerformClick()
+                ' Posted, so a window the click opens runs its loop outside the watcher's tick.
+                b.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
                 Return True
             End If
         Next
