@@ -117,8 +117,9 @@ Public Class GettingStarted_XLS_CVS
         Logger.log.Debug("Enter:" & System.Reflection.MethodInfo.GetCurrentMethod().Name)
 
 
-        ' Hiding ends the modal loop and returns control to GetFormat.
-        Me.Hide()
+        ' Ending the dialog returns control to GetFormat (a plain Hide leaves the other windows
+        ' disabled under Mono).
+        Me.DialogResult = DialogResult.OK
 
         Logger.log.Debug("Enter:" & System.Reflection.MethodInfo.GetCurrentMethod().Name)
 

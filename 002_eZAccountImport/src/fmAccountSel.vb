@@ -171,6 +171,9 @@ Partial Class fmAccountSel
                 msgs.ShowMessages()
             Case "SoftwareKey"
                 fmSoftwareKey.ShowDialog()
+                ' The key window ends by hiding, which under Mono leaves this window disabled.
+                Me.Enabled = True
+                If StartUp.ExitApp Then ActImportUIProcess.CloseApplication()
             Case "ToolFileMaps"
                 Using dlg As New OpenFileDialog
                     dlg.Filter = "CSV files (*.csv)|*.csv|Excel files (*.xls;*.xlsx)|*.xls;*.xlsx"

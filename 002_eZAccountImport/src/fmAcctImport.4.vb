@@ -268,6 +268,8 @@ Partial Public Class fmAcctImport
                                     ActImportUIProcess.CheckAndAddPayee(row, ActImportUIProcess.TypeofPayee.Customer)
                                 End If
                                 ActImportUIProcess.ImportBankTransactions(row, ActImportUIProcess.CurrentSettings.UseVAT)
+                                ' The provider marks a transaction QuickBooks refused as "Error".
+                                If row.Status = "Error" Then Throw New ApplicationException(row.Message)
                                 row.Status = "Imported"
                                 row("Import") = False
                                 imported += 1
@@ -276,6 +278,7 @@ Partial Public Class fmAcctImport
                                 StartUp.G_AuditLog.Write("", My.User.Name, 0, My.Computer.Name, Date.Now(), "Import Transaction", row.TranDate.ToShortDateString & " " & row.Payee & " " & row.Memo, 0, row.Amount, _BankAccount, row.AcctSoftID)
                             Catch ex As Exception
                                 Logger.log.Error("Error importing transaction.", ex)
+                                row.Status = "Unmatched"
                                 row.Message = ex.Message
                                 errors.AppendLine(row.TranDate.ToShortDateString & " " & row.Amount.ToString("C2") & " " & row.Memo & ": " & ex.Message)
                             End Try
@@ -385,6 +388,8 @@ Partial Public Class fmAcctImport
         End If
         If fmInvoice.ShowDialog(row) = DialogResult.OK Then
             row.TranType = "Payment"
+            ' For a payment the provider reads Name as the payment method, which the statement doesn't give.
+            row("Name") = ""
             row.Payee = fmInvoice.Customer
             row.Account = fmInvoice.ARAccount
             row("TranItems") = fmInvoice.TranItems

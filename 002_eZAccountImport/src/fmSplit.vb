@@ -102,8 +102,9 @@ Public Class fmSplit
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
         dgvSplits.EndEdit()
-        For Each drv As DataRowView In dtSplits.DefaultView
-            drv.EndEdit()
+        ' Lines still in edit are kept; an untouched new line is dropped.
+        For Each drv As DataRowView In dtSplits.DefaultView.Cast(Of DataRowView).ToList()
+            If drv.IsNew AndAlso drv("Account").ToString.Length = 0 AndAlso CDec(drv("Amount")) = 0 Then drv.CancelEdit() Else drv.EndEdit()
         Next
         Dim problem As String = CheckSplits()
         If problem.Length > 0 Then
@@ -121,18 +122,18 @@ Public Class fmSplit
                 New XElement("Billable", r.Billable.ToString),
                 New XElement("TXNID", r.TxnID)).ToString(SaveOptions.DisableFormatting))
         Next
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnClearSplit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClearSplit.Click
         _ClearSplit = True
         _Splits = Nothing
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         _Splits = Nothing
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub btnUndeposited_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnUndeposited.Click

@@ -56,8 +56,8 @@ Public Class fmUndepositedFunds
     End Sub
 
     Private Sub cancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelBtn.Click
-        ' Cancel hides the form without touching the split table.
-        Me.Hide()
+        ' Cancel ends the dialog without touching the split table.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Function DisplayTransactions(ByVal transactions As BankTransactionsDataTable) As Boolean
@@ -121,9 +121,9 @@ Public Class fmUndepositedFunds
 
             End If
         Next
-        ' The form is hidden rather than closed, so the same instance and its grid can be shown
-        ' again.
-        Me.Hide()
+        ' Ending the dialog hides the form without closing it, so the same instance and its grid
+        ' can be shown again (a plain Hide leaves the other windows disabled under Mono).
+        Me.DialogResult = DialogResult.OK
         log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
     End Sub
 

@@ -127,6 +127,17 @@ Public Class ImportWindowTests
     End Sub
 
     <Fact>
+    Public Sub ReloadQuickBooksData_RebindsTheLists()
+        Dim fm As fmAcctImport = OpenStatement()
+        Dim before As Object = fm.ucbAccounts.DataSource
+        Using w As New FormWatcher()
+            fm.tsmiReloadQB.PerformClick()
+        End Using
+        Assert.NotSame(before, fm.ucbAccounts.DataSource)
+        Assert.Equal(6, fm.ugImportTransactions.Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub ManualMatch_ThenClear()
         Dim fm As fmAcctImport = OpenStatement()
         ClickRow(-1500D)
@@ -186,17 +197,19 @@ Public Class ImportWindowTests
         For Each amount As Decimal In {-1500D, -180D, -42D}
             Row(amount).Cells("Import").Value = False
         Next
-        Row(600D).Cells("TranType").Value = "Deposit"
         Using w As New FormWatcher()
             fm.btnAddtoQB.PerformClick()
         End Using
-        Assert.True("Imported".Equals(Row(600D).Cells("Status").Value), Row(600D).Cells("Message").Value.ToString() & "|" & Row(600D).Cells("TranItems").Value.ToString())
+        Assert.Equal("Imported", Row(600D).Cells("Status").Value)
         Assert.Contains(QBChecking().Rows.Cast(Of DataRow), Function(r) CDec(r("Amount")) = 600D AndAlso CDate(r("TranDate")) = #1/21/2026#)
     End Sub
 
     <Fact>
     Public Sub InvoiceAndBill_ArePaidByTheImport()
         Dim fm As fmAcctImport = OpenStatement()
+        ' The payees are picked in the grid (the file's payees are not used by default).
+        Row(600D).Cells("Payee").Value = "Riverside Events"
+        Row(-180D).Cells("Payee").Value = "City Power & Light"
         Using w As New FormWatcher(Function(f)
                                        Dim a As fmAssignBase = TryCast(f, fmAssignBase)
                                        If a Is Nothing Then Return False
@@ -216,7 +229,7 @@ Public Class ImportWindowTests
         Using w As New FormWatcher()
             fm.btnAddtoQB.PerformClick()
         End Using
-        Assert.True("Imported".Equals(Row(600D).Cells("Status").Value), Row(600D).Cells("Message").Value.ToString() & "|" & Row(600D).Cells("TranItems").Value.ToString())
+        Assert.Equal("Imported", Row(600D).Cells("Status").Value)
         Assert.Equal("Imported", Row(-180D).Cells("Status").Value)
         Dim inv As InvoiceDataTable = ActImportUIProcess.GetInvoices()
         Assert.DoesNotContain(inv.Rows.Cast(Of DataRow), Function(r) r("RefNumber").ToString() = "INV-1003" AndAlso CDec(r("DueAmt")) > 0)
