@@ -33,8 +33,8 @@ Public Class StartUpTests
         Return Directory.GetParent(Directory.GetParent(comData).FullName).FullName
     End Function
 
-    ''' <summary>Runs StartUp.Main on a thread of its own (its closing Application.Exit ends only that
-    ''' thread's loops), closing each window it opens; returns the windows seen.</summary>
+    ''' <summary>Runs StartUp.Main on a thread of its own, closing each window it opens; returns the
+    ''' windows seen.</summary>
     Private Shared Function RunStart() As List(Of String)
         Dim seen As New List(Of String)
         Dim t As New Threading.Thread(Sub()
