@@ -322,6 +322,11 @@ Partial Public Class fmAcctImport
         For Each key As String In New String() {"Import", "Payee", "Account", "TranClass", "CustomerJob", "Memo", "RefNo", "Billable"}
             If band.Columns.Exists(key) Then band.Columns(key).CellActivation = Infragistics.Win.UltraWinGrid.Activation.AllowEdit
         Next
+        ' The hidden payee, account, class and customer combos are the drop-down editors of their columns.
+        Dim editors() As Object = {"Payee", ucbPayee, "Account", ucbAccounts, "TranClass", ucbClass, "CustomerJob", ucbCustomersJobs}
+        For i As Integer = 0 To editors.Length - 1 Step 2
+            If band.Columns.Exists(editors(i)) Then band.Columns(editors(i)).EditorComponent = editors(i + 1)
+        Next
         If band.Columns.Exists("Import") Then
             band.Columns("Import").Hidden = False
             band.Columns("Import").Header.Caption = "Import?"

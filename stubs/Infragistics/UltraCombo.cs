@@ -200,7 +200,11 @@ namespace Infragistics.Win.UltraWinGrid
                 _filling = false;
             }
             Check();
+            Filled?.Invoke(this, EventArgs.Empty);
         }
+
+        // Raised when the list is filled anew, so grid columns that use this combo as editor follow it.
+        internal event EventHandler Filled;
 
         // FilterRow narrows the list while the user types.
         protected override void OnTextUpdate(EventArgs e)

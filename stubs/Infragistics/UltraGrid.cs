@@ -100,14 +100,30 @@ namespace Infragistics.Win.UltraWinGrid
         private DataGridViewColumn ComboColumn(UltraGridColumn c, UltraCombo combo)
         {
             var dc = new DataGridViewComboBoxColumn { DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing, FlatStyle = FlatStyle.Flat };
+            FillComboColumn(dc, c.Key, combo);
+            combo.Filled -= OnEditorFilled;
+            combo.Filled += OnEditorFilled;
+            return dc;
+        }
+
+        private void FillComboColumn(DataGridViewComboBoxColumn dc, string key, UltraCombo combo)
+        {
             var texts = combo.RowTexts();
             for (int i = 0; i < _data.Count; i++)
             {
-                var v = _data.RowAt(i).Cells[c.Key].Text;
+                var v = _data.RowAt(i).Cells[key].Text;
                 if (!texts.Contains(v)) texts.Add(v);
             }
+            dc.Items.Clear();
             dc.Items.AddRange(texts.Distinct().Cast<object>().ToArray());
-            return dc;
+        }
+
+        private void OnEditorFilled(object sender, EventArgs e)
+        {
+            if (_data.Source == null) return;
+            foreach (var c in DisplayLayout.Bands[0].Columns)
+                if (c.EditorComponent == sender && Columns.Contains(c.Key) && Columns[c.Key] is DataGridViewComboBoxColumn dc)
+                    FillComboColumn(dc, c.Key, (UltraCombo)sender);
         }
 
         private void ApplyColumn(UltraGridColumn c, DataGridViewColumn dc)

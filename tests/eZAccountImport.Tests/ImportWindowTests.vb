@@ -89,6 +89,10 @@ Public Class ImportWindowTests
         Assert.True(CBool(Row(-42D).Cells("Import").Value))
         Assert.False(CBool(Row(-75D).Cells("Import").Value))
         Assert.True(fm.ugQBData.Rows.Count >= 3)
+        Assert.Same(fm.ucbPayee, fm.ugImportTransactions.DisplayLayout.Bands(0).Columns("Payee").EditorComponent)
+        Dim payees As DataGridViewComboBoxColumn = fm.ugImportTransactions.Columns("Payee")
+        Assert.Contains("Paper Street Supplies", payees.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList())
+        Assert.Contains("Office Supplies", CType(fm.ugImportTransactions.Columns("Account"), DataGridViewComboBoxColumn).Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList())
     End Sub
 
     <Fact>
