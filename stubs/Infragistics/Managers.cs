@@ -94,12 +94,9 @@ namespace Infragistics.Win.UltraWinToolbars
     }
     public delegate void ToolClickEventHandler(object sender, ToolClickEventArgs e);
 
-    /// <summary>Holds the toolbars and tools. A visible toolbar is shown as a ToolStrip on DockWithinContainer.</summary>
+    /// <summary>Holds the toolbars and tools; ToolClick is raised for a clicked tool.</summary>
     public class UltraToolbarsManager : Component, ISupportInitialize
     {
-        private ContainerControl _container;
-        private ToolStrip _strip;
-
         public UltraToolbarsManager() { }
         public UltraToolbarsManager(IContainer container) { container?.Add(this); }
 
@@ -110,27 +107,8 @@ namespace Infragistics.Win.UltraWinToolbars
         public int DesignerFlags { get; set; }
         public Size ImageSizeLarge { get; set; }
         public int ShowFullMenusDelay { get; set; }
-        public ContainerControl DockWithinContainer { get { return _container; } set { _container = value; Show(); } }
-
-        private void Show()
-        {
-            if (_strip != null) { _strip.Parent = null; _strip.Dispose(); _strip = null; }
-            var bar = Toolbars.FirstOrDefault(t => t.Visible);
-            if (_container == null || bar == null) return;
-            _strip = new ToolStrip { Dock = DockStyle.Top };
-            foreach (var t in bar.Tools)
-            {
-                var tool = Tools.Exists(t.Key) ? Tools[t.Key] : t;
-                if (!tool.SharedPropsInternal.Visible) continue;
-                var item = new ToolStripButton(tool.SharedPropsInternal.Caption ?? tool.Key) { Enabled = tool.SharedPropsInternal.Enabled };
-                item.Click += (s, e) => ToolClick?.Invoke(this, new ToolClickEventArgs(tool));
-                _strip.Items.Add(item);
-            }
-            _container.Controls.Add(_strip);
-        }
-
         void ISupportInitialize.BeginInit() { }
-        void ISupportInitialize.EndInit() { Show(); }
+        void ISupportInitialize.EndInit() { }
     }
 }
 
