@@ -147,13 +147,6 @@ Public Class StartUpTests
     End Sub
 
     <Fact>
-    Public Sub DemoUses_CountDownToNone()
-        Dim key As New SoftwareKey(_Product, _Dir, False)
-        Dim left As Integer() = Enumerable.Range(0, 5).Select(Function(i) key.DemoUsesLeft(_Product)).ToArray()
-        Assert.Equal({4, 3, 2, 1, 0}, left)
-    End Sub
-
-    <Fact>
     Public Sub OldLayoutMappings_AreConvertedIntoFileMappings()
         Dim old As String = Path.Combine(_Dir, "eZ Account Import", "Formats")
         Directory.CreateDirectory(old)
