@@ -54,7 +54,7 @@ Public Class GettingStarted_XLS_CVS
                 ' Any failure while gathering formats leaves a single standard entry, so the combo
                 ' is never empty.
                 _fileFormats = New BankAccount.TranMappings.ExcelCSVMappingFilesDataTable
-                _fileFormats.AddExcelCSVMappingFilesRow("EVRETIX-Standard Format", "")
+                _fileFormats.AddExcelCSVMappingFilesRow(_DefaultFormat, "EVRETIX-Standard Format")
                 Logger.log.Error("Error getting the different file CSV,Excel formats.")
             End Try
 
@@ -77,7 +77,7 @@ Public Class GettingStarted_XLS_CVS
 
             Catch ex As Exception
                 _fileFormats = New BankAccount.TranMappings.ExcelCSVMappingFilesDataTable
-                _fileFormats.AddExcelCSVMappingFilesRow("EVRETIX-Standard Format", "")
+                _fileFormats.AddExcelCSVMappingFilesRow(_DefaultFormat, "EVRETIX-Standard Format")
                 Logger.log.Error("Error getting the different file CSV,Excel formats.")
             End Try
 

@@ -184,6 +184,7 @@ Partial Public Class fmPreferences
             ' Either one jumps to the Catch, so clearing status, the match options and the shared
             ' path below are left unset.
             Me.MatchDays.Value = Decimal.Parse(CurrentSettings.MatchRange)
+            If Not String.IsNullOrEmpty(CurrentSettings.QBPrevDays) Then Me.nudQBDays.Value = Decimal.Parse(CurrentSettings.QBPrevDays)
 
             ' The combo's bound values must line up with this mapping: "Pending" or "1" is 1,
             ' "Cleared" or "2" is 2, and any other status, including an empty one, is 0.

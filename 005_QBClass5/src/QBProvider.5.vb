@@ -284,9 +284,6 @@ Partial Public Class QBProvider
                         ' row, replacing whatever the loop put in txnID, so that column must
                         ' stay last in the report.
                         txnID = colDataList.GetAt(colDataList.Count - 1).value.GetValue
-                        ' Bill payments are stored with the sign reversed, e.g. 120.00 becomes
-                        ' -120.00.
-                        If type = "Bill Payment" Then amount = -amount
                         ' These arguments are positional and must follow the table's column
                         ' order. txnID is passed in two places.
                         iBankTransList.AddBankTransactionsRow(txnDateStr, type, amount, txnID, "", ref, "",

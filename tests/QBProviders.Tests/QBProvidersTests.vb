@@ -72,6 +72,7 @@ Public Class QBProvidersTests
             Assert.Contains("10-1767225600", register)   ' check 1001, Jan 2
             Assert.Contains("26-1767225600", register)   ' deposit, Jan 5
             Assert.DoesNotContain("12-1767225600", register)   ' check 1003, Jan 15
+            Assert.Equal(-250D, p.GetBankTrans("Checking", #1/25/2026#, #1/25/2026#).Single(Function(r) r.TxnID = "43-1767225600").Amount)   ' bill payment 1004 is money out
         Finally
             p.Dispose()
         End Try

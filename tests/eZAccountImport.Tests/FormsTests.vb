@@ -42,6 +42,7 @@ Public Class FormsTests
         fm.rbAcctYes.Checked = True
         fm.rbtnExactYes.Checked = True
         fm.MatchDays.Value = 5
+        fm.nudQBDays.Value = 45
         fm.payeecbox.Checked = True
         fm.ucbPayee.Text = "Corner Cafe"
         fm.TB_DataMapLoc.Text = _Dir
@@ -59,6 +60,7 @@ Public Class FormsTests
         Assert.True(again.rbAcctYes.Checked)
         Assert.True(again.rbtnExactYes.Checked)
         Assert.Equal(5D, again.MatchDays.Value)
+        Assert.Equal(45D, again.nudQBDays.Value)
         Assert.Equal("Corner Cafe", again.ucbPayee.Text)
     End Sub
 
@@ -159,6 +161,19 @@ Public Class FormsTests
         Finally
             Directory.Delete(folder, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub FormatPicker_FormatsUnreadable_FallsBackToTheStandardFormat()
+        Dim fm As New GettingStarted_XLS_CVS
+        Dim config = AppConfig.GFIConfig
+        AppConfig.GFIConfig = Nothing
+        Try
+            fm.GetFormat("MyBank")
+        Finally
+            AppConfig.GFIConfig = config
+        End Try
+        Assert.EndsWith("formats\_EVRETIX-Standard_Format_N.evretix", fm.SelectedFormat)
     End Sub
 
     <Fact>
