@@ -167,8 +167,10 @@ Partial Public Class fmAcctImport
             ' reopening account selection.
             If StartUp.GConfigFileID = -1 Then
                 StartUp.ExitApp = True
+                ActImportUIProcess.CloseApplication()
             Else
                 ActImportUIProcess.InitializeSettings(StartUp.GConfigFileID)
+                ActImportUIProcess.ReloadQBData()
 
                 acctst1 = ActImportUIProcess.GetBankAccts
                 fmAccountSel.ucbCCAccts.DataSource = acctst1
