@@ -6,25 +6,7 @@ Imports VelvoTix.CommonClasses.CommonTables
 
 ''' <summary>The jobs AcctSoftBaseClass does for the program, through the providers the factory creates.</summary>
 Public Class BaseClassTests
-    Implements IDisposable
-
-    Private ReadOnly companyFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString & ".xml")
-
-    Public Sub New()
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleCompany.xml"), companyFile)
-        Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", companyFile)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
-        File.Delete(companyFile)
-    End Sub
-
-    Private Function Open(year As String) As AcctSoftBaseClass
-        Dim p As AcctSoftBaseClass = AcctSoftFactory.AcctSoftFactory.GetAcctSoftFactory("QBProviders.Tests", "QuickBooks Pro", year, "US")
-        p.BeginSession()
-        Return p
-    End Function
+    Inherits SampleCompanyTest
 
     <Fact>
     Public Sub DisplayNamesIndentByLevelAndMayLeadWithTheAccountNumber()

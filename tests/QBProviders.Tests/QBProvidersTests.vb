@@ -7,14 +7,11 @@ Imports VelvoTix.CommonClasses.CommonTables
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>
-''' The providers as the program creates them (AcctSoftFactory), on a copy of the QuickBooks
-''' stand-in's sample company. "2006" gives QBClass5's provider, "2009" QBClass8's.
-''' </summary>
-Public Class QBProvidersTests
+''' <summary>Each test works on its own copy of the QuickBooks stand-in's sample company.</summary>
+Public MustInherit Class SampleCompanyTest
     Implements IDisposable
 
-    Private ReadOnly companyFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString & ".xml")
+    Protected ReadOnly companyFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString & ".xml")
 
     Public Sub New()
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleCompany.xml"), companyFile)
@@ -26,11 +23,19 @@ Public Class QBProvidersTests
         File.Delete(companyFile)
     End Sub
 
-    Private Function Open(year As String) As AcctSoftBaseClass
+    Protected Function Open(year As String) As AcctSoftBaseClass
         Dim p As AcctSoftBaseClass = AcctSoftFactory.AcctSoftFactory.GetAcctSoftFactory("QBProviders.Tests", "QuickBooks Pro", year, "US")
         p.BeginSession()
         Return p
     End Function
+End Class
+
+''' <summary>
+''' The providers as the program creates them (AcctSoftFactory), on a copy of the QuickBooks
+''' stand-in's sample company. "2006" gives QBClass5's provider, "2009" QBClass8's.
+''' </summary>
+Public Class QBProvidersTests
+    Inherits SampleCompanyTest
 
     Private Shared Function NewTran(tranType As String, bankAcct As String, account As String, payee As String, amount As Decimal) As BankTransactionsRow
         Dim table As New BankTransactionsDataTable
