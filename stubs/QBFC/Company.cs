@@ -320,7 +320,8 @@ namespace QBFC8Lib
                     rows++;
                 }
             }
-            rep.Add(new XElement("NumRows", rows), new XElement("NumColumns", cols.Count), new XElement("NumColTitleRows", 1), data);
+            // A report with no rows carries no ReportData.
+            rep.Add(new XElement("NumRows", rows), new XElement("NumColumns", cols.Count), new XElement("NumColTitleRows", 1), rows > 0 ? data : null);
             return QBNode.Load(typeof(IReportRet), rep);
         }
 

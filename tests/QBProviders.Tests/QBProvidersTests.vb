@@ -84,6 +84,16 @@ Public Class QBProvidersTests
     End Sub
 
     <Theory, InlineData("2006"), InlineData("2009")>
+    Public Sub APeriodWithNoTransactionsGivesAnEmptyRegister(year As String)
+        Dim p = Open(year)
+        Try
+            Assert.Equal(0, p.GetBankTrans("Checking", #1/1/2024#, #12/31/2024#).Rows.Count)
+        Finally
+            p.Dispose()
+        End Try
+    End Sub
+
+    <Theory, InlineData("2006"), InlineData("2009")>
     Public Sub InsertsACheckADepositAndACardChargeAndReadsThemBack(year As String)
         Dim p = Open(year)
         Try
