@@ -270,7 +270,7 @@ Module ActImportUIProcess
                 ' Cancel returns False and nothing is saved.
                 If StartUp.GQBCompaniesFile.Rows.Count > 0 Then
                     ' multiple QB add to file
-                    Dim QBinput As New QBClass5.AddModQBFile
+                    Using QBinput As New QBClass5.AddModQBFile
                     QBinput.ShowDialog()
                     If QBinput.DialogResult = Windows.Forms.DialogResult.Cancel Then
                         Return False
@@ -280,6 +280,7 @@ Module ActImportUIProcess
                         QBinput.GetData(newrow.CompanyName, newrow.Description, newrow.FullFileName, newrow.Version, newrow.Year, conntkt, installid)
                         newrow.Country = StartUp._AcctingSoftwareCountry
                     End If
+                    End Using
                 Else
                     ' first QB record
                     newrow.CompanyName = StartUp.GRegConfig.BusRegInfo.BusinessName

@@ -126,7 +126,6 @@ Partial Class fmcompanyselect
         '
         Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
         Me.Cancel_Button.AutoSize = True
-        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Cancel_Button.Location = New System.Drawing.Point(235, 12)
         Me.Cancel_Button.MinimumSize = New System.Drawing.Size(75, 23)
         Me.Cancel_Button.Name = "Cancel_Button"

@@ -57,8 +57,8 @@ Public Class fmcompanyselect
                 Me.Close()
             Case Windows.Forms.DialogResult.No
                 Me.Visible = True
-                ' The designer gives Cancel_Button the Cancel DialogResult, which closes the form.
-                ' Resetting it to None keeps the dialog open.
+                ' Cancel_Button sets no DialogResult of its own (Mono closes a modal form as soon as
+                ' a button's DialogResult is set), so the dialog stays open.
                 Me.DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub

@@ -68,8 +68,10 @@ Public Class AddModQBFile
       End If
     End If
 
-    Me.DialogResult = System.Windows.Forms.DialogResult.OK
-    Me.Close()
+    If _QBSuccessful Then
+      Me.DialogResult = System.Windows.Forms.DialogResult.OK
+      Me.Close()
+    End If
     Common.log.Debug("Exit:" & Reflection.MethodBase.GetCurrentMethod.Name)
   End Sub
 

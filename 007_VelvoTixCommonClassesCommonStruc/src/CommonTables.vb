@@ -607,10 +607,13 @@ Namespace Global.VelvoTix.CommonClasses
                 End Set
             End Property
 
-            Public ReadOnly Property FullFileName As String
+            Public Property FullFileName As String
                 Get
                     Return GetV(Of String)("FullFileName")
                 End Get
+                Set(value As String)
+                    Me("FullFileName") = value
+                End Set
             End Property
 
             Public Property Version As String

@@ -291,19 +291,34 @@ Public Class StartUpTests
                 ActImportUIProcess.InitializeSettings(0)
             End Using
             ActImportUIProcess.CloseAcctSoftware()
+            Dim keptOpen As Boolean
             Using w As New FormWatcher(Function(f)
-                                           If f.GetType().Name <> "AddModQBFile" Then Return AnswerAccessPrompt(f) OrElse (f.Text = "Information" AndAlso FormWatcher.Click(f, "OK"))
-                                           For Each field As String() In {({"TB_CompanyName", "Second Shop"}), ({"TB_description", "Second shop's books"}), ({"CB_QBVersion", "QuickBooks Pro"}), ({"CB_QBYear", "2010"}), ({"TB_File", Path.Combine(_Dir, "company.xml")})}
+                                           If f.GetType().Name <> "AddModQBFile" Then Return AnswerAccessPrompt(f)
+                                           For Each field As String() In {({"TB_CompanyName", "Second Shop"}), ({"TB_description", "Second shop's books"}), ({"CB_QBVersion", "QuickBooks Pro"}), ({"CB_QBYear", "2010"})}
                                                f.Controls.Find(field(0), True)(0).Text = field(1)
                                            Next
-                                           Return FormWatcher.Click(f, "OK")
+                                           f.BeginInvoke(New MethodInvoker(Sub()
+                                                                               ' The file is still empty: "Missing Information", and the dialog stays open.
+                                                                               f.AcceptButton.PerformClick()
+                                                                               keptOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                                                                               f.Controls.Find("TB_File", True)(0).Text = Path.Combine(_Dir, "company.xml")
+                                                                               f.AcceptButton.PerformClick()
+                                                                           End Sub))
+                                           Return True
                                        End Function)
                 ActImportUIProcess.InitializeSettings(1)
-                Assert.True(w.Saw("AddModQBFile"), String.Join(", ", w.Seen))
+                Assert.True(w.Seen.Contains("MessageBoxForm: Missing Information") AndAlso keptOpen, String.Join(", ", w.Seen))
             End Using
             Dim added As DataRow() = Configuration.ReadQBSettings(_Dir).Select("ConfigID = 1")
-            Assert.Equal({"Second Shop", "QuickBooks Pro", "2010", "US"}, {added(0)("CompanyName").ToString(), added(0)("Version").ToString(), added(0)("Year").ToString(), added(0)("Country").ToString()})
+            Assert.Equal({"Second Shop", "QuickBooks Pro", "2010", "US", Path.Combine(_Dir, "company.xml")}, {added(0)("CompanyName").ToString(), added(0)("Version").ToString(), added(0)("Year").ToString(), added(0)("Country").ToString(), added(0)("FullFileName").ToString()})
             Assert.Equal("Second Shop", StartUp.GDataMapper.DataMapFile_TB.Rows.Find(1)("DisplayName"))
+            ' At the next start the saved company opens without the dialog.
+            ActImportUIProcess.CloseAcctSoftware()
+            Using w As New FormWatcher()
+                ActImportUIProcess.InitializeSettings(1)
+                Assert.Empty(w.Seen)
+            End Using
+            Assert.Equal({"Checking", "Savings"}, ActImportUIProcess.GetBankAccts().Rows.Cast(Of DataRow)().Select(Function(r) r("FullName").ToString()))
         Finally
             ActImportUIProcess.CloseAcctSoftware()
             Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
