@@ -76,6 +76,7 @@ Partial Public Class fmAcctImport
         ' refresh, and FilterQBTransactions checks _InitComplete itself.
         If _InitComplete Then
             QBAcctTransactions = ActImportUIProcess.GetQBTransactions(ucbCCAccts.Text, QBStartDate, QBEndDate)
+            _BankAccount = ucbCCAccts.Text
 
             ' Each account change binds a new view. The filter is reset and then rebuilt from
             ' ucQBFilter by FilterQBTransactions.
@@ -336,8 +337,9 @@ Partial Public Class fmAcctImport
                 If ugQBData.ActiveRow.Cells("Amount").Value.ToString = ugImportTransactions.ActiveRow.Cells("Amount").Value.ToString Then
                     ugImportTransactions.ActiveRow.Cells("AcctSoftID").Value = ugQBData.ActiveRow.Cells("AcctSoftID").Value
                     If ugImportTransactions.ActiveRow.Cells("Status").Value.ToString = "Unmatched" Or ugImportTransactions.ActiveRow.Cells("Status").Value.ToString = "Multi-Matched" Then
+                        ' A Multi-Matched row is already counted in GMatchNbr.
+                        If ugImportTransactions.ActiveRow.Cells("Status").Value.ToString = "Unmatched" Then ActImportUIProcess.GMatchNbr = ActImportUIProcess.GMatchNbr + 1
                         ugImportTransactions.ActiveRow.Cells("Status").Value = "Matched"
-                        ActImportUIProcess.GMatchNbr = ActImportUIProcess.GMatchNbr + 1
                         ' Import is False while the row is matched. ClearMatch sets it back to
                         ' True.
                         ugImportTransactions.ActiveRow.Cells("Import").Value = False

@@ -262,6 +262,7 @@ Partial Public Class fmAcctImport
                                 Exit For
                             End If
                             Try
+                                row.BankAcct = _BankAccount
                                 If row.Amount < 0 AndAlso My.Settings.CreatePayee Then
                                     ActImportUIProcess.CheckAndAddPayee(row, ActImportUIProcess.TypeofPayee.Vendor)
                                 ElseIf row.Amount > 0 AndAlso My.Settings.CreateCustomer Then

@@ -77,8 +77,8 @@ Partial Public Class fmAcctImport
 
         lblQBAcct.Text = "Transactions in QuickBooks Account:"
         ucbCCAccts.Text = iQBAcctName
-        ' The account name is kept apart from the combo text so later edits to the combo do not
-        ' change it.
+        ' The account name is kept apart from the combo text so typing in the combo does not
+        ' change it; choosing another account there does (ucbCCAccts_RowSelected).
         _BankAccount = iQBAcctName
         lblFileName.Text = iQIFFileName 'File that user is trying to import
         ' Imported and account transactions are kept in separate tables, both empty at this point.

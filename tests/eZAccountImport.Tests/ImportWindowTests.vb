@@ -155,6 +155,36 @@ Public Class ImportWindowTests
     End Sub
 
     <Fact>
+    Public Sub ManualMatch_OfAMultiMatchedRow_KeepsTheCount()
+        ' A second 1500.00 check, and the statement row without its reference, give two candidates.
+        ActImportUIProcess.ImportBankTransactions(New BankTransactionsDataTable().AddBankTransactionsRow(#1/3/2026#, "Check", -1500D, "", "", "", "Checking", False, "Rent", "", "Landmark Properties", "", "", "", "", "", "", "", "", False, False, False, ""), False)
+        Dim fm As fmAcctImport = OpenStatement(Statement.Replace("N9999" & vbLf, ""))
+        Assert.Equal("Multi-Matched", Row(-1500D).Cells("Status").Value)
+        Assert.Equal("3", fm.MatchedNbrLbl.Text)
+        ClickRow(-1500D)
+        fm.ugQBData.ActiveRow = fm.ugQBData.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) r.Cells("RefNo").Value.ToString() = "1001")
+        fm.tsmiSetMatch.PerformClick()
+        Assert.Equal("Matched", Row(-1500D).Cells("Status").Value)
+        Assert.Equal("3", fm.MatchedNbrLbl.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Import_AfterChoosingSavings_PostsToSavings()
+        Dim fm As fmAcctImport = OpenStatement()
+        fm.ucbCCAccts.Text = "Savings"
+        For Each amount As Decimal In {-210.45D, -75D, -1500D, -42D, -180D}
+            Row(amount).Cells("Import").Value = False
+        Next
+        Row(600D).Cells("Account").Value = "Sales"
+        Using w As New FormWatcher()
+            fm.btnAddtoQB.PerformClick()
+        End Using
+        Assert.Equal("Imported", Row(600D).Cells("Status").Value)
+        Assert.Contains(ActImportUIProcess.GetQBTransactions("Savings", #1/1/2026#, #2/28/2026#).Rows.Cast(Of DataRow), Function(r) CDec(r("Amount")) = 600D)
+        Assert.DoesNotContain(QBChecking().Rows.Cast(Of DataRow), Function(r) CDec(r("Amount")) = 600D)
+    End Sub
+
+    <Fact>
     Public Sub SelectNewFile_ReturnsToTheAccountWindow()
         Dim fm As fmAcctImport = OpenStatement()
         Dim sel As fmAccountSel = eZ_Account_Import.My.MyProject.Forms.fmAccountSel
