@@ -49,6 +49,7 @@ Partial Public Class fmAcctImport
             ucQBFilter.ValueMember = "Name"
             ucQBFilter.Text = "None"
             If AppConfig.GAcctImpConfig IsNot Nothing Then Me.Text = AppConfig.GAcctImpConfig.ServiceName
+            tsMain.Renderer = New EVRETIXToolStripRenderer(tsMain.BackColor, Color.LightBlue)
             If ActImportUIProcess.GAcctSoftProvider IsNot Nothing Then
                 ucbCCAccts.DataSource = ActImportUIProcess.BankAcctList
                 ucbCCAccts.DisplayMember = "FullName"
