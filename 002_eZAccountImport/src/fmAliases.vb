@@ -66,7 +66,7 @@ Public Class fmAliases
     End Sub
 
     Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelete.Click
-        If dgvAliases.CurrentRow IsNot Nothing AndAlso Not dgvAliases.CurrentRow.IsNewRow Then dgvAliases.Rows.Remove(dgvAliases.CurrentRow)
+        If dgvAliases.CurrentRow IsNot Nothing AndAlso Not dgvAliases.CurrentRow.IsNewRow Then CType(dgvAliases.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click

@@ -192,6 +192,20 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub Alias_Deleted_IsGoneAfterSaveAndRestart()
+        ActImportUIProcess.AddAlias("COFFEE", "Corner Cafe", "", "Meals", "")
+        ActImportUIProcess.AddAlias("RENT", "Corner Cafe", "", "Rent", "")
+        Dim fm As New fmAliases
+        fm.Show()
+        fm.dgvAliases.CurrentCell = fm.dgvAliases.Rows(0).Cells("Payee")
+        fm.btnDelete.PerformClick()
+        fm.btnSave.PerformClick()
+
+        StartUp.GDataMapper = New DataMapper(_Dir, "")
+        Assert.Equal({"RENT"}, StartUp.GDataMapper.DataMap_TB.Rows.Cast(Of DataRow).Select(Function(r) r("Memo").ToString()).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Split_MustAddUpToTheDeposit()
         Dim fm As New fmSplit
         fm.SetDepositInfo(#3/1/2024#, 100D, "", False)
