@@ -24,6 +24,7 @@ Namespace AcctSoftCommon
     ''' <summary>Kinds of data a file mapping reads; the Description is the mapping file abbreviation.</summary>
     Public Enum AccountingDataTypes
         <Description("ENT")> Entity
+        <Description("VEN")> Vendor
     End Enum
 
     Public Enum AccountingSoftwareTypes

@@ -1624,14 +1624,14 @@ Module ActImportUIProcess
     ''' <param name="filename"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetCSVMappingFile(ByVal filename As String) As String
+    Public Function GetCSVMappingFile(ByVal filename As String, Optional ByVal mappingType As AcctingBaseClass.AcctSoftCommon.AccountingDataTypes = AcctingBaseClass.AcctSoftCommon.AccountingDataTypes.Entity) As String
         Logger.log.Debug("Enter GetCSVMappingFile")
         Dim _CSVFilePath As String = ""
         Dim fileext As String = IO.Path.GetExtension(filename).ToLower
         ' Only spreadsheet files get a mapping file. QIF and other files return "".
         If fileext.Equals(".xls") Or fileext.Equals(".csv") Or fileext.Equals(".xlsx") Then
 
-            _CSVFilePath = FileMapping.FileMappingProcessing.SelectFileMapping(filename, AcctingBaseClass.AcctSoftCommon.AccountingDataTypes.Entity, AcctingBaseClass.AcctSoftCommon.AccountingSoftwareTypes.NotSet, My.Settings.SharedDataPath)
+            _CSVFilePath = FileMapping.FileMappingProcessing.SelectFileMapping(filename, mappingType, AcctingBaseClass.AcctSoftCommon.AccountingSoftwareTypes.NotSet, My.Settings.SharedDataPath)
 
         Else
             _CSVFilePath = ""

@@ -105,7 +105,7 @@ Partial Class fmAccountSel
         Using dlg As New OpenFileDialog
             dlg.Filter = "CSV files (*.csv)|*.csv|Excel files (*.xls;*.xlsx)|*.xls;*.xlsx"
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
-            Dim mapping As String = ActImportUIProcess.GetCSVMappingFile(dlg.FileName)
+            Dim mapping As String = ActImportUIProcess.GetCSVMappingFile(dlg.FileName, If(customers, AcctingBaseClass.AcctSoftCommon.AccountingDataTypes.Entity, AcctingBaseClass.AcctSoftCommon.AccountingDataTypes.Vendor))
             If String.IsNullOrEmpty(mapping) Then Return
             If customers Then
                 ActImportUIProcess.ImportCustomers(dlg.FileName, mapping, New ArrayList)

@@ -206,6 +206,47 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ImportPayees_VendorLayoutMadeInTheEditor_AddsTheVendors()
+        ' The import window tests' set-up: the program on a copy of the sample company.
+        Using New ImportWindowTests()
+            ActImportUIProcess.QBVersion = "QuickBooks Pro"
+            Dim csv As String = Path.Combine(_Dir, "vendors.csv")
+            File.WriteAllText(csv, "Vendor,Company,Street,City,State,Zip,Account No" & vbLf &
+                "Harbor Dairy,Harbor Dairy LLC,12 Pier Rd,Portland,ME,04101,HD-100" & vbLf &
+                "Pine Tree Eggs,Pine Tree Farms,3 Coop Ln,Bangor,ME,04401,PT-200" & vbLf &
+                "Bay Packaging,Bay Packaging Inc,77 Box St,Augusta,ME,04330,BP-300" & vbLf)
+            Dim columns As New Dictionary(Of String, String) From {{"Name", "1: Vendor"}, {"Company", "2: Company"}, {"Address 1", "3: Street"},
+                {"City", "4: City"}, {"State", "5: State"}, {"Postal Code", "6: Zip"}, {"Account No", "7: Account No"}}
+            Dim sel As New fmAccountSel
+            sel.Show()
+            Using w As New FormWatcher(Function(f)
+                                           Select Case f.GetType().Name
+                                               Case "fmSelectFileMapping" : Return FormWatcher.Click(f, "New...")
+                                               Case "fmEnterFileMappingName"
+                                                   f.Controls.OfType(Of TextBox)().First().Text = "Vendors"
+                                                   Return FormWatcher.Click(f, "Next >")
+                                               Case "fmFileMappings"
+                                                   For Each r As DataRow In CType(f.Controls.OfType(Of DataGridView)().First().DataSource, DataTable).Rows
+                                                       If columns.ContainsKey(r("Field").ToString()) Then r("Column") = columns(r("Field").ToString())
+                                                   Next
+                                                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                                                   Return f.DialogResult = DialogResult.OK
+                                               Case "DialogForm"
+                                                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = csv
+                                                   Return FormWatcher.Click(f, "Open")
+                                               Case Else : Return False
+                                           End Select
+                                       End Function)
+                sel.btnPayeeSetup.PerformClick()
+            End Using
+            sel.Dispose()
+            Dim added As DataRow() = ActImportUIProcess.GAcctSoftProvider.GetVendorsWithFullInfo().Select("AccountNumber IN ('HD-100', 'PT-200', 'BP-300')", "AccountNumber")
+            Assert.Equal({"Bay Packaging|Bay Packaging Inc|77 Box St|Augusta|ME|04330", "Harbor Dairy|Harbor Dairy LLC|12 Pier Rd|Portland|ME|04101", "Pine Tree Eggs|Pine Tree Farms|3 Coop Ln|Bangor|ME|04401"},
+                         added.Select(Function(v) String.Join("|", {v("Name"), v("Company"), v("BillAddr1"), v("BillCity"), v("BillState"), v("BillPostalCode")})).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Split_MustAddUpToTheDeposit()
         Dim fm As New fmSplit
         fm.SetDepositInfo(#3/1/2024#, 100D, "", False)
