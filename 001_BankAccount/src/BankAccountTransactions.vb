@@ -53,7 +53,8 @@ Public Class BankAccountTransactions
     ''' <summary>
     ''' Reads a CSV/XLS/XLSX file through a layout made by the file-mapping library or converted
     ''' from an old one: DataItemName is the field, ColumnName the 0-based columns, the constant
-    ''' row HasHeader "0" marks a file without a heading row.
+    ''' row HasHeader "0" marks a file without a heading row. An old layout (.evretix, as the
+    ''' format picker gives) is read as ExcelFile._CCParseExcelFile reads it.
     ''' </summary>
     Public Sub ReadBankData(ByVal acctName As String, ByVal fileName As String, ByVal mappingFile As String)
         Dim columns As New Dictionary(Of String, String) From {
@@ -71,7 +72,11 @@ Public Class BankAccountTransactions
             End If
         Next
         _table.Clear()
-        ExcelFile.FillTable(fileName, acctName, _table, fields, hasHeader, _fileType)
+        If IO.Path.GetExtension(mappingFile).ToLower = ".evretix" Then
+            ExcelFile._CCParseExcelFile(fileName, acctName, _table, Nothing, Nothing, mappingFile, _fileType)
+        Else
+            ExcelFile.FillTable(fileName, acctName, _table, fields, hasHeader, _fileType)
+        End If
         For Each row As BankTransactionsRow In _table
             If Not UsePayee Then row.Payee = ""
             If Not UseAccount Then row.Account = ""

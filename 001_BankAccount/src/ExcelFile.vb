@@ -9,14 +9,14 @@ Public Class ExcelFile
     ''' Parses a CSV/XLS/XLSX statement with an old (.evretix) layout: QBItemName names the
     ''' BankTransactions column and ColumnName the file columns ("A3,B5": one letter, then a
     ''' 1-based number). A layout whose file name ends "_N" is for files without a heading row.
-    ''' Rows are card transactions (CC / CC Credit by sign).
+    ''' Rows are card transactions (CC / CC Credit by sign) unless another fileType is given.
     ''' </summary>
-    Public Shared Sub _CCParseExcelFile(ByVal fileName As String, ByVal acctName As String, ByRef table As BankTransactionsDataTable, ByRef startDate As Date, ByRef endDate As Date, ByVal formatFile As String)
+    Public Shared Sub _CCParseExcelFile(ByVal fileName As String, ByVal acctName As String, ByRef table As BankTransactionsDataTable, ByRef startDate As Date, ByRef endDate As Date, ByVal formatFile As String, Optional ByVal fileType As CommonStructs.ImportType = CommonStructs.ImportType.CreditCard)
         Dim fields As New List(Of KeyValuePair(Of String, String))
         For Each m As TranMappings.ExcelCSVMappingRow In CSVFile.ReadFileFormat(formatFile).Rows
             If m.QBItemName <> "" AndAlso m.ColumnName <> "" Then fields.Add(New KeyValuePair(Of String, String)(m.QBItemName, m.ColumnName))
         Next
-        FillTable(fileName, acctName, table, fields, Not IO.Path.GetFileNameWithoutExtension(formatFile).EndsWith("_N"), CommonStructs.ImportType.CreditCard)
+        FillTable(fileName, acctName, table, fields, Not IO.Path.GetFileNameWithoutExtension(formatFile).EndsWith("_N"), fileType)
         startDate = table.Min(Function(r) r.TranDate)
         endDate = table.Max(Function(r) r.TranDate)
     End Sub

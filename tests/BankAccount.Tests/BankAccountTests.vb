@@ -112,6 +112,15 @@ Public Class BankAccountTests
         Assert.Equal(New Object() {1200D, "Deposit"}, Fields(b.GetBankTran_TB(1)).Skip(1).Take(2))
     End Sub
 
+    ' The importer with a standard format from the picker: an old layout, bank types by sign.
+    <Fact>
+    Public Sub ReadBankData_OldLayout()
+        Dim b As New BankAccountTransactions
+        b.ReadBankData("Checking", Path.Combine(Samples, "Statement.csv"), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "formats", "_EVRETIX-Standard_Format_Y.evretix"))
+        Assert.Equal(New Object() {#1/15/2024#, -4.5D, "Check", "101", "Coffee Shop, Main St", "", "Latte", "Checking"}, Fields(b.GetBankTran_TB(0)))
+        Assert.Equal(New Object() {1200D, "Deposit"}, Fields(b.GetBankTran_TB(1)).Skip(1).Take(2))
+    End Sub
+
     <Fact>
     Public Sub ReadBankData_UnknownMappingThrows()
         Assert.Throws(Of FileNotFoundException)(Sub() Call New BankAccountTransactions().ReadBankData("Checking", Path.Combine(Samples, "Statement.csv"), Path.Combine(dir, "none.zsi")))
