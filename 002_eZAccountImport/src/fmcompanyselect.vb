@@ -57,8 +57,7 @@ Public Class fmcompanyselect
                 Me.Close()
             Case Windows.Forms.DialogResult.No
                 Me.Visible = True
-                ' Cancel_Button sets no DialogResult of its own (Mono closes a modal form as soon as
-                ' a button's DialogResult is set), so the dialog stays open.
+                ' Cancel_Button sets no DialogResult of its own, so the dialog stays open.
                 Me.DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub
