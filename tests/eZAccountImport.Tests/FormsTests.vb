@@ -232,7 +232,12 @@ Public Class FormsTests
                                                    f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
                                                    Return f.DialogResult = DialogResult.OK
                                                Case "DialogForm"
-                                                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = csv
+                                                   ' Mono's dialog opens where it was last used, or on its Desktop when that folder is gone, and takes a full path
+                                                   ' only from a real folder: go to the file's folder first, then open the file.
+                                                   Dim fileName As ComboBox = f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                                   fileName.Text = _Dir
+                                                   FormWatcher.Click(f, "Open")
+                                                   f.BeginInvoke(New MethodInvoker(Sub() fileName.Text = Path.GetFileName(csv)))
                                                    Return FormWatcher.Click(f, "Open")
                                                Case Else : Return False
                                            End Select
