@@ -24,7 +24,8 @@ namespace FileMapping
             {
                 // The new container starts with an empty file name, since the name is only known
                 // once the layout is saved.
-                MappingContainer mContainer = new MappingContainer(mapFileName, mappingType, sampleFileName, mappingType, false);
+                MappingContainer mContainer = new MappingContainer(mapFileName, mappingType, sampleFileName, mappingType, acctVersion == AcctSoftCommon.AccountingSoftwareTypes.QBO);
+                mContainer.AccountingSoftwareType = acctVersion;
 
                 mapFileName = CreateFileMapping(mContainer, dataPath);
             }
