@@ -721,9 +721,9 @@ namespace Infragistics.Win.DataVisualization
     [EditorBrowsable( EditorBrowsableState.Advanced )]
     public void ResetBrushes()
     {
-      // A clone is stored so that later edits do not change the cached defaults. Only the wrapper
-      // field is replaced; the inner chart is not reassigned here.
-      this._brushes = this.DefaultBrushes.CloneInternal();
+      // A clone is stored so that later edits do not change the cached defaults. The setter also
+      // reassigns the inner chart.
+      this.Brushes = this.DefaultBrushes.CloneInternal();
     }
     #endregion //Brushes	
     
@@ -772,9 +772,9 @@ namespace Infragistics.Win.DataVisualization
 		[EditorBrowsable( EditorBrowsableState.Advanced )]
 		public void ResetMarkerBrushes()
 		{
-			// Clones the fill defaults, as ResetBrushes does, and does not push the result to the
+			// Clones the fill defaults, as ResetBrushes does, and pushes the result to the
 			// inner chart.
-			this._markerBrushes = this.DefaultBrushes.CloneInternal();
+			this.MarkerBrushes = this.DefaultBrushes.CloneInternal();
 		}
 		#endregion //MarkerBrushes	    
 
@@ -838,7 +838,7 @@ namespace Infragistics.Win.DataVisualization
     public void ResetOutlines()
     {
       // A clone keeps the cached defaults unchanged when the reset collection is later edited.
-      this._outlines = this.DefaultOutlines.CloneInternal();
+      this.Outlines = this.DefaultOutlines.CloneInternal();
     }
     #endregion //Outlines	    
     
@@ -888,7 +888,7 @@ namespace Infragistics.Win.DataVisualization
 		[EditorBrowsable( EditorBrowsableState.Advanced )]
 		public void ResetMarkerOutlines()
 		{
-			this._markerOutlines = this.DefaultOutlines.CloneInternal();
+			this.MarkerOutlines = this.DefaultOutlines.CloneInternal();
 		}
 		#endregion //MarkerOutlines	    
     #region IUltraLicensedComponent.License
