@@ -1,5 +1,5 @@
 #!/bin/sh
-# Starts eZ Account Import under Mono (build it first: dotnet build 002_eZAccountImport/src).
+# Starts eZ Account Import under Mono (build it first: dotnet build eZAccountImport/src).
 # AppConfig reads its configuration from the parent of the all-users application data folder
 # (/usr/share/<company>/<product> under Mono): the shipped configuration files are installed there,
 # and the standard CSV/Excel formats in its "formats" folder, where the format picker reads them.
