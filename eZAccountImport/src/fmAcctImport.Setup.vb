@@ -8,7 +8,7 @@ Imports VelvoTix.CommonClasses.CommonTables
 Partial Public Class fmAcctImport
     Inherits System.Windows.Forms.Form
 
-    ' Controls created in fmAcctImport.2.designer.vb.
+    ' Controls created in fmAcctImport.InitializeComponent.Designer.vb.
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
