@@ -30,10 +30,8 @@ namespace Infragistics.Win.DataVisualization
 				_seriesCollectionResetting += value;
 				if ( _seriesCollectionResetting != null )
 				{
-					// The forwarder is named for axes, but it raises this collection's series
-					// resetting event.
-					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseAxisCollectionResetting );
-					this.Target.Series.CollectionResetting += new EventHandler<EventArgs>( RaiseAxisCollectionResetting );
+					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseSeriesCollectionResetting );
+					this.Target.Series.CollectionResetting += new EventHandler<EventArgs>( RaiseSeriesCollectionResetting );
 				}
 			}
 			remove
@@ -42,7 +40,7 @@ namespace Infragistics.Win.DataVisualization
 				if ( _seriesCollectionResetting == null )
 				{
 					// Detached only once the last handler has been removed.
-					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseAxisCollectionResetting );
+					this.Target.Series.CollectionResetting -= new EventHandler<EventArgs>( RaiseSeriesCollectionResetting );
 				}
 			}
 		}
@@ -147,7 +145,7 @@ namespace Infragistics.Win.DataVisualization
 		}
 		#endregion //Overrides		    
 		
-		private void RaiseAxisCollectionResetting(object sender, EventArgs args)
+		private void RaiseSeriesCollectionResetting(object sender, EventArgs args)
 		{
 			if (_seriesCollectionResetting != null)
 			{

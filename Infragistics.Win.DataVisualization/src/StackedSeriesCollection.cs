@@ -50,9 +50,9 @@ namespace Infragistics.Win.DataVisualization
 		/// </summary>
 		public EventHandler _seriesCollectionResetting;
 		
-		internal StackedSeriesCollection( Infragistics.Controls.Charts.StackedSeriesBase viewer )
+		internal StackedSeriesCollection( Infragistics.Controls.Charts.StackedSeriesBase series )
 		{
-			this.Target = viewer;
+			this.Target = series;
 		}
 
 		#region Target Property
