@@ -26,30 +26,30 @@ namespace FileMapping
             DataMapping = new FileDataMapping(filename);
             SampleFileName = samplefilename;
 
-            string tmp = string.Empty;
+            string templateFileName = string.Empty;
             RequiredFields = string.Empty;
             // The template file suffix comes from the data type's file abbreviation, so both types
             // must have one defined.
-            string path = EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString());
-            string submappingPath = EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(subMappingType.ToString());
+            string mappingAbbreviation = EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString());
+            string subMappingAbbreviation = EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(subMappingType.ToString());
             // QBO templates live in a separate "qboMappings" folder beside the executable; all
             // others live in "Mappings".
             if (isQBO)
             {
                 // A plain type uses a single suffix, e.g. ".ztm_X"; a differing sub-type adds a
                 // second one, e.g. ".ztm_X_Y".
-                if (mappingtype == subMappingType) tmp = string.Format("{0}\\qboMappings\\Selbemex_Template.ztm_{1}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), path);
-                else tmp = string.Format("{0}\\qboMappings\\Selbemex_Template.ztm_{1}_{2}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString()),submappingPath);
+                if (mappingtype == subMappingType) templateFileName = string.Format("{0}\\qboMappings\\Selbemex_Template.ztm_{1}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), mappingAbbreviation);
+                else templateFileName = string.Format("{0}\\qboMappings\\Selbemex_Template.ztm_{1}_{2}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString()),subMappingAbbreviation);
             }
             else
             {
-                if (mappingtype == subMappingType) tmp = string.Format("{0}\\Mappings\\Selbemex_Template.ztm_{1}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), path);
+                if (mappingtype == subMappingType) templateFileName = string.Format("{0}\\Mappings\\Selbemex_Template.ztm_{1}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), mappingAbbreviation);
                 else
                 {
-                    tmp = string.Format("{0}\\Mappings\\Selbemex_Template.ztm_{1}_{2}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString()), submappingPath);
+                    templateFileName = string.Format("{0}\\Mappings\\Selbemex_Template.ztm_{1}_{2}", Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), EnumHelper<AcctingBaseClass.AcctSoftCommon.AccountingDataTypes>.GetFileAbbreviation(mappingtype.ToString()), subMappingAbbreviation);
                 }
             }
-            TemplateMapping = new FileDataMapping(tmp);
+            TemplateMapping = new FileDataMapping(templateFileName);
             DataView dv = new DataView(TemplateMapping.FileMappings);
             // Only template fields flagged as required are collected, as a comma-separated list of
             // their column headings.
