@@ -17,17 +17,17 @@ namespace QBFC8Lib
 #endif
 {
     /// <summary>A part of a request or a returned object. Builders create their parts on first use;
-    /// returned objects (R) give Nothing for the parts QuickBooks did not send.</summary>
+    /// returned objects (IsReturned) give Nothing for the parts QuickBooks did not send.</summary>
     public class QBNode
     {
-        internal readonly Dictionary<string, QBNode> K = new Dictionary<string, QBNode>();
-        internal bool R;
+        internal readonly Dictionary<string, QBNode> Parts = new Dictionary<string, QBNode>();
+        internal bool IsReturned;
 
-        protected T N<T>([CallerMemberName] string n = null) where T : QBNode, new()
+        protected T Part<T>([CallerMemberName] string n = null) where T : QBNode, new()
         {
-            if (K.TryGetValue(n, out var k)) return (T)k;
-            if (R) return null;
-            var t = new T(); K[n] = t; return t;
+            if (Parts.TryGetValue(n, out var k)) return (T)k;
+            if (IsReturned) return null;
+            var t = new T(); Parts[n] = t; return t;
         }
 
         // request or ret -> qbXML element; lists become repeated elements named without "List"
@@ -35,7 +35,7 @@ namespace QBFC8Lib
         {
             var e = new XElement(name);
             if (this is QBValueBase v) { e.Value = v.Text; return e; }
-            foreach (var kv in K)
+            foreach (var kv in Parts)
             {
                 if (kv.Value is QBListBase l)
                     foreach (var item in l.Items)
@@ -59,7 +59,7 @@ namespace QBFC8Lib
 
         internal void Fill(XElement e)
         {
-            R = true;
+            IsReturned = true;
             if (this is QBValueBase v) { v.Parse(e.Value); return; }
             var t = GetType();
             foreach (var c in e.Elements())
@@ -67,10 +67,10 @@ namespace QBFC8Lib
                 string nm = c.Name.LocalName;
                 var p = t.GetProperty(nm);
                 if (p != null && typeof(QBNode).IsAssignableFrom(p.PropertyType) && !typeof(QBListBase).IsAssignableFrom(p.PropertyType))
-                { K[nm] = Load(p.PropertyType, c); continue; }
+                { Parts[nm] = Load(p.PropertyType, c); continue; }
                 p = t.GetProperty(nm + "List");
                 if (p == null || !typeof(QBListBase).IsAssignableFrom(p.PropertyType)) continue;
-                if (!K.TryGetValue(nm + "List", out var l)) K[nm + "List"] = l = (QBNode)Activator.CreateInstance(p.PropertyType);
+                if (!Parts.TryGetValue(nm + "List", out var l)) Parts[nm + "List"] = l = (QBNode)Activator.CreateInstance(p.PropertyType);
                 ((QBListBase)l).AddLoaded(c);
             }
         }
@@ -134,13 +134,13 @@ namespace QBFC8Lib
     /// <summary>A value wrapper (string, amount, date, boolean, integer or enum).</summary>
     public class QBValue<T> : QBValueBase
     {
-        internal T V;
-        public void SetValue(T value) { V = value; IsSet = true; }
-        public T GetValue() => V;
+        internal T Value;
+        public void SetValue(T value) { Value = value; IsSet = true; }
+        public T GetValue() => Value;
         public string GetAsString() => Text;
         public bool IsEmpty() => !IsSet;
-        internal override string Text => IsSet ? Format(V) : "";
-        internal override void Parse(string s) { V = (T)ParseAs(typeof(T), s); IsSet = true; }
+        internal override string Text => IsSet ? Format(Value) : "";
+        internal override void Parse(string s) { Value = (T)ParseAs(typeof(T), s); IsSet = true; }
     }
 
     public class QStr : QBValue<string> { }
@@ -155,8 +155,8 @@ namespace QBFC8Lib
     /// <summary>A reference to a list object (account, vendor, customer, class, item, ...).</summary>
     public class QBRef : QBNode
     {
-        public QStr ListID => N<QStr>();
-        public QStr FullName => N<QStr>();
+        public QStr ListID => Part<QStr>();
+        public QStr FullName => Part<QStr>();
         public void SetValue(string fullName) => FullName.SetValue(fullName);
     }
 
@@ -170,23 +170,23 @@ namespace QBFC8Lib
     /// <summary>A list of objects: Append() in requests, Count/GetAt in returned data.</summary>
     public class QBList<T> : QBListBase where T : QBNode, new()
     {
-        internal readonly List<T> L = new List<T>();
-        internal override System.Collections.IList Items => L;
-        public int Count => L.Count;
-        public T GetAt(int index) => L[index];
-        public T Append() { var t = new T(); L.Add(t); return t; }
-        internal override void AddLoaded(XElement e) { var t = new T(); t.Fill(e); L.Add(t); }
+        internal readonly List<T> Entries = new List<T>();
+        internal override System.Collections.IList Items => Entries;
+        public int Count => Entries.Count;
+        public T GetAt(int index) => Entries[index];
+        public T Append() { var t = new T(); Entries.Add(t); return t; }
+        internal override void AddLoaded(XElement e) { var t = new T(); t.Fill(e); Entries.Add(t); }
     }
 
     /// <summary>A list of plain values: Add() in requests.</summary>
     public class QBValues<T> : QBListBase
     {
-        internal readonly List<T> L = new List<T>();
-        internal override System.Collections.IList Items => L;
-        public void Add(T value) => L.Add(value);
-        public int Count => L.Count;
-        public T GetAt(int index) => L[index];
-        internal override void AddLoaded(XElement e) => L.Add((T)QBValueBase.ParseAs(typeof(T), e.Value));
+        internal readonly List<T> Entries = new List<T>();
+        internal override System.Collections.IList Items => Entries;
+        public void Add(T value) => Entries.Add(value);
+        public int Count => Entries.Count;
+        public T GetAt(int index) => Entries[index];
+        internal override void AddLoaded(XElement e) => Entries.Add((T)QBValueBase.ParseAs(typeof(T), e.Value));
     }
 
     public class IQBAuthPreferences
@@ -341,14 +341,14 @@ namespace QBFC8Lib
         public string StatusMessage { get; internal set; } = "Status OK";
         public string StatusSeverity => StatusCode == 0 ? "Info" : StatusCode < 1000 ? "Warn" : "Error";
         public object Detail { get; internal set; }
-        public QBValue<ENResponseType> Type { get; } = new QBValue<ENResponseType> { R = true };
+        public QBValue<ENResponseType> Type { get; } = new QBValue<ENResponseType> { IsReturned = true };
     }
 
     public class IResponseList
     {
-        internal readonly List<IResponse> L = new List<IResponse>();
-        public int Count => L.Count;
-        public IResponse GetAt(int index) => L[index];
+        internal readonly List<IResponse> Entries = new List<IResponse>();
+        public int Count => Entries.Count;
+        public IResponse GetAt(int index) => Entries[index];
     }
 
     public class IMsgSetResponse
@@ -359,7 +359,7 @@ namespace QBFC8Lib
         {
             var rs = new XElement("QBXMLMsgsRs");
             int i = 0;
-            foreach (var r in ResponseList.L)
+            foreach (var r in ResponseList.Entries)
             {
                 var e = new XElement(r.Kind + "Rs", new XAttribute("requestID", i++), new XAttribute("statusCode", r.StatusCode),
                     new XAttribute("statusSeverity", r.StatusSeverity), new XAttribute("statusMessage", r.StatusMessage));

@@ -53,83 +53,83 @@ namespace QBFC8Lib
     // ---------- shared parts ----------
     public class QBAddress : QBNode
     {
-        public QStr Addr1 => N<QStr>(); public QStr Addr2 => N<QStr>(); public QStr Addr3 => N<QStr>();
-        public QStr City => N<QStr>(); public QStr State => N<QStr>(); public QStr PostalCode => N<QStr>(); public QStr Country => N<QStr>();
+        public QStr Addr1 => Part<QStr>(); public QStr Addr2 => Part<QStr>(); public QStr Addr3 => Part<QStr>();
+        public QStr City => Part<QStr>(); public QStr State => Part<QStr>(); public QStr PostalCode => Part<QStr>(); public QStr Country => Part<QStr>();
     }
     public class QBFullNames : QBNode
     {
-        public QBValues<string> FullNameList => N<QBValues<string>>();
-        public QStr FullNameWithChildren => N<QStr>();
+        public QBValues<string> FullNameList => Part<QBValues<string>>();
+        public QStr FullNameWithChildren => Part<QStr>();
     }
-    public class QBEntityFilter : QBNode { public QBFullNames OREntityFilter => N<QBFullNames>(); }
-    public class QBAccountFilter : QBNode { public QBFullNames ORAccountFilter => N<QBFullNames>(); }
-    public class QBTxnDateFilter : QBNode { public QDate FromTxnDate => N<QDate>(); public QDate ToTxnDate => N<QDate>(); }
-    public class QBORTxnDateRangeFilter : QBNode { public QBTxnDateFilter TxnDateFilter => N<QBTxnDateFilter>(); }
-    public class QBTxnDateRangeFilter : QBNode { public QBORTxnDateRangeFilter ORTxnDateRangeFilter => N<QBORTxnDateRangeFilter>(); }
-    public class QBORDateRangeFilter : QBNode { public QBTxnDateRangeFilter TxnDateRangeFilter => N<QBTxnDateRangeFilter>(); }
-    public class QBRefNumberFilter : QBNode { public QEn<ENMatchCriterion> MatchCriterion => N<QEn<ENMatchCriterion>>(); public QStr RefNumber => N<QStr>(); }
-    public class QBORRefNumberFilter : QBNode { public QBRefNumberFilter RefNumberFilter => N<QBRefNumberFilter>(); }
+    public class QBEntityFilter : QBNode { public QBFullNames OREntityFilter => Part<QBFullNames>(); }
+    public class QBAccountFilter : QBNode { public QBFullNames ORAccountFilter => Part<QBFullNames>(); }
+    public class QBTxnDateFilter : QBNode { public QDate FromTxnDate => Part<QDate>(); public QDate ToTxnDate => Part<QDate>(); }
+    public class QBORTxnDateRangeFilter : QBNode { public QBTxnDateFilter TxnDateFilter => Part<QBTxnDateFilter>(); }
+    public class QBTxnDateRangeFilter : QBNode { public QBORTxnDateRangeFilter ORTxnDateRangeFilter => Part<QBORTxnDateRangeFilter>(); }
+    public class QBORDateRangeFilter : QBNode { public QBTxnDateRangeFilter TxnDateRangeFilter => Part<QBTxnDateRangeFilter>(); }
+    public class QBRefNumberFilter : QBNode { public QEn<ENMatchCriterion> MatchCriterion => Part<QEn<ENMatchCriterion>>(); public QStr RefNumber => Part<QStr>(); }
+    public class QBORRefNumberFilter : QBNode { public QBRefNumberFilter RefNumberFilter => Part<QBRefNumberFilter>(); }
     public class QBTxnFilter : QBNode
     {
-        public QBEntityFilter EntityFilter => N<QBEntityFilter>();
-        public QBAccountFilter AccountFilter => N<QBAccountFilter>();
-        public QBORDateRangeFilter ORDateRangeFilter => N<QBORDateRangeFilter>();
-        public QBORRefNumberFilter ORRefNumberFilter => N<QBORRefNumberFilter>();
-        public QEn<ENPaidStatus> PaidStatus => N<QEn<ENPaidStatus>>();
+        public QBEntityFilter EntityFilter => Part<QBEntityFilter>();
+        public QBAccountFilter AccountFilter => Part<QBAccountFilter>();
+        public QBORDateRangeFilter ORDateRangeFilter => Part<QBORDateRangeFilter>();
+        public QBORRefNumberFilter ORRefNumberFilter => Part<QBORRefNumberFilter>();
+        public QEn<ENPaidStatus> PaidStatus => Part<QEn<ENPaidStatus>>();
     }
-    public class QBORTxnQuery : QBNode { public QBTxnFilter TxnFilter => N<QBTxnFilter>(); public QBValues<string> RefNumberList => N<QBValues<string>>(); }
-    public class QBORBillQuery : QBNode { public QBTxnFilter BillFilter => N<QBTxnFilter>(); public QBValues<string> RefNumberList => N<QBValues<string>>(); }
-    public class QBORInvoiceQuery : QBNode { public QBTxnFilter InvoiceFilter => N<QBTxnFilter>(); public QBValues<string> RefNumberList => N<QBValues<string>>(); }
+    public class QBORTxnQuery : QBNode { public QBTxnFilter TxnFilter => Part<QBTxnFilter>(); public QBValues<string> RefNumberList => Part<QBValues<string>>(); }
+    public class QBORBillQuery : QBNode { public QBTxnFilter BillFilter => Part<QBTxnFilter>(); public QBValues<string> RefNumberList => Part<QBValues<string>>(); }
+    public class QBORInvoiceQuery : QBNode { public QBTxnFilter InvoiceFilter => Part<QBTxnFilter>(); public QBValues<string> RefNumberList => Part<QBValues<string>>(); }
     public class QBTxnQuery : QBNode
     {
-        public QBORTxnQuery ORTxnQuery => N<QBORTxnQuery>();
-        public QBool IncludeLineItems => N<QBool>();
+        public QBORTxnQuery ORTxnQuery => Part<QBORTxnQuery>();
+        public QBool IncludeLineItems => Part<QBool>();
     }
-    public class QBNameRangeFilter : QBNode { public QStr FromName => N<QStr>(); public QStr ToName => N<QStr>(); }
-    public class QBORNameFilter : QBNode { public QBNameRangeFilter NameRangeFilter => N<QBNameRangeFilter>(); }
+    public class QBNameRangeFilter : QBNode { public QStr FromName => Part<QStr>(); public QStr ToName => Part<QStr>(); }
+    public class QBORNameFilter : QBNode { public QBNameRangeFilter NameRangeFilter => Part<QBNameRangeFilter>(); }
     public class QBListFilter : QBNode
     {
-        public QEn<ENActiveStatus> ActiveStatus => N<QEn<ENActiveStatus>>();
-        public QDate FromModifiedDate => N<QDate>();
-        public QDate ToModifiedDate => N<QDate>();
-        public QBORNameFilter ORNameFilter => N<QBORNameFilter>();
-        public QInt MaxReturned => N<QInt>();
+        public QEn<ENActiveStatus> ActiveStatus => Part<QEn<ENActiveStatus>>();
+        public QDate FromModifiedDate => Part<QDate>();
+        public QDate ToModifiedDate => Part<QDate>();
+        public QBORNameFilter ORNameFilter => Part<QBORNameFilter>();
+        public QInt MaxReturned => Part<QInt>();
     }
-    public class QBAccountListFilter : QBListFilter { public QBValues<ENAccountType> AccountTypeList => N<QBValues<ENAccountType>>(); }
-    public class QBORListQuery : QBNode { public QBListFilter ListFilter => N<QBListFilter>(); }
+    public class QBAccountListFilter : QBListFilter { public QBValues<ENAccountType> AccountTypeList => Part<QBValues<ENAccountType>>(); }
+    public class QBORListQuery : QBNode { public QBListFilter ListFilter => Part<QBListFilter>(); }
     public class QBListQuery : QBNode
     {
-        public QBValues<string> IncludeRetElementList => N<QBValues<string>>();
-        public QBORListQuery ORListQuery => N<QBORListQuery>();
+        public QBValues<string> IncludeRetElementList => Part<QBValues<string>>();
+        public QBORListQuery ORListQuery => Part<QBORListQuery>();
     }
 
     // ---------- queries ----------
-    public class QBORAccountListQuery : QBNode { public QBAccountListFilter AccountListFilter => N<QBAccountListFilter>(); }
+    public class QBORAccountListQuery : QBNode { public QBAccountListFilter AccountListFilter => Part<QBAccountListFilter>(); }
     public class IAccountQuery : QBNode
     {
-        public QBValues<string> IncludeRetElementList => N<QBValues<string>>();
-        public QBORAccountListQuery ORAccountListQuery => N<QBORAccountListQuery>();
+        public QBValues<string> IncludeRetElementList => Part<QBValues<string>>();
+        public QBORAccountListQuery ORAccountListQuery => Part<QBORAccountListQuery>();
     }
-    public class QBORCustomerListQuery : QBNode { public QBListFilter CustomerListFilter => N<QBListFilter>(); }
+    public class QBORCustomerListQuery : QBNode { public QBListFilter CustomerListFilter => Part<QBListFilter>(); }
     public class ICustomerQuery : QBNode
     {
-        public QBValues<string> IncludeRetElementList => N<QBValues<string>>();
-        public QBValues<string> OwnerIDList => N<QBValues<string>>();
-        public QBORCustomerListQuery ORCustomerListQuery => N<QBORCustomerListQuery>();
+        public QBValues<string> IncludeRetElementList => Part<QBValues<string>>();
+        public QBValues<string> OwnerIDList => Part<QBValues<string>>();
+        public QBORCustomerListQuery ORCustomerListQuery => Part<QBORCustomerListQuery>();
     }
-    public class QBORVendorListQuery : QBNode { public QBListFilter VendorListFilter => N<QBListFilter>(); }
+    public class QBORVendorListQuery : QBNode { public QBListFilter VendorListFilter => Part<QBListFilter>(); }
     public class IVendorQuery : QBNode
     {
-        public QBValues<string> IncludeRetElementList => N<QBValues<string>>();
-        public QBORVendorListQuery ORVendorListQuery => N<QBORVendorListQuery>();
+        public QBValues<string> IncludeRetElementList => Part<QBValues<string>>();
+        public QBORVendorListQuery ORVendorListQuery => Part<QBORVendorListQuery>();
     }
     public class IClassQuery : QBListQuery { }
     public class IItemQuery : QBListQuery { }
     public class IEmployeeQuery : QBListQuery { }
     public class IOtherNameQuery : QBListQuery { }
-    public class IBillQuery : QBNode { public QBORBillQuery ORBillQuery => N<QBORBillQuery>(); public QBool IncludeLineItems => N<QBool>(); }
-    public class IInvoiceQuery : QBNode { public QBORInvoiceQuery ORInvoiceQuery => N<QBORInvoiceQuery>(); public QBool IncludeLineItems => N<QBool>(); }
-    public class IBillToPayQuery : QBNode { public QBRef PayeeEntityRef => N<QBRef>(); }
+    public class IBillQuery : QBNode { public QBORBillQuery ORBillQuery => Part<QBORBillQuery>(); public QBool IncludeLineItems => Part<QBool>(); }
+    public class IInvoiceQuery : QBNode { public QBORInvoiceQuery ORInvoiceQuery => Part<QBORInvoiceQuery>(); public QBool IncludeLineItems => Part<QBool>(); }
+    public class IBillToPayQuery : QBNode { public QBRef PayeeEntityRef => Part<QBRef>(); }
     public class ICheckQuery : QBTxnQuery { }
     public class IDepositQuery : QBTxnQuery { }
     public class ICreditCardChargeQuery : QBTxnQuery { }
@@ -140,138 +140,138 @@ namespace QBFC8Lib
     public class ISalesReceiptQuery : QBTxnQuery { }
     public class ICompanyQuery : QBNode { }
     public class IReceivePaymentToDepositQuery : QBNode { }
-    public class QBReportAccountFilter : QBNode { public QBFullNames ORReportAccountFilter => N<QBFullNames>(); }
-    public class QBReportPeriod : QBNode { public QDate FromReportDate => N<QDate>(); public QDate ToReportDate => N<QDate>(); }
-    public class QBORReportPeriod : QBNode { public QBReportPeriod ReportPeriod => N<QBReportPeriod>(); }
+    public class QBReportAccountFilter : QBNode { public QBFullNames ORReportAccountFilter => Part<QBFullNames>(); }
+    public class QBReportPeriod : QBNode { public QDate FromReportDate => Part<QDate>(); public QDate ToReportDate => Part<QDate>(); }
+    public class QBORReportPeriod : QBNode { public QBReportPeriod ReportPeriod => Part<QBReportPeriod>(); }
     public class IGeneralDetailReportQuery : QBNode
     {
-        public QEn<ENGeneralDetailReportType> GeneralDetailReportType => N<QEn<ENGeneralDetailReportType>>();
-        public QBValues<ENIncludeColumn> IncludeColumnList => N<QBValues<ENIncludeColumn>>();
-        public QBReportAccountFilter ReportAccountFilter => N<QBReportAccountFilter>();
-        public QBORReportPeriod ORReportPeriod => N<QBORReportPeriod>();
+        public QEn<ENGeneralDetailReportType> GeneralDetailReportType => Part<QEn<ENGeneralDetailReportType>>();
+        public QBValues<ENIncludeColumn> IncludeColumnList => Part<QBValues<ENIncludeColumn>>();
+        public QBReportAccountFilter ReportAccountFilter => Part<QBReportAccountFilter>();
+        public QBORReportPeriod ORReportPeriod => Part<QBORReportPeriod>();
     }
 
     // ---------- adds and mods ----------
     public class IExpenseLineAdd : QBNode
     {
-        public QBRef AccountRef => N<QBRef>(); public QAmt Amount => N<QAmt>(); public QStr Memo => N<QStr>();
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>();
-        public QEn<ENBillableStatus> BillableStatus => N<QEn<ENBillableStatus>>();
+        public QBRef AccountRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>(); public QStr Memo => Part<QStr>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>();
+        public QEn<ENBillableStatus> BillableStatus => Part<QEn<ENBillableStatus>>();
     }
     public class QBExpenseTxnAdd : QBNode
     {
-        public QBRef AccountRef => N<QBRef>(); public QBRef PayeeEntityRef => N<QBRef>(); public QDate TxnDate => N<QDate>();
-        public QStr RefNumber => N<QStr>(); public QStr Memo => N<QStr>();
-        public QBool IsTaxIncluded => N<QBool>(); public QBool AmountIncludesVAT => N<QBool>();
-        public QBList<IExpenseLineAdd> ExpenseLineAddList => N<QBList<IExpenseLineAdd>>();
+        public QBRef AccountRef => Part<QBRef>(); public QBRef PayeeEntityRef => Part<QBRef>(); public QDate TxnDate => Part<QDate>();
+        public QStr RefNumber => Part<QStr>(); public QStr Memo => Part<QStr>();
+        public QBool IsTaxIncluded => Part<QBool>(); public QBool AmountIncludesVAT => Part<QBool>();
+        public QBList<IExpenseLineAdd> ExpenseLineAddList => Part<QBList<IExpenseLineAdd>>();
     }
-    public class ICheckAdd : QBExpenseTxnAdd { public QBool IsToBePrinted => N<QBool>(); }
+    public class ICheckAdd : QBExpenseTxnAdd { public QBool IsToBePrinted => Part<QBool>(); }
     public class ICreditCardChargeAdd : QBExpenseTxnAdd { }
     public class ICreditCardCreditAdd : QBExpenseTxnAdd { }
 
     public class QBDepositInfo : QBNode
     {
-        public QBRef EntityRef => N<QBRef>(); public QBRef AccountRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>();
-        public QStr Memo => N<QStr>(); public QAmt Amount => N<QAmt>();
+        public QBRef EntityRef => Part<QBRef>(); public QBRef AccountRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>();
+        public QStr Memo => Part<QStr>(); public QAmt Amount => Part<QAmt>();
     }
-    public class QBPaymentLine : QBNode { public QStr PaymentTxnID => N<QStr>(); }
-    public class QBORDepositLineAdd : QBNode { public QBDepositInfo DepositInfo => N<QBDepositInfo>(); public QBPaymentLine PaymentLine => N<QBPaymentLine>(); }
-    public class IDepositLineAdd : QBNode { public QBORDepositLineAdd ORDepositLineAdd => N<QBORDepositLineAdd>(); }
+    public class QBPaymentLine : QBNode { public QStr PaymentTxnID => Part<QStr>(); }
+    public class QBORDepositLineAdd : QBNode { public QBDepositInfo DepositInfo => Part<QBDepositInfo>(); public QBPaymentLine PaymentLine => Part<QBPaymentLine>(); }
+    public class IDepositLineAdd : QBNode { public QBORDepositLineAdd ORDepositLineAdd => Part<QBORDepositLineAdd>(); }
     public class IDepositAdd : QBNode
     {
-        public QDate TxnDate => N<QDate>(); public QBRef DepositToAccountRef => N<QBRef>(); public QStr Memo => N<QStr>();
-        public QBList<IDepositLineAdd> DepositLineAddList => N<QBList<IDepositLineAdd>>();
+        public QDate TxnDate => Part<QDate>(); public QBRef DepositToAccountRef => Part<QBRef>(); public QStr Memo => Part<QStr>();
+        public QBList<IDepositLineAdd> DepositLineAddList => Part<QBList<IDepositLineAdd>>();
     }
 
-    public class IAppliedToTxnAdd : QBNode { public QStr TxnID => N<QStr>(); public QAmt PaymentAmount => N<QAmt>(); }
-    public class QBORCheckPrint : QBNode { public QBool IsToBePrinted => N<QBool>(); public QStr RefNumber => N<QStr>(); }
+    public class IAppliedToTxnAdd : QBNode { public QStr TxnID => Part<QStr>(); public QAmt PaymentAmount => Part<QAmt>(); }
+    public class QBORCheckPrint : QBNode { public QBool IsToBePrinted => Part<QBool>(); public QStr RefNumber => Part<QStr>(); }
     public class IBillPaymentCheckAdd : QBNode
     {
-        public QBRef PayeeEntityRef => N<QBRef>(); public QBRef APAccountRef => N<QBRef>(); public QDate TxnDate => N<QDate>();
-        public QBRef BankAccountRef => N<QBRef>(); public QBORCheckPrint ORCheckPrint => N<QBORCheckPrint>(); public QStr Memo => N<QStr>();
-        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => N<QBList<IAppliedToTxnAdd>>();
+        public QBRef PayeeEntityRef => Part<QBRef>(); public QBRef APAccountRef => Part<QBRef>(); public QDate TxnDate => Part<QDate>();
+        public QBRef BankAccountRef => Part<QBRef>(); public QBORCheckPrint ORCheckPrint => Part<QBORCheckPrint>(); public QStr Memo => Part<QStr>();
+        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => Part<QBList<IAppliedToTxnAdd>>();
     }
     public class IBillPaymentCreditCardAdd : QBNode
     {
-        public QBRef PayeeEntityRef => N<QBRef>(); public QBRef APAccountRef => N<QBRef>(); public QDate TxnDate => N<QDate>();
-        public QBRef CreditCardAccountRef => N<QBRef>(); public QStr RefNumber => N<QStr>(); public QStr Memo => N<QStr>();
-        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => N<QBList<IAppliedToTxnAdd>>();
+        public QBRef PayeeEntityRef => Part<QBRef>(); public QBRef APAccountRef => Part<QBRef>(); public QDate TxnDate => Part<QDate>();
+        public QBRef CreditCardAccountRef => Part<QBRef>(); public QStr RefNumber => Part<QStr>(); public QStr Memo => Part<QStr>();
+        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => Part<QBList<IAppliedToTxnAdd>>();
     }
     public class QBORApplyPayment : QBNode
     {
-        public QBool IsAutoApply => N<QBool>();
-        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => N<QBList<IAppliedToTxnAdd>>();
+        public QBool IsAutoApply => Part<QBool>();
+        public QBList<IAppliedToTxnAdd> AppliedToTxnAddList => Part<QBList<IAppliedToTxnAdd>>();
     }
     public class IReceivePaymentAdd : QBNode
     {
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ARAccountRef => N<QBRef>(); public QDate TxnDate => N<QDate>();
-        public QStr RefNumber => N<QStr>(); public QAmt TotalAmount => N<QAmt>(); public QBRef PaymentMethodRef => N<QBRef>();
-        public QStr Memo => N<QStr>(); public QBRef DepositToAccountRef => N<QBRef>();
-        public QBORApplyPayment ORApplyPayment => N<QBORApplyPayment>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ARAccountRef => Part<QBRef>(); public QDate TxnDate => Part<QDate>();
+        public QStr RefNumber => Part<QStr>(); public QAmt TotalAmount => Part<QAmt>(); public QBRef PaymentMethodRef => Part<QBRef>();
+        public QStr Memo => Part<QStr>(); public QBRef DepositToAccountRef => Part<QBRef>();
+        public QBORApplyPayment ORApplyPayment => Part<QBORApplyPayment>();
     }
     public class IClearedStatusMod : QBNode
     {
-        public QStr TxnID => N<QStr>(); public QEn<ENClearedStatus> ClearedStatus => N<QEn<ENClearedStatus>>();
+        public QStr TxnID => Part<QStr>(); public QEn<ENClearedStatus> ClearedStatus => Part<QEn<ENClearedStatus>>();
     }
 
     public class QBLineAdd : QBNode
     {
-        public QBRef ItemRef => N<QBRef>(); public QStr Desc => N<QStr>(); public QAmt Quantity => N<QAmt>(); public QAmt Amount => N<QAmt>();
-        public QBRef ClassRef => N<QBRef>(); public QBRef OverrideItemAccountRef => N<QBRef>(); public QBRef SalesTaxCodeRef => N<QBRef>();
+        public QBRef ItemRef => Part<QBRef>(); public QStr Desc => Part<QStr>(); public QAmt Quantity => Part<QAmt>(); public QAmt Amount => Part<QAmt>();
+        public QBRef ClassRef => Part<QBRef>(); public QBRef OverrideItemAccountRef => Part<QBRef>(); public QBRef SalesTaxCodeRef => Part<QBRef>();
     }
-    public class IORInvoiceLineAdd : QBNode { public QBLineAdd InvoiceLineAdd => N<QBLineAdd>(); }
-    public class IORSalesReceiptLineAdd : QBNode { public QBLineAdd SalesReceiptLineAdd => N<QBLineAdd>(); }
-    public class IORCreditMemoLineAdd : QBNode { public QBLineAdd CreditMemoLineAdd => N<QBLineAdd>(); }
+    public class IORInvoiceLineAdd : QBNode { public QBLineAdd InvoiceLineAdd => Part<QBLineAdd>(); }
+    public class IORSalesReceiptLineAdd : QBNode { public QBLineAdd SalesReceiptLineAdd => Part<QBLineAdd>(); }
+    public class IORCreditMemoLineAdd : QBNode { public QBLineAdd CreditMemoLineAdd => Part<QBLineAdd>(); }
     public class QBSalesAdd : QBNode
     {
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>(); public QBRef ARAccountRef => N<QBRef>();
-        public QDate TxnDate => N<QDate>(); public QStr RefNumber => N<QStr>(); public QBAddress BillAddress => N<QBAddress>();
-        public QBAddress ShipAddress => N<QBAddress>(); public QStr PONumber => N<QStr>(); public QDate DueDate => N<QDate>();
-        public QBRef ShipMethodRef => N<QBRef>(); public QStr Memo => N<QStr>(); public QBool IsTaxIncluded => N<QBool>();
-        public QBRef SalesTaxCodeRef => N<QBRef>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>(); public QBRef ARAccountRef => Part<QBRef>();
+        public QDate TxnDate => Part<QDate>(); public QStr RefNumber => Part<QStr>(); public QBAddress BillAddress => Part<QBAddress>();
+        public QBAddress ShipAddress => Part<QBAddress>(); public QStr PONumber => Part<QStr>(); public QDate DueDate => Part<QDate>();
+        public QBRef ShipMethodRef => Part<QBRef>(); public QStr Memo => Part<QStr>(); public QBool IsTaxIncluded => Part<QBool>();
+        public QBRef SalesTaxCodeRef => Part<QBRef>();
     }
-    public class IInvoiceAdd : QBSalesAdd { public QBList<IORInvoiceLineAdd> ORInvoiceLineAddList => N<QBList<IORInvoiceLineAdd>>(); }
-    public class ICreditMemoAdd : QBSalesAdd { public QBList<IORCreditMemoLineAdd> ORCreditMemoLineAddList => N<QBList<IORCreditMemoLineAdd>>(); }
-    public class QBSalesTaxLineAdd : QBNode { public QBRef AccountRef => N<QBRef>(); public QAmt Amount => N<QAmt>(); }
+    public class IInvoiceAdd : QBSalesAdd { public QBList<IORInvoiceLineAdd> ORInvoiceLineAddList => Part<QBList<IORInvoiceLineAdd>>(); }
+    public class ICreditMemoAdd : QBSalesAdd { public QBList<IORCreditMemoLineAdd> ORCreditMemoLineAddList => Part<QBList<IORCreditMemoLineAdd>>(); }
+    public class QBSalesTaxLineAdd : QBNode { public QBRef AccountRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>(); }
     public class ISalesReceiptAdd : QBSalesAdd
     {
-        public QBRef PaymentMethodRef => N<QBRef>(); public QBRef DepositToAccountRef => N<QBRef>();
-        public QBSalesTaxLineAdd SalesTaxLineAdd => N<QBSalesTaxLineAdd>();
-        public QBList<IORSalesReceiptLineAdd> ORSalesReceiptLineAddList => N<QBList<IORSalesReceiptLineAdd>>();
+        public QBRef PaymentMethodRef => Part<QBRef>(); public QBRef DepositToAccountRef => Part<QBRef>();
+        public QBSalesTaxLineAdd SalesTaxLineAdd => Part<QBSalesTaxLineAdd>();
+        public QBList<IORSalesReceiptLineAdd> ORSalesReceiptLineAddList => Part<QBList<IORSalesReceiptLineAdd>>();
     }
 
     public class QBJournalLine : QBNode
     {
-        public QBRef AccountRef => N<QBRef>(); public QAmt Amount => N<QAmt>(); public QStr Memo => N<QStr>();
-        public QBRef EntityRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>();
-        public QEn<ENBillableStatus> BillableStatus => N<QEn<ENBillableStatus>>();
+        public QBRef AccountRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>(); public QStr Memo => Part<QStr>();
+        public QBRef EntityRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>();
+        public QEn<ENBillableStatus> BillableStatus => Part<QEn<ENBillableStatus>>();
     }
     public class IORJournalLine : QBNode
     {
-        public QBJournalLine JournalDebitLine => N<QBJournalLine>(); public QBJournalLine JournalCreditLine => N<QBJournalLine>();
+        public QBJournalLine JournalDebitLine => Part<QBJournalLine>(); public QBJournalLine JournalCreditLine => Part<QBJournalLine>();
     }
     public class IJournalEntryAdd : QBNode
     {
-        public QDate TxnDate => N<QDate>(); public QStr RefNumber => N<QStr>(); public QBool IsAdjustment => N<QBool>();
-        public QBList<IORJournalLine> ORJournalLineList => N<QBList<IORJournalLine>>();
+        public QDate TxnDate => Part<QDate>(); public QStr RefNumber => Part<QStr>(); public QBool IsAdjustment => Part<QBool>();
+        public QBList<IORJournalLine> ORJournalLineList => Part<QBList<IORJournalLine>>();
     }
 
     public class QBNameAdd : QBNode
     {
-        public QStr Name => N<QStr>(); public QStr CompanyName => N<QStr>(); public QStr Phone => N<QStr>();
-        public QStr Email => N<QStr>(); public QStr AccountNumber => N<QStr>();
+        public QStr Name => Part<QStr>(); public QStr CompanyName => Part<QStr>(); public QStr Phone => Part<QStr>();
+        public QStr Email => Part<QStr>(); public QStr AccountNumber => Part<QStr>();
     }
-    public class ICustomerAdd : QBNameAdd { public QBRef ParentRef => N<QBRef>(); public QBAddress BillAddress => N<QBAddress>(); }
-    public class IVendorAdd : QBNameAdd { public QBAddress VendorAddress => N<QBAddress>(); }
-    public class IVendorMod : IVendorAdd { public QStr ListID => N<QStr>(); public QStr EditSequence => N<QStr>(); }
+    public class ICustomerAdd : QBNameAdd { public QBRef ParentRef => Part<QBRef>(); public QBAddress BillAddress => Part<QBAddress>(); }
+    public class IVendorAdd : QBNameAdd { public QBAddress VendorAddress => Part<QBAddress>(); }
+    public class IVendorMod : IVendorAdd { public QStr ListID => Part<QStr>(); public QStr EditSequence => Part<QStr>(); }
 
     public class QBBillAdd : QBNode
     {
-        public QBRef VendorRef => N<QBRef>(); public QBRef APAccountRef => N<QBRef>(); public QDate TxnDate => N<QDate>();
-        public QDate DueDate => N<QDate>(); public QStr RefNumber => N<QStr>(); public QBRef TermsRef => N<QBRef>();
-        public QStr Memo => N<QStr>(); public QBool IsTaxIncluded => N<QBool>(); public QBool AmountIncludesVAT => N<QBool>();
-        public QBRef SalesTaxCodeRef => N<QBRef>();
-        public QBList<IExpenseLineAdd> ExpenseLineAddList => N<QBList<IExpenseLineAdd>>();
+        public QBRef VendorRef => Part<QBRef>(); public QBRef APAccountRef => Part<QBRef>(); public QDate TxnDate => Part<QDate>();
+        public QDate DueDate => Part<QDate>(); public QStr RefNumber => Part<QStr>(); public QBRef TermsRef => Part<QBRef>();
+        public QStr Memo => Part<QStr>(); public QBool IsTaxIncluded => Part<QBool>(); public QBool AmountIncludesVAT => Part<QBool>();
+        public QBRef SalesTaxCodeRef => Part<QBRef>();
+        public QBList<IExpenseLineAdd> ExpenseLineAddList => Part<QBList<IExpenseLineAdd>>();
     }
     public class IBillAdd : QBBillAdd { }
     public class IVendorCreditAdd : QBBillAdd { }
@@ -279,30 +279,30 @@ namespace QBFC8Lib
     // ---------- returned objects ----------
     public class QBListRet : QBNode
     {
-        public QStr ListID => N<QStr>(); public QStr Name => N<QStr>(); public QStr FullName => N<QStr>();
-        public QInt Sublevel => N<QInt>();
+        public QStr ListID => Part<QStr>(); public QStr Name => Part<QStr>(); public QStr FullName => Part<QStr>();
+        public QInt Sublevel => Part<QInt>();
     }
-    public class IAccountRet : QBListRet { public QEn<ENAccountType> AccountType => N<QEn<ENAccountType>>(); public QStr AccountNumber => N<QStr>(); }
+    public class IAccountRet : QBListRet { public QEn<ENAccountType> AccountType => Part<QEn<ENAccountType>>(); public QStr AccountNumber => Part<QStr>(); }
     public class IClassRet : QBListRet { }
-    public class IEmployeeRet : QBNode { public QStr ListID => N<QStr>(); public QStr Name => N<QStr>(); public QStr AccountNumber => N<QStr>(); }
-    public class IOtherNameRet : QBNode { public QStr ListID => N<QStr>(); public QStr Name => N<QStr>(); public QStr AccountNumber => N<QStr>(); }
+    public class IEmployeeRet : QBNode { public QStr ListID => Part<QStr>(); public QStr Name => Part<QStr>(); public QStr AccountNumber => Part<QStr>(); }
+    public class IOtherNameRet : QBNode { public QStr ListID => Part<QStr>(); public QStr Name => Part<QStr>(); public QStr AccountNumber => Part<QStr>(); }
     public class IVendorRet : QBListRet
     {
-        public QStr AccountNumber => N<QStr>(); public QStr EditSequence => N<QStr>(); public QStr CompanyName => N<QStr>();
-        public QStr Email => N<QStr>(); public QStr Phone => N<QStr>(); public QBAddress VendorAddress => N<QBAddress>();
-        public QBList<QBRef> PrefillAccountRefList => N<QBList<QBRef>>();
+        public QStr AccountNumber => Part<QStr>(); public QStr EditSequence => Part<QStr>(); public QStr CompanyName => Part<QStr>();
+        public QStr Email => Part<QStr>(); public QStr Phone => Part<QStr>(); public QBAddress VendorAddress => Part<QBAddress>();
+        public QBList<QBRef> PrefillAccountRefList => Part<QBList<QBRef>>();
     }
-    public class IDataExtRet : QBNode { public QStr OwnerID => N<QStr>(); public QStr DataExtName => N<QStr>(); public QStr DataExtValue => N<QStr>(); }
+    public class IDataExtRet : QBNode { public QStr OwnerID => Part<QStr>(); public QStr DataExtName => Part<QStr>(); public QStr DataExtValue => Part<QStr>(); }
     public class ICustomerRet : QBListRet
     {
-        public QStr AccountNumber => N<QStr>(); public QBAddress BillAddress => N<QBAddress>();
-        public QAmt Balance => N<QAmt>(); public QAmt TotalBalance => N<QAmt>();
-        public QBList<IDataExtRet> DataExtRetList => N<QBList<IDataExtRet>>();
+        public QStr AccountNumber => Part<QStr>(); public QBAddress BillAddress => Part<QBAddress>();
+        public QAmt Balance => Part<QAmt>(); public QAmt TotalBalance => Part<QAmt>();
+        public QBList<IDataExtRet> DataExtRetList => Part<QBList<IDataExtRet>>();
     }
     public class ICompanyRet : QBNode
     {
-        public QStr CompanyName => N<QStr>(); public QStr LegalCompanyName => N<QStr>(); public QBAddress LegalAddress => N<QBAddress>();
-        public QStr Phone => N<QStr>(); public QStr Email => N<QStr>();
+        public QStr CompanyName => Part<QStr>(); public QStr LegalCompanyName => Part<QStr>(); public QBAddress LegalAddress => Part<QBAddress>();
+        public QStr Phone => Part<QStr>(); public QStr Email => Part<QStr>();
     }
     public class QBItemRet : QBListRet { }
     public class IItemServiceRet : QBItemRet { }
@@ -320,84 +320,84 @@ namespace QBFC8Lib
     public class IORItemRet : QBNode
     {
         public ENORItemRet ortype { get; internal set; }
-        public IItemServiceRet ItemServiceRet => N<IItemServiceRet>();
-        public IItemInventoryRet ItemInventoryRet => N<IItemInventoryRet>();
-        public IItemInventoryAssemblyRet ItemInventoryAssemblyRet => N<IItemInventoryAssemblyRet>();
-        public IItemNonInventoryRet ItemNonInventoryRet => N<IItemNonInventoryRet>();
-        public IItemOtherChargeRet ItemOtherChargeRet => N<IItemOtherChargeRet>();
-        public IItemDiscountRet ItemDiscountRet => N<IItemDiscountRet>();
-        public IItemFixedAssetRet ItemFixedAssetRet => N<IItemFixedAssetRet>();
-        public IItemSubtotalRet ItemSubtotalRet => N<IItemSubtotalRet>();
-        public IItemGroupRet ItemGroupRet => N<IItemGroupRet>();
-        public IItemPaymentRet ItemPaymentRet => N<IItemPaymentRet>();
-        public IItemSalesTaxRet ItemSalesTaxRet => N<IItemSalesTaxRet>();
-        public IItemSalesTaxGroupRet ItemSalesTaxGroupRet => N<IItemSalesTaxGroupRet>();
+        public IItemServiceRet ItemServiceRet => Part<IItemServiceRet>();
+        public IItemInventoryRet ItemInventoryRet => Part<IItemInventoryRet>();
+        public IItemInventoryAssemblyRet ItemInventoryAssemblyRet => Part<IItemInventoryAssemblyRet>();
+        public IItemNonInventoryRet ItemNonInventoryRet => Part<IItemNonInventoryRet>();
+        public IItemOtherChargeRet ItemOtherChargeRet => Part<IItemOtherChargeRet>();
+        public IItemDiscountRet ItemDiscountRet => Part<IItemDiscountRet>();
+        public IItemFixedAssetRet ItemFixedAssetRet => Part<IItemFixedAssetRet>();
+        public IItemSubtotalRet ItemSubtotalRet => Part<IItemSubtotalRet>();
+        public IItemGroupRet ItemGroupRet => Part<IItemGroupRet>();
+        public IItemPaymentRet ItemPaymentRet => Part<IItemPaymentRet>();
+        public IItemSalesTaxRet ItemSalesTaxRet => Part<IItemSalesTaxRet>();
+        public IItemSalesTaxGroupRet ItemSalesTaxGroupRet => Part<IItemSalesTaxGroupRet>();
     }
 
     public class QBTxnRet : QBNode
     {
-        public QStr TxnID => N<QStr>(); public QDate TxnDate => N<QDate>(); public QStr RefNumber => N<QStr>(); public QStr Memo => N<QStr>();
+        public QStr TxnID => Part<QStr>(); public QDate TxnDate => Part<QDate>(); public QStr RefNumber => Part<QStr>(); public QStr Memo => Part<QStr>();
     }
     public class IExpenseLineRet : QBNode
     {
-        public QBRef AccountRef => N<QBRef>(); public QAmt Amount => N<QAmt>(); public QStr Memo => N<QStr>();
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>();
-        public QEn<ENBillableStatus> BillableStatus => N<QEn<ENBillableStatus>>();
+        public QBRef AccountRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>(); public QStr Memo => Part<QStr>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>();
+        public QEn<ENBillableStatus> BillableStatus => Part<QEn<ENBillableStatus>>();
     }
     public class QBExpenseTxnRet : QBTxnRet
     {
-        public QBRef AccountRef => N<QBRef>(); public QBRef PayeeEntityRef => N<QBRef>(); public QAmt Amount => N<QAmt>();
-        public QBList<IExpenseLineRet> ExpenseLineRetList => N<QBList<IExpenseLineRet>>();
+        public QBRef AccountRef => Part<QBRef>(); public QBRef PayeeEntityRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>();
+        public QBList<IExpenseLineRet> ExpenseLineRetList => Part<QBList<IExpenseLineRet>>();
     }
     public class ICheckRet : QBExpenseTxnRet { }
     public class ICreditCardChargeRet : QBExpenseTxnRet { }
     public class ICreditCardCreditRet : QBExpenseTxnRet { }
     public class IDepositRet : QBExpenseTxnRet { }
-    public class IBillPaymentCheckRet : QBTxnRet { public QBRef PayeeEntityRef => N<QBRef>(); public QBRef BankAccountRef => N<QBRef>(); public QAmt Amount => N<QAmt>(); }
+    public class IBillPaymentCheckRet : QBTxnRet { public QBRef PayeeEntityRef => Part<QBRef>(); public QBRef BankAccountRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>(); }
     public class IReceivePaymentRet : QBTxnRet
     {
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ARAccountRef => N<QBRef>(); public QAmt TotalAmount => N<QAmt>();
-        public QBRef DepositToAccountRef => N<QBRef>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ARAccountRef => Part<QBRef>(); public QAmt TotalAmount => Part<QAmt>();
+        public QBRef DepositToAccountRef => Part<QBRef>();
     }
     public class IReceivePaymentToDepositRet : QBTxnRet
     {
-        public QEn<ENTxnType> TxnType => N<QEn<ENTxnType>>(); public QBRef CustomerRef => N<QBRef>(); public QAmt Amount => N<QAmt>();
+        public QEn<ENTxnType> TxnType => Part<QEn<ENTxnType>>(); public QBRef CustomerRef => Part<QBRef>(); public QAmt Amount => Part<QAmt>();
     }
     public class QBBillToPay : QBTxnRet
     {
-        public QEn<ENTxnType> TxnType => N<QEn<ENTxnType>>(); public QBRef APAccountRef => N<QBRef>();
-        public QDate DueDate => N<QDate>(); public QAmt AmountDue => N<QAmt>();
+        public QEn<ENTxnType> TxnType => Part<QEn<ENTxnType>>(); public QBRef APAccountRef => Part<QBRef>();
+        public QDate DueDate => Part<QDate>(); public QAmt AmountDue => Part<QAmt>();
     }
-    public class QBORBillToPayRet : QBNode { public QBBillToPay BillToPay => N<QBBillToPay>(); }
-    public class IBillToPayRet : QBNode { public QBORBillToPayRet ORBillToPayRet => N<QBORBillToPayRet>(); }
+    public class QBORBillToPayRet : QBNode { public QBBillToPay BillToPay => Part<QBBillToPay>(); }
+    public class IBillToPayRet : QBNode { public QBORBillToPayRet ORBillToPayRet => Part<QBORBillToPayRet>(); }
     public class IBillRet : QBTxnRet
     {
-        public QBRef VendorRef => N<QBRef>(); public QBRef APAccountRef => N<QBRef>(); public QDate DueDate => N<QDate>();
-        public QAmt AmountDue => N<QAmt>();
+        public QBRef VendorRef => Part<QBRef>(); public QBRef APAccountRef => Part<QBRef>(); public QDate DueDate => Part<QDate>();
+        public QAmt AmountDue => Part<QAmt>();
     }
     public class IVendorCreditRet : QBTxnRet
     {
-        public QBRef VendorRef => N<QBRef>(); public QBRef APAccountRef => N<QBRef>(); public QAmt CreditAmount => N<QAmt>();
+        public QBRef VendorRef => Part<QBRef>(); public QBRef APAccountRef => Part<QBRef>(); public QAmt CreditAmount => Part<QAmt>();
     }
     public class IJournalEntryRet : QBTxnRet { }
     public class QBSalesRet : QBTxnRet
     {
-        public QBRef CustomerRef => N<QBRef>(); public QBRef ClassRef => N<QBRef>(); public QDate DueDate => N<QDate>();
-        public QBRef ShipMethodRef => N<QBRef>();
+        public QBRef CustomerRef => Part<QBRef>(); public QBRef ClassRef => Part<QBRef>(); public QDate DueDate => Part<QDate>();
+        public QBRef ShipMethodRef => Part<QBRef>();
     }
     public class IInvoiceRet : QBSalesRet
     {
-        public QBRef ARAccountRef => N<QBRef>(); public QStr PONumber => N<QStr>();
-        public QAmt BalanceRemaining => N<QAmt>(); public QAmt AppliedAmount => N<QAmt>();
+        public QBRef ARAccountRef => Part<QBRef>(); public QStr PONumber => Part<QStr>();
+        public QAmt BalanceRemaining => Part<QAmt>(); public QAmt AppliedAmount => Part<QAmt>();
     }
     public class ICreditMemoRet : QBSalesRet
     {
-        public QBRef ARAccountRef => N<QBRef>(); public QStr PONumber => N<QStr>();
-        public QAmt CreditRemaining => N<QAmt>(); public QAmt TotalAmount => N<QAmt>();
+        public QBRef ARAccountRef => Part<QBRef>(); public QStr PONumber => Part<QStr>();
+        public QAmt CreditRemaining => Part<QAmt>(); public QAmt TotalAmount => Part<QAmt>();
     }
     public class ISalesReceiptRet : QBSalesRet
     {
-        public QBRef DepositToAccountRef => N<QBRef>(); public QBRef PaymentMethodRef => N<QBRef>(); public QAmt TotalAmount => N<QAmt>();
+        public QBRef DepositToAccountRef => Part<QBRef>(); public QBRef PaymentMethodRef => Part<QBRef>(); public QAmt TotalAmount => Part<QAmt>();
     }
 
     public class IAccountRetList : QBList<IAccountRet> { }
@@ -421,19 +421,19 @@ namespace QBFC8Lib
     public class ISalesReceiptRetList : QBList<ISalesReceiptRet> { }
 
     // ---------- report ----------
-    public class IColTitle : QBNode { public QInt titleRow => N<QInt>(); public QStr value => N<QStr>(); }
-    public class IColDesc : QBNode { public QInt colID => N<QInt>(); public QBList<IColTitle> ColTitleList => N<QBList<IColTitle>>(); }
-    public class IColData : QBNode { public QInt colID => N<QInt>(); public QStr value => N<QStr>(); }
+    public class IColTitle : QBNode { public QInt titleRow => Part<QInt>(); public QStr value => Part<QStr>(); }
+    public class IColDesc : QBNode { public QInt colID => Part<QInt>(); public QBList<IColTitle> ColTitleList => Part<QBList<IColTitle>>(); }
+    public class IColData : QBNode { public QInt colID => Part<QInt>(); public QStr value => Part<QStr>(); }
     public class IColDataList : QBList<IColData> { }
-    public class QBDataRow : QBNode { public IColDataList ColDataList => N<IColDataList>(); }
-    public class IORReportData : QBNode { public QBDataRow DataRow => N<QBDataRow>(); }
-    public class QBReportData : QBNode { public QBList<IORReportData> ORReportDataList => N<QBList<IORReportData>>(); }
+    public class QBDataRow : QBNode { public IColDataList ColDataList => Part<IColDataList>(); }
+    public class IORReportData : QBNode { public QBDataRow DataRow => Part<QBDataRow>(); }
+    public class QBReportData : QBNode { public QBList<IORReportData> ORReportDataList => Part<QBList<IORReportData>>(); }
     public class IReportRet : QBNode
     {
-        public QStr ReportTitle => N<QStr>(); public QStr ReportSubtitle => N<QStr>();
-        public QEn<ENReportBasis> ReportBasis => N<QEn<ENReportBasis>>();
-        public QInt NumRows => N<QInt>(); public QInt NumColumns => N<QInt>(); public QInt NumColTitleRows => N<QInt>();
-        public QBList<IColDesc> ColDescList => N<QBList<IColDesc>>();
-        public QBReportData ReportData => N<QBReportData>();
+        public QStr ReportTitle => Part<QStr>(); public QStr ReportSubtitle => Part<QStr>();
+        public QEn<ENReportBasis> ReportBasis => Part<QEn<ENReportBasis>>();
+        public QInt NumRows => Part<QInt>(); public QInt NumColumns => Part<QInt>(); public QInt NumColTitleRows => Part<QInt>();
+        public QBList<IColDesc> ColDescList => Part<QBList<IColDesc>>();
+        public QBReportData ReportData => Part<QBReportData>();
     }
 }
