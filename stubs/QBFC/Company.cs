@@ -70,7 +70,7 @@ namespace QBFC8Lib
                     if (!r.Key.EndsWith("Query")) changed = true;
                 }
                 catch (QBError e) { resp.StatusCode = e.Code; resp.StatusMessage = e.Message; }
-                res.ResponseList.L.Add(resp);
+                res.ResponseList.Entries.Add(resp);
                 if (resp.StatusCode >= 3000 && rq.Attributes.OnError != ENRqOnError.roeContinue)
                 {
                     if (rq.Attributes.OnError == ENRqOnError.roeRollback) { Load(); changed = false; }
@@ -88,7 +88,7 @@ namespace QBFC8Lib
                 case "AccountQuery":
                     var types = x.Descendants("AccountType").Select(e => e.Value).ToList();
                     return ListAnswer("IAccountRetList", Filter(Root.Elements("AccountRet"), x, false)
-                        .Where(a => types.Count == 0 || types.Contains(S(a, "AccountType"))), x);
+                        .Where(a => types.Count == 0 || types.Contains(Text(a, "AccountType"))), x);
                 case "CustomerQuery": return ListAnswer("ICustomerRetList", Filter(Root.Elements("CustomerRet"), x), x);
                 case "VendorQuery": return ListAnswer("IVendorRetList", Filter(Root.Elements("VendorRet"), x), x);
                 case "ClassQuery": return ListAnswer("IClassRetList", Filter(Root.Elements("ClassRet"), x), x);
@@ -101,12 +101,12 @@ namespace QBFC8Lib
                     var co = Root.Element("CompanyRet") ?? throw NoMatch();
                     return QBNode.Load(typeof(ICompanyRet), co);
                 case "BillToPayQuery":
-                    var payee = Find("Entity", S(x, "PayeeEntityRef/FullName"), "Bill To Pay Query");
+                    var payee = Find("Entity", Text(x, "PayeeEntityRef/FullName"), "Bill To Pay Query");
                     return ListAnswer("IBillToPayRetList", Root.Elements("BillRet")
-                        .Where(b => Same(S(b, "VendorRef/FullName"), Name(payee)) && D(b, "OpenAmount") > 0.005)
+                        .Where(b => Same(Text(b, "VendorRef/FullName"), Name(payee)) && Number(b, "OpenAmount") > 0.005)
                         .Select(b => new XElement("BillToPayRet", new XElement("ORBillToPayRet", new XElement("BillToPay",
                             b.Element("TxnID"), new XElement("TxnType", "Bill"), b.Element("APAccountRef"), b.Element("TxnDate"),
-                            b.Element("RefNumber"), b.Element("DueDate"), new XElement("AmountDue", S(b, "OpenAmount")))))), x);
+                            b.Element("RefNumber"), b.Element("DueDate"), new XElement("AmountDue", Text(b, "OpenAmount")))))), x);
                 case "BillQuery": return TxnAnswer("BillRet", x);
                 case "CheckQuery": return TxnAnswer("CheckRet", x);
                 case "CreditCardChargeQuery": return TxnAnswer("CreditCardChargeRet", x);
@@ -121,22 +121,22 @@ namespace QBFC8Lib
                     var undeposited = Name(DefaultAccount("OtherCurrentAsset", "Undeposited Funds"));
                     return ListAnswer("IReceivePaymentToDepositRetList", Root.Elements().Where(t =>
                             (t.Name == "ReceivePaymentRet" || t.Name == "SalesReceiptRet") && t.Element("DepositedTxnID") == null
-                            && Same(S(t, "DepositToAccountRef/FullName"), undeposited))
+                            && Same(Text(t, "DepositToAccountRef/FullName"), undeposited))
                         .Select(t => new XElement("ReceivePaymentToDepositRet", t.Element("TxnID"),
                             new XElement("TxnType", t.Name == "SalesReceiptRet" ? "SalesReceipt" : "ReceivePayment"),
-                            t.Element("CustomerRef"), t.Element("TxnDate"), t.Element("RefNumber"), new XElement("Amount", S(t, "TotalAmount")))), x);
+                            t.Element("CustomerRef"), t.Element("TxnDate"), t.Element("RefNumber"), new XElement("Amount", Text(t, "TotalAmount")))), x);
                 case "GeneralDetailReportQuery": return Report(x);
                 case "ClearedStatusMod":
-                    var txn = Txns().FirstOrDefault(t => S(t, "TxnID") == S(x, "TxnID"))
-                        ?? throw new QBError(3120, "Object \"" + S(x, "TxnID") + "\" specified in the request cannot be found.");
-                    Set(txn, "ClearedStatus", S(x, "ClearedStatus") ?? "Cleared");
+                    var txn = Txns().FirstOrDefault(t => Text(t, "TxnID") == Text(x, "TxnID"))
+                        ?? throw new QBError(3120, "Object \"" + Text(x, "TxnID") + "\" specified in the request cannot be found.");
+                    Set(txn, "ClearedStatus", Text(x, "ClearedStatus") ?? "Cleared");
                     Touch(txn);
                     return null;
                 case "VendorMod":
-                    var v = Root.Elements("VendorRet").FirstOrDefault(e => S(e, "ListID") == S(x, "ListID"))
-                        ?? throw new QBError(3120, "Object \"" + S(x, "ListID") + "\" specified in the request cannot be found.");
-                    if (S(v, "EditSequence") != S(x, "EditSequence"))
-                        throw new QBError(3200, "The provided edit sequence \"" + S(x, "EditSequence") + "\" is out-of-date.");
+                    var v = Root.Elements("VendorRet").FirstOrDefault(e => Text(e, "ListID") == Text(x, "ListID"))
+                        ?? throw new QBError(3120, "Object \"" + Text(x, "ListID") + "\" specified in the request cannot be found.");
+                    if (Text(v, "EditSequence") != Text(x, "EditSequence"))
+                        throw new QBError(3200, "The provided edit sequence \"" + Text(x, "EditSequence") + "\" is out-of-date.");
                     var mod = new XElement("VendorRet", x.Elements().Where(e => e.Name != "ListID" && e.Name != "EditSequence"));
                     Resolve(mod, "Vendor");
                     foreach (var e in mod.Elements())
@@ -146,7 +146,7 @@ namespace QBFC8Lib
                         else if (!e.HasElements) old.Value = e.Value;
                         else foreach (var c in e.Elements()) Set(old, c.Name.LocalName, c.Value);
                     }
-                    if (mod.Element("Name") != null) Set(v, "FullName", S(v, "Name"));
+                    if (mod.Element("Name") != null) Set(v, "FullName", Text(v, "Name"));
                     Touch(v);
                     return QBNode.Load(typeof(IVendorRet), v);
                 default:
@@ -160,16 +160,16 @@ namespace QBFC8Lib
 
         private IEnumerable<XElement> Filter(IEnumerable<XElement> src, XElement q, bool sort = true)
         {
-            var active = S(q, ".//ActiveStatus") ?? "ActiveOnly";
-            var from = S(q, ".//FromName"); var to = S(q, ".//ToName");
+            var active = Text(q, ".//ActiveStatus") ?? "ActiveOnly";
+            var from = Text(q, ".//FromName"); var to = Text(q, ".//ToName");
             var fromMod = Date(q, ".//FromModifiedDate"); var toMod = Date(q, ".//ToModifiedDate");
-            var r = src.Where(e => active == "All" || (S(e, "IsActive") != "false") == (active == "ActiveOnly"))
+            var r = src.Where(e => active == "All" || (Text(e, "IsActive") != "false") == (active == "ActiveOnly"))
                 .Where(e => from == null || string.Compare(Name(e), from, StringComparison.OrdinalIgnoreCase) >= 0)
                 .Where(e => to == null || string.Compare(Name(e), to, StringComparison.OrdinalIgnoreCase) <= 0)
                 .Where(e => fromMod == null || (Date(e, "TimeModified") ?? DateTime.MinValue) >= fromMod)
                 .Where(e => toMod == null || (Date(e, "TimeModified") ?? DateTime.MinValue) <= toMod);
             if (sort) r = r.OrderBy(Name, StringComparer.OrdinalIgnoreCase);
-            var max = S(q, ".//MaxReturned");
+            var max = Text(q, ".//MaxReturned");
             return max == null ? r : r.Take(int.Parse(max, Inv));
         }
 
@@ -178,17 +178,17 @@ namespace QBFC8Lib
         {
             var incl = q.Elements("IncludeRetElement").Select(e => e.Value).ToList();
             var owners = q.Elements("OwnerID").Select(e => e.Value).ToList();
-            var list = (QBListBase)Activator.CreateInstance(T(listType));
+            var list = (QBListBase)Activator.CreateInstance(QbfcType(listType));
             foreach (var e in found)
             {
                 var c = new XElement(e);
                 if (incl.Count > 0) c.Elements().Where(k => !incl.Contains(k.Name.LocalName) && k.Name != "DataExtRet").Remove();
-                c.Elements("DataExtRet").Where(d => !owners.Contains(S(d, "OwnerID") ?? "0")).Remove();
+                c.Elements("DataExtRet").Where(d => !owners.Contains(Text(d, "OwnerID") ?? "0")).Remove();
                 list.AddLoaded(c);
                 fix?.Invoke((QBNode)list.Items[list.Items.Count - 1], c);
             }
             if (list.Items.Count == 0) throw NoMatch();
-            list.R = true;
+            list.IsReturned = true;
             return list;
         }
 
@@ -218,35 +218,35 @@ namespace QBFC8Lib
         {
             var k = Kinds[t.Name.LocalName];
             var ps = new List<(string, double, string, string)>();
-            string who = S(t, "PayeeEntityRef/FullName") ?? S(t, "VendorRef/FullName") ?? S(t, "CustomerRef/FullName");
-            if (k.main != null) ps.Add((S(t, k.main + "/FullName"), k.sign * D(t, k.total), S(t, "Memo"), who));
-            if (k.other != null) ps.Add((S(t, k.other + "/FullName"), -k.sign * D(t, k.total), S(t, "Memo"), who));
+            string who = Text(t, "PayeeEntityRef/FullName") ?? Text(t, "VendorRef/FullName") ?? Text(t, "CustomerRef/FullName");
+            if (k.main != null) ps.Add((Text(t, k.main + "/FullName"), k.sign * Number(t, k.total), Text(t, "Memo"), who));
+            if (k.other != null) ps.Add((Text(t, k.other + "/FullName"), -k.sign * Number(t, k.total), Text(t, "Memo"), who));
             foreach (var l in t.Elements().Where(e => k.lines.Split(' ').Contains(e.Name.LocalName)))
             {
                 int sign = l.Name == "JournalDebitLine" ? 1 : l.Name == "JournalCreditLine" ? -1 : -k.sign;
-                ps.Add((LineAccount(l), sign * D(l, "Amount"), S(l, "Memo") ?? S(t, "Memo"), S(l, "EntityRef/FullName") ?? who));
+                ps.Add((LineAccount(l), sign * Number(l, "Amount"), Text(l, "Memo") ?? Text(t, "Memo"), Text(l, "EntityRef/FullName") ?? who));
             }
             return ps;
         }
 
         private string LineAccount(XElement l) =>
-            S(l, "AccountRef/FullName") ?? S(l, "OverrideItemAccountRef/FullName")
-            ?? S(Items().FirstOrDefault(i => Same(Name(i), S(l, "ItemRef/FullName"))), "AccountRef/FullName");
+            Text(l, "AccountRef/FullName") ?? Text(l, "OverrideItemAccountRef/FullName")
+            ?? Text(Items().FirstOrDefault(i => Same(Name(i), Text(l, "ItemRef/FullName"))), "AccountRef/FullName");
 
         private object TxnAnswer(string ret, XElement q)
         {
             var from = Date(q, ".//FromTxnDate"); var to = Date(q, ".//ToTxnDate");
             var ents = q.Descendants("EntityFilter").Descendants("FullName").Select(e => Name(Find("Entity", e.Value, "query"))).ToList();
-            var withKids = S(q, ".//FullNameWithChildren");
+            var withKids = Text(q, ".//FullNameWithChildren");
             if (withKids != null) withKids = Name(Find("Entity", withKids, "query"));
             var accts = q.Descendants("AccountFilter").Descendants("FullName").Select(e => Name(Find("Account", e.Value, "query"))).ToList();
             var refs = q.Descendants("RefNumber").Where(e => e.Parent.Name != "RefNumberFilter").Select(e => e.Value).ToList();
-            var match = S(q, ".//RefNumberFilter/MatchCriterion"); var refPart = S(q, ".//RefNumberFilter/RefNumber");
-            var paid = S(q, ".//PaidStatus") ?? "All";
-            bool lines = S(q, "IncludeLineItems") == "true";
+            var match = Text(q, ".//RefNumberFilter/MatchCriterion"); var refPart = Text(q, ".//RefNumberFilter/RefNumber");
+            var paid = Text(q, ".//PaidStatus") ?? "All";
+            bool lines = Text(q, "IncludeLineItems") == "true";
             var found = Root.Elements(ret).Where(t =>
             {
-                var d = Date(t, "TxnDate"); var rn = S(t, "RefNumber") ?? "";
+                var d = Date(t, "TxnDate"); var rn = Text(t, "RefNumber") ?? "";
                 var names = Postings(t).Select(p => p.name).Where(n => n != null).ToList();
                 return (from == null || d >= from) && (to == null || d <= to)
                     && (ents.Count == 0 || names.Any(n => ents.Any(e => Same(e, n))))
@@ -254,7 +254,7 @@ namespace QBFC8Lib
                     && (accts.Count == 0 || Postings(t).Any(p => accts.Any(a => Same(a, p.acct))))
                     && (refs.Count == 0 || refs.Contains(rn))
                     && (refPart == null || (match == "StartsWith" ? rn.StartsWith(refPart) : match == "EndsWith" ? rn.EndsWith(refPart) : rn.Contains(refPart)))
-                    && (paid == "All" || (S(t, "IsPaid") == "true") == (paid == "PaidOnly"));
+                    && (paid == "All" || (Text(t, "IsPaid") == "true") == (paid == "PaidOnly"));
             }).OrderBy(t => Date(t, "TxnDate")).Select(t =>
             {
                 var c = View(t);
@@ -269,7 +269,7 @@ namespace QBFC8Lib
         {
             var c = new XElement(t);
             if (t.Name != "DepositRet") return c;
-            c.Add(new XElement("AccountRef", t.Element("DepositToAccountRef")?.Elements()), new XElement("Amount", S(t, "DepositTotal")));
+            c.Add(new XElement("AccountRef", t.Element("DepositToAccountRef")?.Elements()), new XElement("Amount", Text(t, "DepositTotal")));
             var payer = t.Elements("DepositLineRet").Select(l => l.Element("EntityRef")).FirstOrDefault(e => e != null);
             if (payer != null) c.Add(new XElement("PayeeEntityRef", payer.Elements()));
             foreach (var l in t.Elements("DepositLineRet"))
@@ -307,12 +307,12 @@ namespace QBFC8Lib
                     var acct = accts.FirstOrDefault(a => Same(Name(a), p.acct));
                     if (acct == null) continue;
                     var others = ps.Select(o => o.acct).Where(o => o != null && !Same(o, p.acct)).Distinct().ToList();
-                    var cleared = S(t, "ClearedStatus");
-                    bool credit = new[] { "CreditCard", "AccountsPayable", "OtherCurrentLiability", "LongTermLiability", "Equity", "Income", "OtherIncome" }.Contains(S(acct, "AccountType"));
-                    string[] v = { Kinds[t.Name.LocalName].type, S(t, "TxnDate"), S(t, "RefNumber"), p.name, p.memo,
+                    var cleared = Text(t, "ClearedStatus");
+                    bool credit = new[] { "CreditCard", "AccountsPayable", "OtherCurrentLiability", "LongTermLiability", "Equity", "Income", "OtherIncome" }.Contains(Text(acct, "AccountType"));
+                    string[] v = { Kinds[t.Name.LocalName].type, Text(t, "TxnDate"), Text(t, "RefNumber"), p.name, p.memo,
                         cleared == "Cleared" ? "\u221A" : cleared == "Reconciled" ? "R" : cleared == "Pending" ? "*" : "",
                         others.Count == 1 ? others[0] : others.Count > 1 ? "-SPLIT-" : "",
-                        ((credit ? -1 : 1) * p.amt).ToString("0.00", Inv), S(t, "TxnID") };
+                        ((credit ? -1 : 1) * p.amt).ToString("0.00", Inv), Text(t, "TxnID") };
                     var row = new XElement("DataRow", new XElement("RowData", new XElement("rowType", "account"), new XElement("value", Name(acct))));
                     for (int i = 0; i < cols.Count; i++)
                         if (!string.IsNullOrEmpty(v[cols[i]])) row.Add(new XElement("ColData", new XElement("colID", i + 1), new XElement("value", v[cols[i]])));
@@ -334,7 +334,7 @@ namespace QBFC8Lib
             r.AddFirst(new XElement(isList ? "ListID" : "TxnID", NewId(isList)), new XElement("TimeCreated", Now()), new XElement("TimeModified", Now()), new XElement("EditSequence", Stamp()));
             if (!isList && r.Element("TxnDate") == null) r.Add(new XElement("TxnDate", DateTime.Today.ToString("yyyy-MM-dd")));
             Resolve(r, label);
-            var k = Kinds.TryGetValue(r.Name.LocalName, out var kk) ? kk : default;
+            Kinds.TryGetValue(r.Name.LocalName, out var k);
             if (k.main != null && k.other == null && r.Element(k.main) == null && what != "SalesReceipt")
             {
                 string dflt = k.main == "APAccountRef" ? "AccountsPayable" : k.main == "ARAccountRef" ? "AccountsReceivable" : null;
@@ -351,13 +351,13 @@ namespace QBFC8Lib
                     foreach (var l in r.Elements("DepositLineRet").Where(l => l.Element("PaymentTxnID") != null))
                     {
                         var pay = Root.Elements().FirstOrDefault(t => (t.Name == "ReceivePaymentRet" || t.Name == "SalesReceiptRet")
-                            && S(t, "TxnID") == S(l, "PaymentTxnID") && t.Element("DepositedTxnID") == null)
-                            ?? throw new QBError(3120, "Object \"" + S(l, "PaymentTxnID") + "\" specified in the request cannot be found.");
-                        Set(l, "Amount", S(pay, "TotalAmount"));
+                            && Text(t, "TxnID") == Text(l, "PaymentTxnID") && t.Element("DepositedTxnID") == null)
+                            ?? throw new QBError(3120, "Object \"" + Text(l, "PaymentTxnID") + "\" specified in the request cannot be found.");
+                        Set(l, "Amount", Text(pay, "TotalAmount"));
                         l.Add(new XElement("EntityRef", pay.Element("CustomerRef")?.Elements()), new XElement("AccountRef", pay.Element("DepositToAccountRef")?.Elements()));
-                        pay.Add(new XElement("DepositedTxnID", S(r, "TxnID")));
+                        pay.Add(new XElement("DepositedTxnID", Text(r, "TxnID")));
                     }
-                    Set(r, "DepositTotal", Amt(r.Elements("DepositLineRet").Sum(l => D(l, "Amount"))));
+                    Set(r, "DepositTotal", Amt(r.Elements("DepositLineRet").Sum(l => Number(l, "Amount"))));
                     Set(r, "ClearedStatus", "NotCleared"); break;
                 case "BillPaymentCheck": case "BillPaymentCreditCard":
                     if (r.Element("PayeeEntityRef") == null) throw Required(label, "PayeeEntityRef");
@@ -369,44 +369,44 @@ namespace QBFC8Lib
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
                     if (r.Element("ARAccountRef") == null) r.Add(Ref("ARAccountRef", DefaultAccount("AccountsReceivable", null)));
                     if (r.Element("DepositToAccountRef") == null) r.Add(Ref("DepositToAccountRef", DefaultAccount("OtherCurrentAsset", "Undeposited Funds")));
-                    Set(r, "TotalAmount", Amt(D(r, "TotalAmount")));
-                    Set(r, "UnusedPayment", Amt(D(r, "TotalAmount") - Apply(r, "InvoiceRet", "BalanceRemaining", S(r, "IsAutoApply") == "true" ? D(r, "TotalAmount") : (double?)null)));
+                    Set(r, "TotalAmount", Amt(Number(r, "TotalAmount")));
+                    Set(r, "UnusedPayment", Amt(Number(r, "TotalAmount") - Apply(r, "InvoiceRet", "BalanceRemaining", Text(r, "IsAutoApply") == "true" ? Number(r, "TotalAmount") : (double?)null)));
                     Set(r, "ClearedStatus", "NotCleared"); break;
                 case "Invoice":
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
-                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
-                    Set(r, "AppliedAmount", "0.00"); Set(r, "BalanceRemaining", S(r, "Subtotal")); Set(r, "IsPaid", "false"); break;
+                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", Text(r, "TxnDate")));
+                    Set(r, "AppliedAmount", "0.00"); Set(r, "BalanceRemaining", Text(r, "Subtotal")); Set(r, "IsPaid", "false"); break;
                 case "SalesReceipt":
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
                     if (r.Element("DepositToAccountRef") == null) r.Add(Ref("DepositToAccountRef", DefaultAccount("OtherCurrentAsset", "Undeposited Funds")));
-                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
+                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", Text(r, "TxnDate")));
                     break;
                 case "CreditMemo":
                     if (r.Element("CustomerRef") == null) throw Required(label, "CustomerRef");
-                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
-                    Set(r, "CreditRemaining", S(r, "TotalAmount")); break;
+                    if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", Text(r, "TxnDate")));
+                    Set(r, "CreditRemaining", Text(r, "TotalAmount")); break;
                 case "Bill": case "VendorCredit":
                     if (r.Element("VendorRef") == null) throw Required(label, "VendorRef");
                     if (what == "Bill")
                     {
-                        if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", S(r, "TxnDate")));
-                        Set(r, "OpenAmount", S(r, "AmountDue")); Set(r, "IsPaid", D(r, "AmountDue") > 0.005 ? "false" : "true");
+                        if (r.Element("DueDate") == null) r.Add(new XElement("DueDate", Text(r, "TxnDate")));
+                        Set(r, "OpenAmount", Text(r, "AmountDue")); Set(r, "IsPaid", Number(r, "AmountDue") > 0.005 ? "false" : "true");
                     }
                     break;
                 case "JournalEntry":
-                    var dr = r.Elements("JournalDebitLine").Sum(l => D(l, "Amount")); var cr = r.Elements("JournalCreditLine").Sum(l => D(l, "Amount"));
+                    var dr = r.Elements("JournalDebitLine").Sum(l => Number(l, "Amount")); var cr = r.Elements("JournalCreditLine").Sum(l => Number(l, "Amount"));
                     if (!r.Elements().Any(e => e.Name.LocalName.StartsWith("Journal"))) throw Required(label, "JournalDebitLine");
                     if (Math.Abs(dr - cr) > 0.005)
                         throw new QBError(3180, "There was an error when saving a General Journal transaction.  QuickBooks error message: The transaction is not in balance.  Make sure the amounts in the debit column equal the amounts in the credit column.");
                     break;
                 case "Customer": case "Vendor":
-                    var name = S(r, "Name");
+                    var name = Text(r, "Name");
                     if (string.IsNullOrEmpty(name)) throw Required(label, "Name");
                     if (name.Length > 41) throw new QBError(3070, "The string \"" + name + "\" in the field \"Name\" is too long.");
                     var parent = r.Element("ParentRef");
-                    var full = parent == null ? name : S(parent, "FullName") + ":" + name;
+                    var full = parent == null ? name : Text(parent, "FullName") + ":" + name;
                     if (Find("Entity", full, null) != null) throw new QBError(3100, "The name \"" + full + "\" of the list element is already in use.");
-                    var level = parent == null ? 0 : (int)D(Find("Customer", S(parent, "FullName"), label), "Sublevel") + 1;
+                    var level = parent == null ? 0 : (int)Number(Find("Customer", Text(parent, "FullName"), label), "Sublevel") + 1;
                     r.Element("Name").AddAfterSelf(new XElement("FullName", full), new XElement("IsActive", "true"), new XElement("Sublevel", level));
                     if (what == "Customer") r.Add(new XElement("Balance", "0.00"), new XElement("TotalBalance", "0.00"));
                     break;
@@ -414,7 +414,7 @@ namespace QBFC8Lib
                     throw new QBError(3000, "The request " + what + "Add is not supported by this company file.");
             }
             Root.Add(r);
-            var t = T("I" + what + "Ret");
+            var t = QbfcType("I" + what + "Ret");
             return t == null ? null : QBNode.Load(t, View(r));
         }
 
@@ -422,29 +422,29 @@ namespace QBFC8Lib
         private double Apply(XElement pay, string kind, string open, double? autoAmount)
         {
             double total = 0;
-            var entity = S(pay, "PayeeEntityRef/FullName") ?? S(pay, "CustomerRef/FullName");
-            var list = pay.Elements("AppliedToTxnRet").Select(a => (a, Root.Elements(kind).FirstOrDefault(t => S(t, "TxnID") == S(a, "TxnID")))).ToList();
+            var entity = Text(pay, "PayeeEntityRef/FullName") ?? Text(pay, "CustomerRef/FullName");
+            var list = pay.Elements("AppliedToTxnRet").Select(a => (a, Root.Elements(kind).FirstOrDefault(t => Text(t, "TxnID") == Text(a, "TxnID")))).ToList();
             foreach (var (a, t) in list)
-                if (t == null || D(t, open) <= 0.005)
-                    throw new QBError(3120, "Object \"" + S(a, "TxnID") + "\" specified in the request cannot be found.");
+                if (t == null || Number(t, open) <= 0.005)
+                    throw new QBError(3120, "Object \"" + Text(a, "TxnID") + "\" specified in the request cannot be found.");
             if (list.Count == 0 && autoAmount != null)
-                foreach (var t in Root.Elements(kind).Where(t => Same(S(t, "CustomerRef/FullName") ?? S(t, "VendorRef/FullName"), entity) && D(t, open) > 0.005).OrderBy(t => Date(t, "TxnDate")))
+                foreach (var t in Root.Elements(kind).Where(t => Same(Text(t, "CustomerRef/FullName") ?? Text(t, "VendorRef/FullName"), entity) && Number(t, open) > 0.005).OrderBy(t => Date(t, "TxnDate")))
                 {
                     if (autoAmount - total <= 0.005) break;
-                    var a = new XElement("AppliedToTxnRet", t.Element("TxnID"), new XElement("PaymentAmount", Amt(Math.Min(D(t, open), autoAmount.Value - total))));
-                    pay.Add(a); list.Add((a, t)); total += D(a, "PaymentAmount");
+                    var a = new XElement("AppliedToTxnRet", t.Element("TxnID"), new XElement("PaymentAmount", Amt(Math.Min(Number(t, open), autoAmount.Value - total))));
+                    pay.Add(a); list.Add((a, t)); total += Number(a, "PaymentAmount");
                 }
             else
                 foreach (var (a, t) in list)
                 {
-                    if (a.Element("PaymentAmount") == null) a.Add(new XElement("PaymentAmount", S(t, open)));
-                    total += D(a, "PaymentAmount");
+                    if (a.Element("PaymentAmount") == null) a.Add(new XElement("PaymentAmount", Text(t, open)));
+                    total += Number(a, "PaymentAmount");
                 }
             foreach (var (a, t) in list)
             {
-                Set(t, open, Amt(D(t, open) - D(a, "PaymentAmount")));
-                if (kind == "InvoiceRet") Set(t, "AppliedAmount", Amt(D(t, "AppliedAmount") - D(a, "PaymentAmount")));
-                Set(t, "IsPaid", D(t, open) <= 0.005 ? "true" : "false");
+                Set(t, open, Amt(Number(t, open) - Number(a, "PaymentAmount")));
+                if (kind == "InvoiceRet") Set(t, "AppliedAmount", Amt(Number(t, "AppliedAmount") - Number(a, "PaymentAmount")));
+                Set(t, "IsPaid", Number(t, open) <= 0.005 ? "true" : "false");
                 a.Add(new XElement("TxnType", kind == "BillRet" ? "Bill" : "Invoice"));
                 Touch(t);
             }
@@ -455,10 +455,10 @@ namespace QBFC8Lib
         {
             if (l.Element("Amount") == null && l.Element("Quantity") != null)
             {
-                var price = D(Items().FirstOrDefault(i => Same(Name(i), S(l, "ItemRef/FullName"))), "SalesPrice");
-                l.Add(new XElement("Amount", Amt(price * D(l, "Quantity"))));
+                var price = Number(Items().FirstOrDefault(i => Same(Name(i), Text(l, "ItemRef/FullName"))), "SalesPrice");
+                l.Add(new XElement("Amount", Amt(price * Number(l, "Quantity"))));
             }
-            return D(l, "Amount");
+            return Number(l, "Amount");
         }
 
         private static IEnumerable<XElement> Flatten(IEnumerable<XElement> src)
@@ -488,7 +488,7 @@ namespace QBFC8Lib
         {
             foreach (var e in r.Descendants().Where(e => RefKinds.ContainsKey(e.Name.LocalName)).ToList())
             {
-                var obj = Find(RefKinds[e.Name.LocalName], S(e, "FullName") ?? "", label);
+                var obj = Find(RefKinds[e.Name.LocalName], Text(e, "FullName") ?? "", label);
                 e.ReplaceWith(Ref(e.Name.LocalName, obj));
             }
         }
@@ -511,11 +511,11 @@ namespace QBFC8Lib
         }
 
         private XElement DefaultAccount(string type, string name) =>
-            Root.Elements("AccountRet").FirstOrDefault(a => S(a, "AccountType") == type && (name == null || Same(Name(a), name)))
+            Root.Elements("AccountRet").FirstOrDefault(a => Text(a, "AccountType") == type && (name == null || Same(Name(a), name)))
             ?? throw new QBError(3140, "There is an invalid reference to QuickBooks Account \"" + (name ?? type) + "\".  QuickBooks error message: Invalid argument.  The specified record does not exist in the list.");
 
         private static XElement Ref(string refName, XElement obj) =>
-            new XElement(refName, new XElement("ListID", S(obj, "ListID")), new XElement("FullName", Name(obj)));
+            new XElement(refName, new XElement("ListID", Text(obj, "ListID")), new XElement("FullName", Name(obj)));
 
         // ---------------- helpers ----------------
         private static string Label(string kind)
@@ -543,21 +543,21 @@ namespace QBFC8Lib
         private static QBError Required(string label, string field) =>
             new QBError(3180, "There was an error when saving a " + label + ".  QuickBooks error message: The field \"" + field + "\" is required.");
 
-        internal static string Name(XElement e) => S(e, "FullName") ?? S(e, "Name");
+        internal static string Name(XElement e) => Text(e, "FullName") ?? Text(e, "Name");
         private static bool Same(string a, string b) => a != null && b != null && string.Equals(a.Trim(), b.Trim(), StringComparison.OrdinalIgnoreCase);
-        private static string S(XElement e, string path)
+        private static string Text(XElement e, string path)
         {
             if (e == null) return null;
             if (path.StartsWith(".//"))
             {
                 var parts = path.Substring(3).Split(new[] { '/' }, 2);
-                return e.Descendants(parts[0]).Select(d => parts.Length > 1 ? S(d, parts[1]) : d.Value).FirstOrDefault(v => v != null);
+                return e.Descendants(parts[0]).Select(d => parts.Length > 1 ? Text(d, parts[1]) : d.Value).FirstOrDefault(v => v != null);
             }
             foreach (var p in path.Split('/')) { e = e.Element(p); if (e == null) return null; }
             return e.Value;
         }
-        private static double D(XElement e, string path) => double.TryParse(S(e, path), NumberStyles.Float, Inv, out var d) ? d : 0;
-        private static DateTime? Date(XElement e, string path) => DateTime.TryParse(S(e, path), Inv, DateTimeStyles.None, out var d) ? d.Date : (DateTime?)null;
+        private static double Number(XElement e, string path) => double.TryParse(Text(e, path), NumberStyles.Float, Inv, out var d) ? d : 0;
+        private static DateTime? Date(XElement e, string path) => DateTime.TryParse(Text(e, path), Inv, DateTimeStyles.None, out var d) ? d.Date : (DateTime?)null;
         private static string Amt(double d) => Math.Round(d, 2).ToString("0.00", Inv);
         private static void Set(XElement e, string name, string value) { var c = e.Element(name); if (c == null) e.Add(new XElement(name, value)); else c.Value = value; }
         private static string Now() => DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss", Inv);
@@ -571,6 +571,6 @@ namespace QBFC8Lib
             return (list ? n.ToString("X8") : n.ToString("X")) + "-" + Stamp();
         }
 
-        private static Type T(string name) => typeof(Company).Assembly.GetType(typeof(Company).Namespace + "." + name);
+        private static Type QbfcType(string name) => typeof(Company).Assembly.GetType(typeof(Company).Namespace + "." + name);
     }
 }
