@@ -210,7 +210,7 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>A designer band replaces the band made from the data, then the data's fields are merged in.</summary>
         public int Add(UltraGridBand band)
         {
-            if (_autoBand) { _bands.Clear(); _autoBand = false; }
+            ClearAuto();
             Attach(band);
             if (_bands.Count == 1)
             {
@@ -516,7 +516,7 @@ namespace Infragistics.Win.UltraWinGrid
         private int _i;
         internal FormulaReader(string s, UltraGridRow row) { _s = s; _row = row; }
 
-        internal object Read() { var v = Expr(); return v; }
+        internal object Read() { return Expr(); }
 
         private void Skip() { while (_i < _s.Length && char.IsWhiteSpace(_s[_i])) _i++; }
         private void Expect(char c) { Skip(); if (_i >= _s.Length || _s[_i] != c) throw new FormatException("Formula: '" + c + "' expected in " + _s); _i++; }

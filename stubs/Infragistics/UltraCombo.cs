@@ -233,7 +233,7 @@ namespace Infragistics.Win.UltraWinGrid
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             base.OnSelectedIndexChanged(e);
-            if (!_filling) Check();
+            Check();
         }
 
         // Raises RowSelected when the selected data row has changed.

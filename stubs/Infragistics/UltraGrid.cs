@@ -272,7 +272,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal SelectedRowsCollection(UltraGrid grid)
         {
             int n = grid.Rows.Count;
-            _rows = ((DataGridView)grid).SelectedRows.Cast<DataGridViewRow>()
+            _rows = grid.SelectedRows.Cast<DataGridViewRow>()
                 .Where(r => !r.IsNewRow && r.Index < n).OrderBy(r => r.Index)
                 .Select(r => grid.Rows[r.Index]).ToList();
         }
