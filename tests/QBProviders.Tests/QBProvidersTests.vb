@@ -134,7 +134,7 @@ Public Class QBProvidersTests
         End Try
     End Sub
 
-    ''' <summary>002 sends Cleared and Pending; QBClass8 sends Pending as QuickBooks' pending, QBClass5 as not cleared.</summary>
+    ''' <summary>eZAccountImport sends Cleared and Pending; QBClass8 sends Pending as QuickBooks' pending, QBClass5 as not cleared.</summary>
     <Theory, InlineData("2006", "NotCleared"), InlineData("2009", "Pending")>
     Public Sub SetsTheClearedStatusAsTheProviderMapsIt(year As String, pendingSentAs As String)
         Dim p = Open(year)
