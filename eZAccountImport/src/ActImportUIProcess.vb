@@ -587,7 +587,7 @@ Module ActImportUIProcess
 
                 GImportProvider.ReadBankData(iQBAcctName, iFileName, csvexcelfileformat)
             Else
-                GImportProvider.ReadData(iQBAcctName, iFileName, 1, CurrentSettings.QIFFormat, csvexcelfileformat, My.Settings.DeDup)
+                GImportProvider.ReadData(iQBAcctName, iFileName, CommonStructs.ImportType.Bank, CurrentSettings.QIFFormat, csvexcelfileformat, My.Settings.DeDup)
             End If
 
             oImportTransactions = GImportProvider.GetBankTran_TB

@@ -28,13 +28,13 @@ Public Class BankAccountTests
         Return {r.TranDate, r.Amount, r.TranType, r.RefNo, r.Payee, r.Account, r.Memo, r.BankAcct}
     End Function
 
-    ' The importer's path: New, its settings, then ReadData with type 1 and the stored format "0".
+    ' The importer's path: New, its settings, then ReadData with type Bank and the stored format "0".
     <Fact>
     Public Sub ReadData_BankQif()
         Dim b As New BankAccountTransactions
         b.UseAccount = True
         b.UsePayee = True
-        b.ReadData("Checking", Path.Combine(Samples, "Checking.qif"), 1, "0", "", False)
+        b.ReadData("Checking", Path.Combine(Samples, "Checking.qif"), CommonStructs.ImportType.Bank, "0", "", False)
         Dim t As BankTransactionsDataTable = b.GetBankTran_TB
         Assert.Equal(2, t.Count)
         Assert.Equal(New Object() {#1/15/2024#, -45D, "Check", "1001", "City Water", "Utilities", "January bill", "Checking"}, Fields(t(0)))
@@ -45,7 +45,7 @@ Public Class BankAccountTests
     <Fact>
     Public Sub ReadData_WithoutUsePayeeAndAccount_KeepsPayeeInNameOnly()
         Dim b As New BankAccountTransactions With {.UsePayee = False, .UseAccount = False}
-        b.ReadData("Checking", Path.Combine(Samples, "Checking.qif"), 1, "0", "", False)
+        b.ReadData("Checking", Path.Combine(Samples, "Checking.qif"), CommonStructs.ImportType.Bank, "0", "", False)
         Dim r As BankTransactionsRow = b.GetBankTran_TB(0)
         Assert.Equal(New String() {"City Water", "", ""}, {r.Name, r.Payee, r.Account})
     End Sub
@@ -67,7 +67,7 @@ Public Class BankAccountTests
     <InlineData("SouthAfrica", "02.03.2024")>
     Public Sub ReadData_DateFormats(format As String, text As String)
         Dim b As New BankAccountTransactions
-        b.ReadData("Checking", WriteFile("a.qif", "!Type:Bank" & vbLf & "D" & text & vbLf & "T-1.00" & vbLf & "^" & vbLf), 1, format, "", False)
+        b.ReadData("Checking", WriteFile("a.qif", "!Type:Bank" & vbLf & "D" & text & vbLf & "T-1.00" & vbLf & "^" & vbLf), CommonStructs.ImportType.Bank, format, "", False)
         Assert.Equal(#3/2/2024#, b.GetStartDate)
     End Sub
 
@@ -76,20 +76,20 @@ Public Class BankAccountTests
         Dim tran As String = "<STMTTRN><TRNTYPE>DEBIT<DTPOSTED>20240105<TRNAMT>-5.00<FITID>X1<NAME>Shop</STMTTRN>"
         Dim f As String = WriteFile("a.qfx", "<OFX><BANKTRANLIST>" & tran & tran & "</BANKTRANLIST></OFX>")
         Dim b As New BankAccountTransactions
-        b.ReadData("Checking", f, 1, "0", "", True)
+        b.ReadData("Checking", f, CommonStructs.ImportType.Bank, "0", "", True)
         Assert.Equal(1, b.GetCount)
-        b.ReadData("Checking", f, 1, "0", "", False)
+        b.ReadData("Checking", f, CommonStructs.ImportType.Bank, "0", "", False)
         Assert.Equal(2, b.GetCount)
     End Sub
 
     <Fact>
     Public Sub ReadData_EmptyFileThrows()
-        Assert.Throws(Of BankAcctCommon.EmptyFileException)(Sub() Call New BankAccountTransactions().ReadData("Checking", WriteFile("e.qif", "!Type:Bank" & vbLf), 1, "0", "", False))
+        Assert.Throws(Of BankAcctCommon.EmptyFileException)(Sub() Call New BankAccountTransactions().ReadData("Checking", WriteFile("e.qif", "!Type:Bank" & vbLf), CommonStructs.ImportType.Bank, "0", "", False))
     End Sub
 
     <Fact>
     Public Sub ReadData_UnreadableDateThrows()
-        Assert.Throws(Of FormatException)(Sub() Call New BankAccountTransactions().ReadData("Checking", WriteFile("d.qif", "D31/31/2024" & vbLf & "T1" & vbLf & "^"), 1, "0", "", False))
+        Assert.Throws(Of FormatException)(Sub() Call New BankAccountTransactions().ReadData("Checking", WriteFile("d.qif", "D31/31/2024" & vbLf & "T1" & vbLf & "^"), CommonStructs.ImportType.Bank, "0", "", False))
     End Sub
 
     <Fact>
