@@ -63,7 +63,7 @@ Public Class ImportWindowTests
     End Function
 
     Private Function Row(ByVal amount As Decimal) As Infragistics.Win.UltraWinGrid.UltraGridRow
-        Return _Window.ugImportTransactions.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) CDec(r.Cells("Amount").Value) = amount)
+        Return _Window.ugImportTransactions.Rows.First(Function(r) CDec(r.Cells("Amount").Value) = amount)
     End Function
 
     ''' <summary>Clicks the row with the amount in the import grid, as the user does before a menu.</summary>
@@ -97,20 +97,20 @@ Public Class ImportWindowTests
 
     <Fact>
     Public Sub Import_PostsTheTickedRows_AndAQuickBooksErrorIsReported()
-        Dim w As fmAcctImport = OpenStatement()
+        Dim fm As fmAcctImport = OpenStatement()
         For Each amount As Decimal In {-1500D, -180D}
             Row(amount).Cells("Import").Value = False
         Next
         ' The file gives no account; the user picks one for the check and none for the deposit.
         Row(-42D).Cells("Account").Value = "Office Supplies"
         Using watcher As New FormWatcher()
-            w.btnAddtoQB.PerformClick()
+            fm.btnAddtoQB.PerformClick()
             Assert.Contains(watcher.Seen, Function(s) s.EndsWith(": QuickBooks Error"))
         End Using
         Assert.Equal("Imported", Row(-42D).Cells("Status").Value)
         Assert.Equal("Unmatched", Row(600D).Cells("Status").Value)
         Assert.NotEqual("", Row(600D).Cells("Message").Value)
-        Assert.Equal("1", w.ImportNbrLbl.Text)
+        Assert.Equal("1", fm.ImportNbrLbl.Text)
         Assert.Contains(QBChecking().Rows.Cast(Of DataRow), Function(r) r("RefNo").ToString() = "1010" AndAlso CDec(r("Amount")) = -42D)
         Assert.Contains("Import Transaction", File.ReadAllText(Path.Combine(_Dir, "AuditLog.log")))
     End Sub
@@ -145,7 +145,7 @@ Public Class ImportWindowTests
     Public Sub ManualMatch_ThenClear()
         Dim fm As fmAcctImport = OpenStatement()
         ClickRow(-1500D)
-        fm.ugQBData.ActiveRow = fm.ugQBData.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) r.Cells("RefNo").Value.ToString() = "1001")
+        fm.ugQBData.ActiveRow = fm.ugQBData.Rows.First(Function(r) r.Cells("RefNo").Value.ToString() = "1001")
         fm.tsmiSetMatch.PerformClick()
         Assert.Equal("Matched", Row(-1500D).Cells("Status").Value)
         Assert.Equal("3", fm.MatchedNbrLbl.Text)
@@ -162,7 +162,7 @@ Public Class ImportWindowTests
         Assert.Equal("Multi-Matched", Row(-1500D).Cells("Status").Value)
         Assert.Equal("3", fm.MatchedNbrLbl.Text)
         ClickRow(-1500D)
-        fm.ugQBData.ActiveRow = fm.ugQBData.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().First(Function(r) r.Cells("RefNo").Value.ToString() = "1001")
+        fm.ugQBData.ActiveRow = fm.ugQBData.Rows.First(Function(r) r.Cells("RefNo").Value.ToString() = "1001")
         fm.tsmiSetMatch.PerformClick()
         Assert.Equal("Matched", Row(-1500D).Cells("Status").Value)
         Assert.Equal("3", fm.MatchedNbrLbl.Text)
