@@ -271,15 +271,15 @@ Module ActImportUIProcess
                 If StartUp.GQBCompaniesFile.Rows.Count > 0 Then
                     ' multiple QB add to file
                     Using QBinput As New QBClass5.AddModQBFile
-                    QBinput.ShowDialog()
-                    If QBinput.DialogResult = Windows.Forms.DialogResult.Cancel Then
-                        Return False
-                    Else
-                        ' add new line to settings file
-                        Dim conntkt As String = "", installid As String = ""
-                        QBinput.GetData(newrow.CompanyName, newrow.Description, newrow.FullFileName, newrow.Version, newrow.Year, conntkt, installid)
-                        newrow.Country = StartUp._AcctingSoftwareCountry
-                    End If
+                        QBinput.ShowDialog()
+                        If QBinput.DialogResult = Windows.Forms.DialogResult.Cancel Then
+                            Return False
+                        Else
+                            ' add new line to settings file
+                            Dim conntkt As String = "", installid As String = ""
+                            QBinput.GetData(newrow.CompanyName, newrow.Description, newrow.FullFileName, newrow.Version, newrow.Year, conntkt, installid)
+                            newrow.Country = StartUp._AcctingSoftwareCountry
+                        End If
                     End Using
                 Else
                     ' first QB record
@@ -770,15 +770,15 @@ Module ActImportUIProcess
     ''' <summary>
     ''' Apply matching templates to payee, account, class, and customer
     ''' </summary>
-    ''' <param name="oBankAcctList"></param>
+    ''' <param name="transactions"></param>
     ''' <remarks></remarks>
-    Public Sub MatchSavedTransactions(ByRef oBankAcctList As CommonTables.BankTransactionsDataTable)
+    Public Sub MatchSavedTransactions(ByRef transactions As CommonTables.BankTransactionsDataTable)
         Logger.log.Debug("Enter:" & MethodBase.GetCurrentMethod.Name)
         Try
 
 
-            If Not oBankAcctList Is Nothing Or oBankAcctList.Count > 0 Then
-                GDataMapper.MatchTransactions(oBankAcctList, CurrentSettings.DefaultPayee, CurrentSettings.DefaultAccount, _
+            If Not transactions Is Nothing Or transactions.Count > 0 Then
+                GDataMapper.MatchTransactions(transactions, CurrentSettings.DefaultPayee, CurrentSettings.DefaultAccount, _
                              CurrentSettings.DefaultIncAccount, CurrentSettings.DefaultClass, CurrentSettings.ShowClasses)
             End If
 
@@ -1120,7 +1120,7 @@ Module ActImportUIProcess
             ' "Expenses:Office:Supplies" is matched as "Supplies".
             If oBankTran.Account.Contains(":") Then
                 Dim Allwords() As String = oBankTran.Account.Trim.Split(":"c)
-                mycriterai = mycriterai & " AND (Account like '" & FilterSafeString(Allwords(Allwords.Length - 1).ToString) & "')"
+                mycriterai = mycriterai & " AND (Account like '" & FilterSafeString(Allwords(Allwords.Length - 1)) & "')"
             Else
                 mycriterai = mycriterai & " AND (Account like '" & FilterSafeString(oBankTran.Account.Trim) & "')"
             End If
@@ -1667,8 +1667,7 @@ Module ActImportUIProcess
             Select Case payeetype
                 Case TypeofPayee.Customer
                     ' Add the payee
-                    Dim nCreditCardTB As New CustomersDataTable
-                    Dim inRow As CustomersRow = nCreditCardTB.NewCustomersRow
+                    Dim inRow As CustomersRow = New CustomersDataTable().NewCustomersRow
                     inRow.Name = transaction.Payee
                     inRow.FullName = transaction.Payee
                     inRow.BillAddr1 = transaction.Addr1
@@ -1683,8 +1682,7 @@ Module ActImportUIProcess
 
                 Case TypeofPayee.Vendor
 
-                    Dim nCreditCardTB As New VendorsDataTable
-                    Dim inRow As VendorsRow = nCreditCardTB.NewVendorsRow
+                    Dim inRow As VendorsRow = New VendorsDataTable().NewVendorsRow
                     inRow.Name = transaction.Payee
                     inRow.FullName = transaction.Payee
                     inRow.BillAddr1 = transaction.Addr1
@@ -1795,10 +1793,9 @@ Module ActImportUIProcess
             FileContent.Rows.RemoveAt(0)
             FileContent.AcceptChanges()
 
-            Dim SoftVendor As New VendorsDataTable
             ' Full vendor info is loaded so existing vendors supply Name, FullName, ListID and
             ' EditSequence for the update below.
-            SoftVendor = GAcctSoftProvider.GetVendorsWithFullInfo()
+            Dim SoftVendor As VendorsDataTable = GAcctSoftProvider.GetVendorsWithFullInfo()
             Dim CheckView As New DataView(SoftVendor)
             Dim AcctNumer As String
 
@@ -2079,9 +2076,8 @@ Module ActImportUIProcess
             FileContent.Rows.RemoveAt(0)
             FileContent.AcceptChanges()
 
-            Dim SoftVendor As New CustomersDataTable
-            SoftVendor = GAcctSoftProvider.GetCustomerJobs(True)
-            Dim CheckView As New DataView(SoftVendor)
+            Dim SoftCustomers As CustomersDataTable = GAcctSoftProvider.GetCustomerJobs(True)
+            Dim CheckView As New DataView(SoftCustomers)
             Dim AcctNumer As String
 
             For Each crow As CustomersRow In FileContent.Rows

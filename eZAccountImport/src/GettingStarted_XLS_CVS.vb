@@ -14,7 +14,7 @@ Public Class GettingStarted_XLS_CVS
         Get
             ' An empty combo text, including when the dialog was never shown, yields the standard
             ' format path.
-            If String.IsNullOrEmpty(ucFileFormat.Text.ToString) Then
+            If String.IsNullOrEmpty(ucFileFormat.Text) Then
                 Return _DefaultFormat
             Else
                 Return ucFileFormat.Value.ToString
