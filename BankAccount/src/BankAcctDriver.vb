@@ -94,13 +94,13 @@ Public Class BankAcctDriver
         End If
         ' In VB, Nothing <> "" is False, so null and empty fields are both skipped.
         If iBankTrans.TRNType <> "" Then
-            row.Cells(3).Value = iBankTrans.TRNType.ToString
+            row.Cells(3).Value = iBankTrans.TRNType
         End If
         If iBankTrans.Payee <> "" Then
-            row.Cells(4).Value = iBankTrans.Payee.ToString
+            row.Cells(4).Value = iBankTrans.Payee
         End If
         If iBankTrans.TRNAcct <> "" Then
-            row.Cells(5).Value = iBankTrans.TRNAcct.Trim.ToString
+            row.Cells(5).Value = iBankTrans.TRNAcct.Trim
         End If
         ' If there is no memo, the transaction name fills the Memo column instead.
         If iBankTrans.TRNMemo <> "" Then
