@@ -923,9 +923,8 @@ namespace Infragistics.Win.DataVisualization
     /// </summary>
     private void FixupSeriesAxisReferences()
     {
-      SeriesCollection seriesCollection = this.Series;
       AxesCollection axesCollection = this.Axes;
-      foreach ( Series series in seriesCollection )
+      foreach ( Series series in this.Series )
       {
         series.FixupAxisReferences( axesCollection );
       }
