@@ -72,7 +72,7 @@ Partial Public Class QBProvider
                     Dim id = bill.TxnID.GetValue()
                     Dim vend = bill.VendorRef.FullName.GetValue
                     Dim apacct = bill.APAccountRef.FullName.GetValue
-                    Dim biddate = bill.TxnDate.GetValue
+                    Dim txnDate = bill.TxnDate.GetValue
                     Dim refnum As String
                     ' RefNumber is optional on a returned bill, so its absence is stored as an
                     ' empty string rather than Nothing.
@@ -81,20 +81,20 @@ Partial Public Class QBProvider
                     Else
                         refnum = String.Empty
                     End If
-                    Dim special As DateTime
+                    Dim dueDate As DateTime
                     If Not bill.DueDate Is Nothing Then
-                        special = bill.DueDate.GetValue
+                        dueDate = bill.DueDate.GetValue
                     Else
                         ' Nothing assigned to a DateTime yields DateTime.MinValue, so bills
                         ' without a due date carry that value in the row, not a null.
-                        special = Nothing
+                        dueDate = Nothing
                     End If
                     ' AmountDue is the open balance, not the bill total; a fully paid bill
                     ' gives 0.
-                    Dim specialnumber As Decimal = bill.AmountDue.GetValue
+                    Dim amountDue As Decimal = bill.AmountDue.GetValue
                     ' AddBillsRow takes its columns by position; keep this argument order in
                     ' step with BillsDataTable.
-                    bills.AddBillsRow(id, refnum, specialnumber, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, biddate, special)
+                    bills.AddBillsRow(id, refnum, amountDue, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, txnDate, dueDate)
                 Next
             End If
             Return bills
@@ -148,7 +148,7 @@ Partial Public Class QBProvider
                     Dim id = vcredit.TxnID.GetValue()
                     Dim vend = vcredit.VendorRef.FullName.GetValue
                     Dim apacct = vcredit.APAccountRef.FullName.GetValue
-                    Dim biddate = vcredit.TxnDate.GetValue
+                    Dim txnDate = vcredit.TxnDate.GetValue
                     Dim refnum As String
                     If Not vcredit.RefNumber Is Nothing Then
                         refnum = vcredit.RefNumber.GetValue
@@ -158,10 +158,10 @@ Partial Public Class QBProvider
 
                     ' A vendor credit has no due date, so its due-date column gets Nothing
                     ' (DateTime.MinValue), where GetBills passes the bill's due date.
-                    Dim specialnumber As Decimal = vcredit.CreditAmount.GetValue
+                    Dim creditAmount As Decimal = vcredit.CreditAmount.GetValue
                     ' Positional arguments must match BillsDataTable, the same as the bill
                     ' rows above.
-                    vendorcredits.AddBillsRow(id, refnum, specialnumber, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, biddate, Nothing)
+                    vendorcredits.AddBillsRow(id, refnum, creditAmount, String.Empty, String.Empty, vend, String.Empty, String.Empty, String.Empty, False, String.Empty, apacct, String.Empty, String.Empty, String.Empty, txnDate, Nothing)
                 Next
             End If
             ' Exit is logged only on the success path; failures log through the Catch block
@@ -233,10 +233,10 @@ Partial Public Class QBProvider
                     ' add to datatable
                     Dim retJE As IJournalEntryRet = QBJERetList.GetAt(i)
                     Dim id = retJE.TxnID.GetValue()
-                    Dim biddate = retJE.TxnDate.GetValue
+                    Dim txnDate = retJE.TxnDate.GetValue
                     Dim refnum As String
                     If Not retJE.RefNumber Is Nothing Then refnum = retJE.RefNumber.GetValue Else refnum = String.Empty
-                    je.AddJournalEntryRow(id, String.Empty, biddate, refnum, String.Empty, False)
+                    je.AddJournalEntryRow(id, String.Empty, txnDate, refnum, String.Empty, False)
                 Next
             End If
             log.Debug("Exit:" & GetCurrentMethod.Name)
@@ -437,44 +437,44 @@ Partial Public Class QBProvider
                     ' add to invoice datatable
                     Dim creditMemoRet As ICreditMemoRet = QBCustCreditMemoRet.GetAt(i)
                     Dim refnum As String
-                    Dim remGeld As Decimal
-                    Dim totGeld As Decimal
+                    Dim creditRemaining As Decimal
+                    Dim totalAmount As Decimal
                     Dim rest As Decimal
                     Dim id = creditMemoRet.TxnID.GetValue()
 
-                    Dim apacct = creditMemoRet.ARAccountRef.FullName.GetValue
+                    Dim arAccount = creditMemoRet.ARAccountRef.FullName.GetValue
 
                     ' The date is converted to a string using the current culture's format, so
                     ' the text stored depends on the machine's settings.
-                    Dim biddate As String = creditMemoRet.TxnDate.GetValue
+                    Dim txnDate As String = creditMemoRet.TxnDate.GetValue
                     Dim po As String
                     If Not creditMemoRet.PONumber Is Nothing Then po = creditMemoRet.PONumber.GetValue Else po = String.Empty
-                    Dim vend As String
+                    Dim customer As String
                     ' The customer name fills two columns of the invoice row, the first and
                     ' the eleventh argument.
-                    If Not creditMemoRet.CustomerRef Is Nothing Then vend = creditMemoRet.CustomerRef.FullName.GetValue Else vend = String.Empty
+                    If Not creditMemoRet.CustomerRef Is Nothing Then customer = creditMemoRet.CustomerRef.FullName.GetValue Else customer = String.Empty
                     Dim cls As String
                     If Not creditMemoRet.ClassRef Is Nothing Then cls = creditMemoRet.ClassRef.FullName.GetValue Else cls = String.Empty
                     If Not creditMemoRet.RefNumber Is Nothing Then refnum = creditMemoRet.RefNumber.GetValue Else refnum = String.Empty
-                    Dim special As String
+                    Dim dueDate As String
                     If Not creditMemoRet.DueDate Is Nothing Then
-                        special = creditMemoRet.DueDate.GetValue
+                        dueDate = creditMemoRet.DueDate.GetValue
                     Else
-                        special = String.Empty
+                        dueDate = String.Empty
                     End If
                     Dim memo As String
                     If Not creditMemoRet.ClassRef Is Nothing Then cls = creditMemoRet.ClassRef.FullName.GetValue Else cls = String.Empty
                     If Not creditMemoRet.Memo Is Nothing Then memo = creditMemoRet.Memo.GetValue Else memo = String.Empty
                     Dim shpMeth As String
                     If Not creditMemoRet.ShipMethodRef Is Nothing Then shpMeth = creditMemoRet.ShipMethodRef.FullName.GetValue Else shpMeth = String.Empty
-                    remGeld = creditMemoRet.CreditRemaining.GetValue
-                    totGeld = creditMemoRet.TotalAmount.GetValue
+                    creditRemaining = creditMemoRet.CreditRemaining.GetValue
+                    totalAmount = creditMemoRet.TotalAmount.GetValue
                     ' Worked example: CreditRemaining 40.00 and TotalAmount 100.00 give rest =
                     ' -60.00, the negative of the amount already applied.
-                    rest = remGeld - totGeld
+                    rest = creditRemaining - totalAmount
                     ' Every row is marked "SUCCESS" and typed "CreditMemo", which sets it
                     ' apart from invoice rows in the same table shape.
-                    customerCredits.AddInvoiceRow(vend, If(special = "", Nothing, CDate(special)), totGeld, refnum, po, biddate, apacct, id, cls, vend, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, remGeld, rest, String.Empty, "CreditMemo")
+                    customerCredits.AddInvoiceRow(customer, If(dueDate = "", Nothing, CDate(dueDate)), totalAmount, refnum, po, txnDate, arAccount, id, cls, customer, "SUCCESS", String.Empty, memo, False, False, String.Empty, shpMeth, creditRemaining, rest, String.Empty, "CreditMemo")
 
                 Next
             End If

@@ -131,7 +131,7 @@ Partial Public Class QBProvider
                     row.Name = iCustRet.Name.GetValue
                     row.FullName = iCustRet.FullName.GetValue
                     row.DisplayName = CreateDisplayName(iCustRet.Name.GetValue(), iCustRet.Sublevel.GetValue(), "Customer")
-                    row.SubLevel = CStr(iCustRet.Sublevel.GetValue)
+                    row.SubLevel = iCustRet.Sublevel.GetValue
                     row.AccountNumber = AcctNumber
                     If Not iCustRet.BillAddress Is Nothing Then
                         If Not iCustRet.BillAddress.Addr1 Is Nothing Then row.BillAddr1 = iCustRet.BillAddress.Addr1.GetValue

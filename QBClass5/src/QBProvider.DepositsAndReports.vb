@@ -129,26 +129,26 @@ Partial Public Class QBProvider
             If requestMsgSet Is Nothing Then Return
 
             ' append the request
-            Dim CustomerQuery As Interop.QBFC5.IGeneralDetailReportQuery = requestMsgSet.AppendGeneralDetailReportQueryRq()
+            Dim reportQuery As Interop.QBFC5.IGeneralDetailReportQuery = requestMsgSet.AppendGeneralDetailReportQueryRq()
 
             ' insert filters per the users selection
-            CustomerQuery.GeneralDetailReportType.SetValue(Interop.QBFC5.ENGeneralDetailReportType.gdrtTxnDetailByAccount)
+            reportQuery.GeneralDetailReportType.SetValue(Interop.QBFC5.ENGeneralDetailReportType.gdrtTxnDetailByAccount)
 
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icTxnID)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icAmount)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icTxnType)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icRefNumber)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icClearedStatus)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icMemo)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icDate)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icName)
-            CustomerQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icSplitAccount)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icTxnID)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icAmount)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icTxnType)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icRefNumber)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icClearedStatus)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icMemo)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icDate)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icName)
+            reportQuery.IncludeColumnList.Add(Interop.QBFC5.ENIncludeColumn.icSplitAccount)
 
 
             ' The report is filtered to the single named account and the given date range.
-            CustomerQuery.ReportAccountFilter.ORReportAccountFilter.FullNameList.Add(iAcctName)
-            CustomerQuery.ORReportPeriod.ReportPeriod.FromReportDate.SetValue(iStartDate)
-            CustomerQuery.ORReportPeriod.ReportPeriod.ToReportDate.SetValue(iEndDate)
+            reportQuery.ReportAccountFilter.ORReportAccountFilter.FullNameList.Add(iAcctName)
+            reportQuery.ORReportPeriod.ReportPeriod.FromReportDate.SetValue(iStartDate)
+            reportQuery.ORReportPeriod.ReportPeriod.ToReportDate.SetValue(iEndDate)
 
             log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Catch ex As Exception
@@ -172,7 +172,7 @@ Partial Public Class QBProvider
             Dim nameColID As Integer
             Dim noColID As Integer
             Dim txnDateColID As Integer
-            Dim txnDateType As Integer
+            Dim splitColID As Integer
             Dim refColID As Integer
             Dim typeColID As Integer
             ' This starts at 9 and changes only if a column titled "icTxnID" appears. Every
@@ -223,9 +223,7 @@ Partial Public Class QBProvider
                         Case "Clr"
                             cleardColID = colDesc.colID.GetValue
                         Case "Split"
-                            ' The Split column's ID is kept in txnDateType, and its value
-                            ' fills account.
-                            txnDateType = colDesc.colID.GetValue
+                            splitColID = colDesc.colID.GetValue
                         Case "Class"
                             ClassColID = colDesc.colID.GetValue
                         Case "icTxnID" 'print transaction ID for clearing status update.
@@ -266,7 +264,7 @@ Partial Public Class QBProvider
                                     memo = colDataList.GetAt(collist).value.GetValue
                                 Case noColID
                                     ref = colDataList.GetAt(collist).value.GetValue
-                                Case txnDateType
+                                Case splitColID
                                     account = colDataList.GetAt(collist).value.GetValue
                                 Case txnDateColID
                                     txnDateStr = colDataList.GetAt(collist).value.GetValue

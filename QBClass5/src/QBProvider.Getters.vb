@@ -100,7 +100,7 @@ Partial Public Class QBProvider
             customerRow.Name = name.Name.GetValue
             customerRow.FullName = name.FullName.GetValue
             customerRow.DisplayName = CreateDisplayName(name.Name.GetValue, name.Sublevel.GetValue, "Customer")
-            customerRow.SubLevel = CStr(name.Sublevel.GetValue)
+            customerRow.SubLevel = name.Sublevel.GetValue
             customerRow.AccountNumber = account
             If Not name.BillAddress Is Nothing Then
               If Not name.BillAddress.Addr1 Is Nothing Then
@@ -327,8 +327,7 @@ Partial Public Class QBProvider
       ' A non-zero status is raised as a GeneralAcctSoftException carrying the QuickBooks status
       ' message.
       If payResponse.StatusCode <> 0 Then
-        Dim exp As New AcctSoftCommon.GeneralAcctSoftException(payResponse.StatusMessage)
-        Throw exp
+        Throw New AcctSoftCommon.GeneralAcctSoftException(payResponse.StatusMessage)
       Else
         Dim company As ICompanyRet
         ' Only a company query response fills the arguments; any other response type leaves them

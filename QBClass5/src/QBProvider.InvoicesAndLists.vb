@@ -206,7 +206,7 @@ Partial Public Class QBProvider
                 If Not invoiceret.Memo Is Nothing Then memo = invoiceret.Memo.GetValue Else memo = ""
                 If Not invoiceret.ShipMethodRef Is Nothing Then shipmethod = invoiceret.ShipMethodRef.FullName.GetValue Else shipmethod = ""
 
-                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
+                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), amountpaid, refnumber, pono, txndate, acct, txnID, _
                 [class], customer, "SUCCESS", "", memo, False, _
                 False, "", shipmethod, invoicebalance, amountpaying, "", InvoiceTypes.Invoice.ToString)
 
@@ -290,7 +290,7 @@ Partial Public Class QBProvider
 
                 ' Memo, ship method and status are passed as "" here, unlike the filtered
                 ' overload.
-                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), CStr(amountpaid), refnumber, pono, txndate, acct, txnID, _
+                invoiceList.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), amountpaid, refnumber, pono, txndate, acct, txnID, _
                 [class], customer, "", "", "", False, _
                 False, "", "", invoicebalance, amountpaying, "", InvoiceTypes.Invoice.ToString)
 
@@ -352,7 +352,7 @@ Partial Public Class QBProvider
         Dim line As String
         Dim baseformat As String
         Dim finalformat As String
-        Dim level As Integer
+        Dim sortOrder As Integer
 
         Dim item_inventoryassembly_ret As QBFC5.IItemInventoryAssemblyRet
         Dim item_discount_ret As QBFC5.IItemDiscountRet
@@ -390,7 +390,7 @@ Partial Public Class QBProvider
                             iName = item_service_ret.FullName.GetValue()
                             iType = "Service"
 
-                            level = 0
+                            sortOrder = 0
                             ' Items with a Sublevel show their short Name, indented by level.
                             ' Others show the FullName with no indent.
                             If Not item_service_ret.Sublevel Is Nothing Then
@@ -407,7 +407,7 @@ Partial Public Class QBProvider
                             iName = item_inventory_ret.FullName.GetValue()
                             iType = "Inventory Part"
 
-                            level = 1
+                            sortOrder = 1
                             If Not item_inventory_ret.Sublevel Is Nothing Then
                                 iIndentLvl = item_inventory_ret.Sublevel.GetValue
                                 finalformat = item_inventory_ret.Name.GetValue()
@@ -422,7 +422,7 @@ Partial Public Class QBProvider
                             iName = item_inventoryassembly_ret.FullName.GetValue()
                             iType = "Inventory Assembly"
 
-                            level = 2
+                            sortOrder = 2
                             If Not item_inventoryassembly_ret.Sublevel Is Nothing Then
                                 iIndentLvl = item_inventoryassembly_ret.Sublevel.GetValue
                                 finalformat = item_inventoryassembly_ret.Name.GetValue()
@@ -437,7 +437,7 @@ Partial Public Class QBProvider
                             iName = item_noninventory_ret.FullName.GetValue()
                             iType = "Non-Inventory Part"
 
-                            level = 3
+                            sortOrder = 3
                             If Not item_noninventory_ret.Sublevel Is Nothing Then
                                 iIndentLvl = item_noninventory_ret.Sublevel.GetValue
                                 finalformat = item_noninventory_ret.Name.GetValue()
@@ -453,7 +453,7 @@ Partial Public Class QBProvider
                             iName = item_fixedasset_ret.Name.GetValue()
                             iType = "Fixed Asset"
 
-                            level = 4
+                            sortOrder = 4
                             iIndentLvl = 0
                             finalformat = iName
 
@@ -463,7 +463,7 @@ Partial Public Class QBProvider
                             iName = item_other_charge_ret.FullName.GetValue
                             iType = "Other Charge"
 
-                            level = 5
+                            sortOrder = 5
                             If Not item_other_charge_ret.Sublevel Is Nothing Then
                                 iIndentLvl = item_other_charge_ret.Sublevel.GetValue
                                 finalformat = item_other_charge_ret.Name.GetValue()
@@ -477,7 +477,7 @@ Partial Public Class QBProvider
                             item_subtotal_ret = r.ItemSubtotalRet
                             finalformat = item_subtotal_ret.Name.GetValue
                             iType = "SubTotal"
-                            level = 6
+                            sortOrder = 6
                             iIndentLvl = 0
                             iName = finalformat
 
@@ -485,7 +485,7 @@ Partial Public Class QBProvider
                             item_group_ret = r.ItemGroupRet
                             finalformat = item_group_ret.Name.GetValue
                             iType = "Group"
-                            level = 7
+                            sortOrder = 7
                             iName = finalformat
 
                         Case QBFC5.ENORItemRet.orirItemDiscountRet
@@ -493,7 +493,7 @@ Partial Public Class QBProvider
                             iName = item_discount_ret.FullName.GetValue()
                             iType = "Discount"
 
-                            level = 8
+                            sortOrder = 8
                             If Not item_discount_ret.Sublevel Is Nothing Then
                                 iIndentLvl = item_discount_ret.Sublevel.GetValue
                                 finalformat = item_discount_ret.Name.GetValue()
@@ -508,21 +508,21 @@ Partial Public Class QBProvider
                             item_payment_ret = r.ItemPaymentRet
                             finalformat = item_payment_ret.Name.GetValue
                             iType = "Payment"
-                            level = 9
+                            sortOrder = 9
                             iName = finalformat
 
                         Case QBFC5.ENORItemRet.orirItemSalesTaxRet
                             item_salestax_ret = r.ItemSalesTaxRet
                             finalformat = item_salestax_ret.Name.GetValue
                             iType = "Sales Tax Item"
-                            level = 10
+                            sortOrder = 10
                             iName = finalformat
                         Case QBFC5.ENORItemRet.orirItemSalesTaxGroupRet
 
                             item_salestaxgroup_ret = r.ItemSalesTaxGroupRet
                             finalformat = item_salestaxgroup_ret.Name.GetValue
                             iType = "Sales Tax Group"
-                            level = 11
+                            sortOrder = 11
                             iName = finalformat
 
                     End Select
@@ -549,7 +549,7 @@ Partial Public Class QBProvider
 
                     End If
 
-                    results.AddComboDisplayRow(line, iName, iType, iIndentLvl, level)
+                    results.AddComboDisplayRow(line, iName, iType, iIndentLvl, sortOrder)
                 Next
             End If
             log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
@@ -607,8 +607,7 @@ Partial Public Class QBProvider
                     VendorName = vendor.Name.GetValue()
                     ' A vendor without an account number gets "".
                     If vendor.AccountNumber Is Nothing Then AcctNum = "" Else AcctNum = vendor.AccountNumber.GetValue
-                    ' CType(0, String) passes "0".
-                    VendorList.AddVendorsRow(VendorName, VendorName, CreateDisplayName(VendorName, 0, "Vendor"), CType(0, String), _
+                    VendorList.AddVendorsRow(VendorName, VendorName, CreateDisplayName(VendorName, 0, "Vendor"), 0, _
                                              AcctNum, "", "", "", "", "", "", "", "", "", "")
                 Next
             End If
