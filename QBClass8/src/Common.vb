@@ -17,7 +17,7 @@ Public Class Common
     'QBOECommon.vb at http://www500.intuit.com/doc/qdkhelp/filename/orderman.html
 
     Public Shared Sub RetrieveQBOERegistry(ByVal appname As String, ByRef connectiontkt As String, ByRef connectionid As String)
-        Dim strubkey As Microsoft.Win32.RegistryKey
+        Dim subKey As Microsoft.Win32.RegistryKey
         Dim strregkey As String
         Dim byteKey() As Byte
         Dim charKey() As Char
@@ -25,11 +25,11 @@ Public Class Common
         Dim i As Integer
 
         strregkey = "Software\\Intuit\\QBOEQBXMLRP\\" & appname & "\\"
-        strubkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, False)
+        subKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, False)
         ' When the key is missing, both ByRef outputs keep the values the caller passed in.
-        If Not strubkey Is Nothing Then
+        If Not subKey Is Nothing Then
             Dim ascii As New System.Text.ASCIIEncoding
-            byteKey = strubkey.GetValue("ConnTkt", 0)
+            byteKey = subKey.GetValue("ConnTkt", 0)
             ReDim charKey(byteKey.Length - 1)
             For i = 0 To charKey.Length - 1
                 ' Each stored byte becomes one character, reversing the one-byte-per-character
@@ -37,13 +37,13 @@ Public Class Common
                 charKey(i) = ChrW(byteKey(i))
             Next
             connectiontkt = New String(charKey)
-            connectionid = strubkey.GetValue("InstallationID", 0)
-            strubkey.Close()
+            connectionid = subKey.GetValue("InstallationID", 0)
+            subKey.Close()
         End If
     End Sub
 
     Public Shared Sub SetQBOERegistry(ByVal appname As String, ByVal connectiontkt As String, ByVal connectionid As String)
-        Dim strubkey As Microsoft.Win32.RegistryKey
+        Dim subKey As Microsoft.Win32.RegistryKey
         Dim strregkey As String
         Dim byteKey() As Byte
         Dim regUsers As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
@@ -51,7 +51,7 @@ Public Class Common
         Dim i As Integer
 
         strregkey = "Software\\Intuit\\QBOEQBXMLRP\\" & appname & "\\"
-        strubkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, True)
+        subKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, True)
 
         ReDim byteKey(connectiontkt.Length - 1)
         For i = 0 To connectiontkt.Length - 1
@@ -61,27 +61,27 @@ Public Class Common
         Next
         ' OpenSubKey does not create the key, so if it is absent nothing is written and no error
         ' is raised.
-        If (Not strubkey Is Nothing) Then
-            strubkey.SetValue("ConnTkt", byteKey)
-            strubkey.SetValue("InstallationID", connectionid)
-            strubkey.Close()
+        If (Not subKey Is Nothing) Then
+            subKey.SetValue("ConnTkt", byteKey)
+            subKey.SetValue("InstallationID", connectionid)
+            subKey.Close()
         End If
     End Sub
 
     Public Shared Sub ClearQBOERegistry(ByVal appname As String)
-        Dim strubkey As Microsoft.Win32.RegistryKey
+        Dim subKey As Microsoft.Win32.RegistryKey
         Dim strregkey As String
         Dim regUsers As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
         Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-32")
 
         strregkey = "Software\\Intuit\\QBOEQBXMLRP\\"
         Try
-            strubkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, True)
-            If Not strubkey Is Nothing Then
+            subKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, True)
+            If Not subKey Is Nothing Then
                 ' Any failure, such as the application key not existing, is caught and ignored, so
                 ' clearing is best-effort.
-                strubkey.DeleteSubKey(appname)
-                strubkey.Close()
+                subKey.DeleteSubKey(appname)
+                subKey.Close()
             End If
         Catch ex As Exception
             Dim msg As String = ex.Message

@@ -97,9 +97,7 @@ Partial Public Class QBProvider
     End Function
 
     Overrides Function GetAllAccounts() As CommonTables.AccountsDataTable
-        Dim accounts As CommonTables.AccountsDataTable
-        accounts = GetAccts()
-        Return accounts
+        Return GetAccts()
     End Function
 
     ''' <summary>
@@ -109,12 +107,12 @@ Partial Public Class QBProvider
     Overrides Function GetPaymentsToDeposit() As CommonTables.BankTransactionsDataTable
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Dim bankTransList As CommonTables.BankTransactionsDataTable
-        Dim rdURef As String = Nothing
-        Dim rdUDName As String = Nothing
+        Dim tranType As String = Nothing
+        Dim customer As String = Nothing
         ' Assigning Nothing to a Decimal gives 0.
-        Dim rdUAmount As Decimal = Nothing
-        Dim rdUDeposit As String = Nothing
-        Dim rdUTxnID As String = Nothing
+        Dim amount As Decimal = Nothing
+        Dim tranDate As String = Nothing
+        Dim txnID As String = Nothing
 
         Try
             bankTransList = New CommonTables.BankTransactionsDataTable
@@ -148,12 +146,12 @@ Partial Public Class QBProvider
             End If
             For index As Integer = 0 To RcptRetList.Count - 1
                 Dim rcpt As IReceivePaymentToDepositRet = RcptRetList.GetAt(index)
-                rdUDName = rcpt.CustomerRef.FullName.GetValue
-                rdUAmount = rcpt.Amount.GetValue
-                rdUTxnID = rcpt.TxnID.GetValue
+                customer = rcpt.CustomerRef.FullName.GetValue
+                amount = rcpt.Amount.GetValue
+                txnID = rcpt.TxnID.GetValue
                 ' ToShortDateString formats the date in the current culture, so the stored text
                 ' depends on machine settings.
-                rdUDeposit = rcpt.TxnDate.GetValue.ToShortDateString
+                tranDate = rcpt.TxnDate.GetValue.ToShortDateString
 
                 If rcpt.RefNumber IsNot Nothing Then
                     rdRefNum = rcpt.RefNumber.GetValue
@@ -162,22 +160,22 @@ Partial Public Class QBProvider
                 End If
 
 
-                ' If TxnType is absent, rdURef keeps the value from the previous receipt, or
+                ' If TxnType is absent, tranType keeps the value from the previous receipt, or
                 ' Nothing for the first one.
                 If rcpt.TxnType IsNot Nothing Then
                     Select Case rcpt.TxnType.GetValue
                         Case ENTxnType.ttSalesReceipt
-                            rdURef = "RCPT"
+                            tranType = "RCPT"
                         Case ENTxnType.ttReceivePayment
-                            rdURef = "PMT"
+                            tranType = "PMT"
                         Case Else
-                            rdURef = rcpt.TxnType.GetValue.ToString
+                            tranType = rcpt.TxnType.GetValue.ToString
                     End Select
                 End If
 
 
                 ' The TxnID fills two columns of the row.
-                bankTransList.AddBankTransactionsRow(rdUDeposit, rdURef, rdUAmount, rdUTxnID, rdUDName, rdRefNum, "", False, "", "", "", rdUTxnID, "", "", "", "", "", "", "", False, False, False, "")
+                bankTransList.AddBankTransactionsRow(tranDate, tranType, amount, txnID, customer, rdRefNum, "", False, "", "", "", txnID, "", "", "", "", "", "", "", False, False, False, "")
 
 
             Next index
@@ -384,7 +382,7 @@ Partial Public Class QBProvider
 
             Dim generalDetailQuery As IGeneralDetailReportQuery = requestMsgSet.AppendGeneralDetailReportQueryRq
 
-            generalDetailQuery.GeneralDetailReportType.SetValue(27)
+            generalDetailQuery.GeneralDetailReportType.SetValue(ENGeneralDetailReportType.gdrtTxnDetailByAccount)
 
             'Add in the columns we want to see in the response
             generalDetailQuery.IncludeColumnList.Add(ENIncludeColumn.icTxnType)
@@ -452,7 +450,7 @@ Partial Public Class QBProvider
 
             Dim amountIndex As Integer
             Dim classIndex As Integer
-            Dim checkIndex As Integer
+            Dim clrIndex As Integer
             Dim dateIndex As Integer
             Dim memoIndex As Integer
             Dim numIndex As Integer
@@ -462,7 +460,7 @@ Partial Public Class QBProvider
             ' Every other index defaults to 0. An index whose title is absent is still compared
             ' against each column ID in the ElseIf chain below, and the first matching branch
             ' wins.
-            Dim txnItemIndex As Integer = 9
+            Dim txnIDIndex As Integer = 9
             Dim typeIndex As Integer
 
             Dim columnIndex As Integer
@@ -481,12 +479,12 @@ Partial Public Class QBProvider
             Dim bankTrans As CommonStructs.BankTransaction
             Dim colDataList As IColDataList
             Dim colDataIndex As Integer
-            Dim item As String
-            Dim memo As String
-            Dim txnid As String
-            Dim noRedline As String
-            Dim refNumber As String
+            Dim payee As String
             Dim classFullName As String
+            Dim txnid As String
+            Dim cleared As String
+            Dim refNumber As String
+            Dim memo As String
             Dim typeName As String
             Dim split As String
             Dim splitParts() As String
@@ -542,13 +540,13 @@ Partial Public Class QBProvider
                         Case "Name"
                             payeeIndex = colDesc.colID.GetValue()
                         Case "Clr"
-                            checkIndex = colDesc.colID.GetValue()
+                            clrIndex = colDesc.colID.GetValue()
                         Case "Split"
                             splitIndex = colDesc.colID.GetValue()
                         Case "Class"
                             classIndex = colDesc.colID.GetValue()
                         Case "icTxnID"
-                            txnItemIndex = colDesc.colID.GetValue()
+                            txnIDIndex = colDesc.colID.GetValue()
                     End Select
                 End If
             Next columnIndex
@@ -562,15 +560,15 @@ Partial Public Class QBProvider
                     ' These values are reset for each report row so that a column missing from one
                     ' row does not inherit the previous row's value.
                     typeName = ""
-                    item = ""
+                    payee = ""
                     txnid = ""
                     txnDate = ""
                     split = ""
-                    classFullName = ""
-                    amount = 0
                     memo = ""
+                    amount = 0
+                    classFullName = ""
                     refNumber = ""
-                    noRedline = ""
+                    cleared = ""
 
                     ' Only DataRow entries are parsed. Text, subtotal and total rows have no
                     ' DataRow and add nothing.
@@ -588,14 +586,14 @@ Partial Public Class QBProvider
                                     typeName = colDataList.GetAt(colDataIndex).value.GetValue
 
                                 ElseIf colId = payeeIndex Then
-                                    item = colDataList.GetAt(colDataIndex).value.GetValue
+                                    payee = colDataList.GetAt(colDataIndex).value.GetValue
 
                                 ElseIf colId = amountIndex Then
                                     ' CDec parses using the current culture's number format.
                                     amount = CDec(colDataList.GetAt(colDataIndex).value.GetValue)
 
                                 ElseIf colId = memoIndex Then
-                                    classFullName = colDataList.GetAt(colDataIndex).value.GetValue
+                                    memo = colDataList.GetAt(colDataIndex).value.GetValue
                                 ElseIf colId = numIndex Then
                                     refNumber = colDataList.GetAt(colDataIndex).value.GetValue
                                 ElseIf colId = splitIndex Then
@@ -619,20 +617,20 @@ Partial Public Class QBProvider
                                     End If
                                 ElseIf colId = dateIndex Then
                                     txnDate = colDataList.GetAt(colDataIndex).value.GetValue
-                                ElseIf colId = txnItemIndex Then
+                                ElseIf colId = txnIDIndex Then
                                     txnid = colDataList.GetAt(colDataIndex).value.GetValue
                                 ElseIf colId = classIndex Then
-                                    memo = colDataList.GetAt(colDataIndex).value.GetValue
+                                    classFullName = colDataList.GetAt(colDataIndex).value.GetValue
                                 ElseIf colId = refNumIndex Then  'refnum 
                                     refNumber = colDataList.GetAt(colDataIndex).value.GetValue
-                                ElseIf colId = checkIndex Then
-                                    noRedline = colDataList.GetAt(colDataIndex).value.GetValue
+                                ElseIf colId = clrIndex Then
+                                    cleared = colDataList.GetAt(colDataIndex).value.GetValue
                                 End If
 
 
                             Next colDataIndex
                             ' Whatever the loop matched, txnid is always replaced by the value in
-                            ' the row's last column. The txnItemIndex match above therefore has no
+                            ' the row's last column. The txnIDIndex match above therefore has no
                             ' lasting effect on the stored ID.
                             txnid = colDataList.GetAt(colDataList.Count - 1).value.GetValue
                             ' A row is skipped only when both type and date are empty. For
@@ -642,9 +640,9 @@ Partial Public Class QBProvider
 
                                 ' The TxnID goes into two columns, and "QB" marks the row's
                                 ' source.
-                                iBankTransList.AddBankTransactionsRow(txnDate, typeName, amount, txnid, "", refNumber, "", False, split, classFullName, item, txnid, "QB",
+                                iBankTransList.AddBankTransactionsRow(txnDate, typeName, amount, txnid, "", refNumber, "", False, split, memo, payee, txnid, "QB",
                                                                   "", "", "",
-                                                                  memo, "", "", False, False, False, noRedline)
+                                                                  classFullName, "", "", False, False, False, cleared)
 
                             End If
                         End If

@@ -67,15 +67,15 @@ Partial Public Class QBProvider
             Dim sr As New StringReader(iBankTran.TranItems)
             iTranDS.ReadXml(sr)
 
-            Dim sETI As IAppliedToTxnAdd
+            Dim appliedTxn As IAppliedToTxnAdd
 
 
             For tCnt As Integer = 0 To iTranDS.Tables(0).Rows.Count - 1
-                sETI = CCRq.AppliedToTxnAddList.Append()
+                appliedTxn = CCRq.AppliedToTxnAddList.Append()
                 Dim xname As String = System.Xml.XmlConvert.DecodeName(iTranDS.Tables(0).Rows(tCnt)("TXNID"))
-                sETI.TxnID.SetValue(xname)
+                appliedTxn.TxnID.SetValue(xname)
                 xname = System.Xml.XmlConvert.DecodeName(iTranDS.Tables(0).Rows(tCnt)("AMT"))
-                sETI.PaymentAmount.SetValue(xname)
+                appliedTxn.PaymentAmount.SetValue(xname)
             Next
 
             ' As with checks, the AP account comes from the first row, which must exist.
@@ -117,16 +117,16 @@ Partial Public Class QBProvider
             Dim sr As New StringReader(iBankTran.TranItems)
             iTranDS.ReadXml(sr)
 
-            Dim sETI As IAppliedToTxnAdd
+            Dim appliedTxn As IAppliedToTxnAdd
 
             For tCnt As Integer = 0 To iTranDS.Tables(0).Rows.Count - 1
-                sETI = lBPRq.AppliedToTxnAddList.Append()
+                appliedTxn = lBPRq.AppliedToTxnAddList.Append()
                 ' DecodeName turns XmlConvert escapes back into characters; for example,
                 ' "A_x0020_B" becomes "A B".
                 Dim xname As String = System.Xml.XmlConvert.DecodeName(iTranDS.Tables(0).Rows(tCnt)("TXNID"))
-                sETI.TxnID.SetValue(xname)
+                appliedTxn.TxnID.SetValue(xname)
                 xname = System.Xml.XmlConvert.DecodeName(iTranDS.Tables(0).Rows(tCnt)("AMT"))
-                sETI.PaymentAmount.SetValue(xname)
+                appliedTxn.PaymentAmount.SetValue(xname)
             Next
 
             ' The AP account is read from the first row only, so TranItems must hold at least one
@@ -422,37 +422,37 @@ Partial Public Class QBProvider
     End Function
     Private Sub BuildCCChargeQueryRq(ByVal requestMsgSet As IMsgSetRequest, ByVal lBank As String, ByVal lStartDate As Date, ByVal lEndDate As Date)
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
-        Dim AdjRq As ICreditCardChargeQuery
+        Dim chargeQuery As ICreditCardChargeQuery
         ' A Nothing set appends no query and returns quietly.
         If requestMsgSet Is Nothing Then Exit Sub
 
-        AdjRq = requestMsgSet.AppendCreditCardChargeQueryRq
+        chargeQuery = requestMsgSet.AppendCreditCardChargeQueryRq
 
-        AdjRq.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(lStartDate)
-        AdjRq.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(lEndDate)
-        AdjRq.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList.Add(lBank)
+        chargeQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(lStartDate)
+        chargeQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(lEndDate)
+        chargeQuery.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList.Add(lBank)
 
 
         ' Line items are requested only outside the online edition. The parse fills Account, class
         ' and customer only when an expense-line list comes back.
         If Not QBVersion.Contains("QuickBooks Online Edition") Then
-            AdjRq.IncludeLineItems.SetValue(True)
+            chargeQuery.IncludeLineItems.SetValue(True)
         End If
         log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
     End Sub
     Private Sub BuildCCCreditQueryRq(ByVal requestMsgSet As IMsgSetRequest, ByVal lBank As String, ByVal lStartDate As Date, ByVal lEndDate As Date)
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
-        Dim AdjRq As ICreditCardCreditQuery
+        Dim creditQuery As ICreditCardCreditQuery
         If requestMsgSet Is Nothing Then Exit Sub
 
-        AdjRq = requestMsgSet.AppendCreditCardCreditQueryRq
+        creditQuery = requestMsgSet.AppendCreditCardCreditQueryRq
 
-        AdjRq.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(lStartDate)
-        AdjRq.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(lEndDate)
-        AdjRq.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList.Add(lBank)
+        creditQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(lStartDate)
+        creditQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(lEndDate)
+        creditQuery.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList.Add(lBank)
 
         If Not QBVersion.Contains("QuickBooks Online Edition") Then
-            AdjRq.IncludeLineItems.SetValue(True)
+            creditQuery.IncludeLineItems.SetValue(True)
         End If
         log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
     End Sub

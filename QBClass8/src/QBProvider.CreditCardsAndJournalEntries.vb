@@ -484,16 +484,16 @@ Partial Public Class QBProvider
         ' Clearing first leaves this journal entry as the only request, so AddJournalEntry can
         ' judge success from GetAt(0).
         requestMsgSet.ClearRequests()
-        Dim lRet As QBFC8Lib.IJournalEntryAdd
-        lRet = requestMsgSet.AppendJournalEntryAddRq()
+        Dim lJournalEntryAdd As QBFC8Lib.IJournalEntryAdd
+        lJournalEntryAdd = requestMsgSet.AppendJournalEntryAddRq()
         ' An empty RefNumber is left out of the request instead of being sent blank.
-        If Not String.IsNullOrEmpty(journalentry.RefNumber) Then lRet.RefNumber.SetValue(journalentry.RefNumber)
-        lRet.TxnDate.SetValue(journalentry.TxnDate)
+        If Not String.IsNullOrEmpty(journalentry.RefNumber) Then lJournalEntryAdd.RefNumber.SetValue(journalentry.RefNumber)
+        lJournalEntryAdd.TxnDate.SetValue(journalentry.TxnDate)
 
         Dim lORJournalLine As QBFC8Lib.IORJournalLine
         Dim lJournalLineRow As VelvoTix.CommonClasses.CommonTables.JournalLineRow
         For Each lJournalLineRow In journallines
-            lORJournalLine = lRet.ORJournalLineList.Append()
+            lORJournalLine = lJournalEntryAdd.ORJournalLineList.Append()
 
             ' A non-zero DebitAmount makes this a debit line, and CreditAmount is then ignored.
             ' When DebitAmount is zero, the row becomes a credit line with CreditAmount, even if

@@ -19,12 +19,12 @@ Partial Public Class QBProvider
 
         Try
             Dim strType As String
-            Dim strInsert As String
-            Dim strDisplay As String
+            Dim displayText As String
+            Dim fullName As String
             Dim strDisplayFormat As String
             Dim iDashCount As Integer
             Dim strTypeCode As String
-            Dim lvl As Integer
+            Dim sortOrder As Integer
             Dim tblItems As ComboDisplayDataTable
             Dim ORRet As IORItemRet
             Dim RetList As IORItemRetList
@@ -52,131 +52,131 @@ Partial Public Class QBProvider
             If Not RetList Is Nothing Then
                 For index = 0 To RetList.Count - 1
                     ORRet = CType(RetList.GetAt(index), IORItemRet)
-                    strDisplay = ""
+                    fullName = ""
                     sName = ""
 
-                    ' lvl is a fixed ordinal for each item type, from 0 for Service up to 11 for
+                    ' sortOrder is a fixed ordinal for each item type, from 0 for Service up to 11 for
                     ' Sales Tax Group. Fixed Asset, Subtotal, Group, Payment and the sales tax
                     ' types read Name rather than FullName and no Sublevel.
                     Select Case ORRet.ortype
                         Case ENORItemRet.orirItemServiceRet
                             svcItem = ORRet.ItemServiceRet
-                            strDisplay = svcItem.FullName.GetValue
+                            fullName = svcItem.FullName.GetValue
                             strType = "Service"
-                            lvl = 0
+                            sortOrder = 0
                             If Not svcItem.Sublevel Is Nothing Then
                                 iDashCount = svcItem.Sublevel.GetValue
                                 sName = svcItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemInventoryRet
                             invItem = ORRet.ItemInventoryRet
-                            strDisplay = invItem.FullName.GetValue
+                            fullName = invItem.FullName.GetValue
                             strType = "Inventory Part"
-                            lvl = 1
+                            sortOrder = 1
                             If Not invItem.Sublevel Is Nothing Then
                                 iDashCount = invItem.Sublevel.GetValue
                                 sName = invItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemInventoryAssemblyRet
                             invAssemblyItem = ORRet.ItemInventoryAssemblyRet
-                            strDisplay = invAssemblyItem.FullName.GetValue
+                            fullName = invAssemblyItem.FullName.GetValue
                             strType = "Inventory Assembly"
-                            lvl = 2
+                            sortOrder = 2
                             If Not invAssemblyItem.Sublevel Is Nothing Then
                                 iDashCount = invAssemblyItem.Sublevel.GetValue
                                 sName = invAssemblyItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemNonInventoryRet
                             nonInvItem = ORRet.ItemNonInventoryRet
-                            strDisplay = nonInvItem.FullName.GetValue
+                            fullName = nonInvItem.FullName.GetValue
                             strType = "Non-Inventory Part"
-                            lvl = 3
+                            sortOrder = 3
                             If Not nonInvItem.Sublevel Is Nothing Then
                                 iDashCount = nonInvItem.Sublevel.GetValue
                                 sName = nonInvItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemFixedAssetRet
                             fixedAssetItem = ORRet.ItemFixedAssetRet
-                            strDisplay = fixedAssetItem.Name.GetValue
+                            fullName = fixedAssetItem.Name.GetValue
                             strType = "Fixed Asset"
-                            lvl = 4
+                            sortOrder = 4
                             iDashCount = 0
-                            sName = strDisplay
+                            sName = fullName
                         Case ENORItemRet.orirItemOtherChargeRet
                             OtherChargeItem = ORRet.ItemOtherChargeRet
-                            strDisplay = OtherChargeItem.FullName.GetValue
+                            fullName = OtherChargeItem.FullName.GetValue
                             strType = "Other Charge"
-                            lvl = 5
+                            sortOrder = 5
                             If Not OtherChargeItem.Sublevel Is Nothing Then
                                 iDashCount = OtherChargeItem.Sublevel.GetValue
                                 sName = OtherChargeItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemSubtotalRet
                             subTotalItem = ORRet.ItemSubtotalRet
-                            strDisplay = subTotalItem.Name.GetValue
+                            fullName = subTotalItem.Name.GetValue
                             strType = "SubTotal"
-                            lvl = 6
+                            sortOrder = 6
                             iDashCount = 0
-                            sName = strDisplay
+                            sName = fullName
                         Case ENORItemRet.orirItemGroupRet
                             GroupItem = ORRet.ItemGroupRet
-                            strDisplay = GroupItem.Name.GetValue
+                            fullName = GroupItem.Name.GetValue
                             strType = "Group"
-                            lvl = 7
-                            sName = strDisplay
+                            sortOrder = 7
+                            sName = fullName
                         Case ENORItemRet.orirItemDiscountRet
                             discountItem = ORRet.ItemDiscountRet
-                            strDisplay = discountItem.FullName.GetValue
+                            fullName = discountItem.FullName.GetValue
                             strType = "Discount"
-                            lvl = 8
+                            sortOrder = 8
                             If Not discountItem.Sublevel Is Nothing Then
                                 iDashCount = discountItem.Sublevel.GetValue
                                 sName = discountItem.Name.GetValue
                             Else
                                 iDashCount = 0
-                                sName = strDisplay
+                                sName = fullName
                             End If
                         Case ENORItemRet.orirItemPaymentRet
                             paymentItem = ORRet.ItemPaymentRet
-                            strDisplay = paymentItem.Name.GetValue
+                            fullName = paymentItem.Name.GetValue
                             strType = "Payment"
-                            lvl = 9
-                            sName = strDisplay
+                            sortOrder = 9
+                            sName = fullName
                         Case ENORItemRet.orirItemSalesTaxRet
                             salesTaxItem = ORRet.ItemSalesTaxRet
-                            strDisplay = salesTaxItem.Name.GetValue
+                            fullName = salesTaxItem.Name.GetValue
                             strType = "Sales Tax Item"
-                            lvl = 10
-                            sName = strDisplay
+                            sortOrder = 10
+                            sName = fullName
                         Case ENORItemRet.orirItemSalesTaxGroupRet
                             salesTaxGroupItem = ORRet.ItemSalesTaxGroupRet
-                            strDisplay = salesTaxGroupItem.Name.GetValue
+                            fullName = salesTaxGroupItem.Name.GetValue
                             strType = "Sales Tax Group"
-                            lvl = 11
-                            sName = strDisplay
+                            sortOrder = 11
+                            sName = fullName
                     End Select
 
                     ' Top-level items show their full name as it is. Sublevel items show only
-                    ' their own name, indented, while strDisplay still carries the full name for
+                    ' their own name, indented, while fullName still carries the full name for
                     ' the row.
                     If iDashCount = 0 Then
                         strDisplayFormat = "{0,-40} {1,-24}"
-                        strInsert = strDisplay
+                        displayText = fullName
                     Else
                         ' Each sublevel indents by two spaces inside a 40-character column. For
                         ' sublevel 2, spacecount is 4 and nameWidth is 36, giving "{0,-4}{1,-36}":
@@ -184,11 +184,11 @@ Partial Public Class QBProvider
                         spacecount = iDashCount * 2
                         nameWidth = 40 - spacecount
                         strDisplayFormat = "{0,-" & spacecount.ToString & "}{1,-" & nameWidth.ToString & "}"
-                        strInsert = String.Format(strDisplayFormat, " ", sName)
+                        displayText = String.Format(strDisplayFormat, " ", sName)
                     End If
                     ' The row keeps the indented text for the list, the full name, the type label,
-                    ' the sublevel as text and the type ordinal.
-                    tblItems.AddComboDisplayRow(strInsert, strDisplay, strType, CStr(iDashCount), lvl)
+                    ' the sublevel and the type ordinal.
+                    tblItems.AddComboDisplayRow(displayText, fullName, strType, iDashCount, sortOrder)
                 Next
             End If
 
@@ -209,13 +209,13 @@ Partial Public Class QBProvider
     Public Overrides Function GetVendors() As VendorsDataTable
         log.Debug("Enter:" & System.Reflection.MethodBase.GetCurrentMethod.Name)
 
-        Dim bDone As Boolean
+        Dim morePages As Boolean
         Dim sFilter As String
         Dim RetList As IVendorRetList
         Dim ven As IVendorRet
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
         Dim vens As VendorsDataTable
         Dim query As IVendorQuery
         Dim index As Integer
@@ -223,7 +223,7 @@ Partial Public Class QBProvider
 
         Try
             vens = New VendorsDataTable
-            bDone = True
+            morePages = True
             ' The first page starts its name range at "!". After each page, sFilter holds the last
             ' name read, so the next request resumes from there.
             sFilter = "!"
@@ -234,9 +234,9 @@ Partial Public Class QBProvider
                 iMaxReturned = 1000
             End If
 
-            ' bDone being True means another page is needed. It is cleared when a page is short or
+            ' morePages being True means another page is needed. It is cleared when a page is short or
             ' holds no vendor list.
-            While bDone
+            While morePages
                 If QBSessionMgr Is Nothing Then
                     Throw New Exception("Connection to QB required for QB vendor retrieval")
                 End If
@@ -267,12 +267,12 @@ Partial Public Class QBProvider
                 query.ORVendorListQuery.VendorListFilter.MaxReturned.SetValue(iMaxReturned)
 
                 log.Debug(QBMsgRqst.ToXMLString)
-                IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
-                If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                    log.Debug(IdoMsgsetResp.ToXMLString)
-                    respList = IdoMsgsetResp.ResponseList.GetAt(0)
+                responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
+                If Not responseMsgSet.ResponseList Is Nothing Then
+                    log.Debug(responseMsgSet.ToXMLString)
+                    response = responseMsgSet.ResponseList.GetAt(0)
 
-                    RetList = CType(respList.Detail, IVendorRetList)
+                    RetList = CType(response.Detail, IVendorRetList)
                     If Not RetList Is Nothing Then
                         For index = 0 To RetList.Count - 1
                             ' A vendor that fails to read is logged and skipped, so the rest of
@@ -280,10 +280,10 @@ Partial Public Class QBProvider
                             Try
                                 ven = RetList.GetAt(index)
                                 Dim PrefillAccountref As String
-                                Dim companyName As String
+                                Dim vendorName As String
                                 Dim accountnumber As String
 
-                                companyName = ven.Name.GetValue
+                                vendorName = ven.Name.GetValue
                                 If ven.AccountNumber Is Nothing Then
                                     accountnumber = ""
                                 Else
@@ -302,11 +302,11 @@ Partial Public Class QBProvider
 
                                 ' This becomes the FromName of the next request, so only the last
                                 ' vendor of the page decides where paging resumes.
-                                sFilter = companyName
+                                sFilter = vendorName
 
                                 ' The vendor name fills both the key and the name columns, at
                                 ' sublevel 0.
-                                vens.AddVendorsRow(companyName, companyName, CreateDisplayName(companyName, 0, "Vendor"), CStr(0), accountnumber, "", "", "", "", "", "", "", "", "", PrefillAccountref)
+                                vens.AddVendorsRow(vendorName, vendorName, CreateDisplayName(vendorName, 0, "Vendor"), 0, accountnumber, "", "", "", "", "", "", "", "", "", PrefillAccountref)
 
                             Catch ex2 As Exception
                                 log.Error("QB Provider Get Other Names", ex2)
@@ -316,12 +316,12 @@ Partial Public Class QBProvider
                         ' whose size is an exact multiple still ends with one more request that
                         ' returns fewer vendors or none.
                         If (Not (RetList Is Nothing)) And (RetList.Count = iMaxReturned) Then
-                            bDone = True
+                            morePages = True
                         Else
-                            bDone = False
+                            morePages = False
                         End If
                     Else
-                        bDone = False
+                        morePages = False
                     End If
                 Else
                     ' A missing response list returns Nothing, dropping any vendors already
@@ -351,8 +351,8 @@ Partial Public Class QBProvider
         Dim ret As IClassRet
         Dim index As Integer
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
         Dim tblClasses As ClassesDataTable
 
         Try
@@ -368,12 +368,12 @@ Partial Public Class QBProvider
             query.ORListQuery.ListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly)
             log.Debug(QBMsgRqst.ToXMLString)
 
-            IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
+            responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
 
-            If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                log.Debug(IdoMsgsetResp.ToXMLString)
-                respList = IdoMsgsetResp.ResponseList.GetAt(0)
-                RetList = CType(respList.Detail, IClassRetList)
+            If Not responseMsgSet.ResponseList Is Nothing Then
+                log.Debug(responseMsgSet.ToXMLString)
+                response = responseMsgSet.ResponseList.GetAt(0)
+                RetList = CType(response.Detail, IClassRetList)
                 If Not RetList Is Nothing Then
                     For index = 0 To RetList.Count - 1
                         ret = RetList.GetAt(index)
@@ -416,8 +416,8 @@ Partial Public Class QBProvider
         Dim query As IBillQuery
         Dim tblBills As BillsDataTable
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
 
         Dim index As Integer
 
@@ -449,15 +449,15 @@ Partial Public Class QBProvider
 
             log.Debug(QBMsgRqst.ToXMLString)
 
-            IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
-            If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                log.Debug(IdoMsgsetResp.ToXMLString)
-                respList = IdoMsgsetResp.ResponseList.GetAt(0)
+            responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
+            If Not responseMsgSet.ResponseList Is Nothing Then
+                log.Debug(responseMsgSet.ToXMLString)
+                response = responseMsgSet.ResponseList.GetAt(0)
                 ' A nonzero status, including the status for a query that matched nothing, yields
                 ' an empty table rather than an error.
-                If respList.StatusCode = 0 Then
+                If response.StatusCode = 0 Then
                     'response successfully received
-                    filteredBills = CType(respList.Detail, IBillRetList)
+                    filteredBills = CType(response.Detail, IBillRetList)
                     xfer = New BillTransaction
                     If Not filteredBills Is Nothing Then
                         For index = 0 To filteredBills.Count - 1
@@ -515,8 +515,8 @@ Partial Public Class QBProvider
         Dim query As IBillQuery
         Dim tblBills As BillsDataTable
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
 
         Dim index As Integer
 
@@ -553,13 +553,13 @@ Partial Public Class QBProvider
 
             log.Debug(QBMsgRqst.ToXMLString)
 
-            IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
-            If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                log.Debug(IdoMsgsetResp.ToXMLString)
-                respList = IdoMsgsetResp.ResponseList.GetAt(0)
-                If respList.StatusCode = 0 Then
+            responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
+            If Not responseMsgSet.ResponseList Is Nothing Then
+                log.Debug(responseMsgSet.ToXMLString)
+                response = responseMsgSet.ResponseList.GetAt(0)
+                If response.StatusCode = 0 Then
                     'response successfully received
-                    filteredBills = CType(respList.Detail, IBillRetList)
+                    filteredBills = CType(response.Detail, IBillRetList)
                     xfer = New BillTransaction
                     If Not filteredBills Is Nothing Then
                         For index = 0 To filteredBills.Count - 1
@@ -627,8 +627,8 @@ Partial Public Class QBProvider
         Dim query As IVendorCreditQuery
         Dim tblBills As BillsDataTable
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
 
         Dim index As Integer
 
@@ -655,13 +655,13 @@ Partial Public Class QBProvider
 
             log.Debug(QBMsgRqst.ToXMLString)
 
-            IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
-            If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                log.Debug(IdoMsgsetResp.ToXMLString)
-                respList = IdoMsgsetResp.ResponseList.GetAt(0)
-                If respList.StatusCode = 0 Then
+            responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
+            If Not responseMsgSet.ResponseList Is Nothing Then
+                log.Debug(responseMsgSet.ToXMLString)
+                response = responseMsgSet.ResponseList.GetAt(0)
+                If response.StatusCode = 0 Then
                     'response successfully received
-                    filteredBills = CType(respList.Detail, IVendorCreditRetList)
+                    filteredBills = CType(response.Detail, IVendorCreditRetList)
                     xfer = New BillTransaction
                     If Not filteredBills Is Nothing Then
                         For index = 0 To filteredBills.Count - 1
@@ -716,8 +716,8 @@ Partial Public Class QBProvider
         Dim query As IVendorCreditQuery
         Dim tblBills As BillsDataTable
         Dim QBMsgRqst As IMsgSetRequest
-        Dim IdoMsgsetResp As IMsgSetResponse
-        Dim respList As IResponse
+        Dim responseMsgSet As IMsgSetResponse
+        Dim response As IResponse
 
         Dim index As Integer
 
@@ -752,13 +752,13 @@ Partial Public Class QBProvider
 
             log.Debug(QBMsgRqst.ToXMLString)
 
-            IdoMsgsetResp = QBSessionMgr.DoRequests(QBMsgRqst)
-            If Not IdoMsgsetResp.ResponseList Is Nothing Then
-                log.Debug(IdoMsgsetResp.ToXMLString)
-                respList = IdoMsgsetResp.ResponseList.GetAt(0)
-                If respList.StatusCode = 0 Then
+            responseMsgSet = QBSessionMgr.DoRequests(QBMsgRqst)
+            If Not responseMsgSet.ResponseList Is Nothing Then
+                log.Debug(responseMsgSet.ToXMLString)
+                response = responseMsgSet.ResponseList.GetAt(0)
+                If response.StatusCode = 0 Then
                     'response successfully received
-                    filteredBills = CType(respList.Detail, IVendorCreditRetList)
+                    filteredBills = CType(response.Detail, IVendorCreditRetList)
                     xfer = New BillTransaction
                     If Not filteredBills Is Nothing Then
                         For index = 0 To filteredBills.Count - 1

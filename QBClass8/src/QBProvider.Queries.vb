@@ -109,16 +109,16 @@ Partial Public Class QBProvider
             Dim custDT As New CustomersDataTable
             Dim acctNumber As String
             Dim IDX, IDX2 As Integer
-            Dim ExtDone As Boolean = True
+            Dim morePages As Boolean = True
             ' "!" sorts before digits and letters, so the first request's name range starts at the
             ' front of the list. After each page this holds the last top-level name read, and the
             ' next page starts from there.
             Dim NextName As String = "!"
 
-            ' The loop runs again only while ExtDone is True, so True means another page is
+            ' The loop runs again only while morePages is True, so True means another page is
             ' wanted. Only the QBOE branch below can set it back to True, so against the desktop
             ' product the body runs exactly once.
-            While ExtDone
+            While morePages
                 If QBSessionMgr Is Nothing Then
                     Throw New System.Exception("Connection to QB required for QB payee retrieval")
                 End If
@@ -183,7 +183,6 @@ Partial Public Class QBProvider
                                 NextName = custRet.Name.GetValue()
 
                                 Dim CustRow As CustomersRow = custDT.NewCustomersRow
-                                '207433-152296 QB CUSTOMERS NOT SHOWING IN BILL SCREEN
                                 With CustRow
                                     .Name = custRet.Name.GetValue
                                     .FullName = custRet.FullName.GetValue
@@ -244,12 +243,12 @@ Partial Public Class QBProvider
                     ' The next pass then asks for names from NextName on. Any other count, or the
                     ' desktop product, ends the loop.
                     If Not customerRetList Is Nothing And customerRetList.Count = 1000 And IsQBOE() Then
-                        ExtDone = True
+                        morePages = True
                     Else
-                        ExtDone = False
+                        morePages = False
                     End If
                 Else
-                    ExtDone = False
+                    morePages = False
                 End If
             End While
 
@@ -396,8 +395,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the expense accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetExpAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atExpense)
-        Return accts
+        Return GetAccts(ENAccountType.atExpense)
     End Function
 
     ''' <summary>
@@ -406,8 +404,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the other expense accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetOtherExpAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherExpense)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherExpense)
     End Function
 
     ''' <summary>
@@ -417,8 +414,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the income accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetIncAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atIncome)
-        Return accts
+        Return GetAccts(ENAccountType.atIncome)
     End Function
 
 
@@ -429,13 +425,11 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the other income accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetOtherIncAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherIncome)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherIncome)
     End Function
 
     Public Overrides Function GetOtherCurrentLiabAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherCurrentLiability)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherCurrentLiability)
     End Function
 
     ''' <summary>
@@ -445,8 +439,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the other current liability accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetOtherCurrentAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherCurrentLiability)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherCurrentLiability)
     End Function
 
     ''' <summary>
@@ -456,12 +449,10 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the other asset accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetOtherAssetsAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherAsset)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherAsset)
     End Function
     Public Overrides Function GetNonPostingAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atNonPosting)
-        Return accts
+        Return GetAccts(ENAccountType.atNonPosting)
     End Function
 
     ''' <summary>
@@ -471,8 +462,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the long liability accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetLongLiabAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atLongTermLiability)
-        Return accts
+        Return GetAccts(ENAccountType.atLongTermLiability)
     End Function
 
     ''' <summary>
@@ -482,8 +472,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the fixed asset accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetFixedAssetAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atFixedAsset)
-        Return accts
+        Return GetAccts(ENAccountType.atFixedAsset)
     End Function
 
     ''' <summary>
@@ -493,8 +482,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the equity accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetEquityAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atEquity)
-        Return accts
+        Return GetAccts(ENAccountType.atEquity)
     End Function
 
     ''' <summary>
@@ -503,8 +491,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the cost of goods sold accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetCGSAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atCostOfGoodsSold)
-        Return accts
+        Return GetAccts(ENAccountType.atCostOfGoodsSold)
     End Function
 
     ''' <summary>
@@ -515,8 +502,7 @@ Partial Public Class QBProvider
     ''' <remarks></remarks>
     Public Overrides Function GetCurrentAssetAccts() As AccountsDataTable
         ' Current assets are queried with the "other current asset" type.
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atOtherCurrentAsset)
-        Return accts
+        Return GetAccts(ENAccountType.atOtherCurrentAsset)
     End Function
 
     ''' <summary>
@@ -643,8 +629,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing A/R accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetARAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atAccountsReceivable)
-        Return accts
+        Return GetAccts(ENAccountType.atAccountsReceivable)
     End Function
 
     ''' <summary>
@@ -654,8 +639,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the A/P accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetAPAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atAccountsPayable)
-        Return accts
+        Return GetAccts(ENAccountType.atAccountsPayable)
     End Function
 
     ''' <summary>
@@ -665,8 +649,7 @@ Partial Public Class QBProvider
     ''' <returns>Account table containing the credit card accounts.</returns>
     ''' <remarks></remarks>
     Public Overrides Function GetCreditCardAccts() As AccountsDataTable
-        Dim accts As AccountsDataTable = GetAccts(ENAccountType.atCreditCard)
-        Return accts
+        Return GetAccts(ENAccountType.atCreditCard)
     End Function
 
     ''' <summary>

@@ -21,7 +21,7 @@ Partial Public Class QBProvider
             Dim openBalance As Decimal
             Dim className As String
             Dim amountPaid As Decimal
-            Dim customer As String
+            Dim arAccount As String
             Dim totalAmount As Decimal
             Dim dueDate As String
             Dim refNumber As String
@@ -63,9 +63,7 @@ Partial Public Class QBProvider
             For index = 0 To invoiceRetList.Count - 1
                 invoiceRet = invoiceRetList.GetAt(index)
                 txnID = invoiceRet.TxnID.GetValue
-                ' The "customer" variable holds the A/R account full name, not the customer. The
-                ' customer's name is in qbInvoiceCustomer.
-                customer = invoiceRet.ARAccountRef.FullName.GetValue
+                arAccount = invoiceRet.ARAccountRef.FullName.GetValue
                 txnDate = invoiceRet.TxnDate.GetValue
                 ' Optional fields come back as Nothing when QuickBooks omits them, so each is
                 ' checked before GetValue and stored as "" when absent.
@@ -117,7 +115,7 @@ Partial Public Class QBProvider
                 End If
                 ' qbInvoiceCustomer fills two columns and the A/R account name fills another.
                 ' Every row is marked "SUCCESS" and typed as InvoiceTypes.Invoice.
-                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), amountPaid, refNumber, poNumber, txnDate, customer, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, totalAmount, openBalance, "", InvoiceTypes.Invoice.ToString)
+                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), amountPaid, refNumber, poNumber, txnDate, arAccount, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, totalAmount, openBalance, "", InvoiceTypes.Invoice.ToString)
             Next
             Return customerOpenInvoicesTable
 
@@ -490,7 +488,6 @@ Partial Public Class QBProvider
     ''' Returns only bank-type accounts, using the shared GetAccts lookup.
     ''' </summary>
     Public Overrides Function GetBankAccts() As CommonTables.AccountsDataTable
-        Dim accts As CommonTables.AccountsDataTable = GetAccts(QBFC8Lib.ENAccountType.atBank)
-        Return accts
+        Return GetAccts(QBFC8Lib.ENAccountType.atBank)
     End Function
 End Class

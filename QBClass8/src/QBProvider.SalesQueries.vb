@@ -23,7 +23,7 @@ Partial Public Class QBProvider
             If QBSessionMgr Is Nothing Then Throw New Exception("Connection to QB required for QB Bill Retrieval")
             Dim invoiceDS As New CommonTables.InvoiceDataTable
             Dim msgSet As IMsgSetRequest
-            Dim bill As ICreditMemoQuery
+            Dim creditMemoQuery As ICreditMemoQuery
             Dim respMsgSet As IMsgSetResponse
             Dim response As IResponse
             Dim appliedamount As Decimal
@@ -33,15 +33,15 @@ Partial Public Class QBProvider
             ' instead of halting the message set. That status is what the code inspects after
             ' the call.
             msgSet.Attributes.OnError = ENRqOnError.roeContinue
-            bill = msgSet.AppendCreditMemoQueryRq
+            creditMemoQuery = msgSet.AppendCreditMemoQueryRq
             'Add Filter
             If filter.Equals("Customer") Then
                 ' FullNameList matches only the listed names, so sub-customers are not
                 ' included. The invoice and sales receipt queries use FullNameWithChildren
                 ' instead.
-                bill.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList.Add(filtervalue)
+                creditMemoQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList.Add(filtervalue)
             ElseIf filter.Equals("RefNumber") Then
-                bill.ORTxnQuery.RefNumberList.Add(filtervalue)
+                creditMemoQuery.ORTxnQuery.RefNumberList.Add(filtervalue)
             End If
             log.Debug(msgSet.ToXMLString)
             ' DoRequests sends the whole message set to QuickBooks and returns only once the
@@ -66,7 +66,7 @@ Partial Public Class QBProvider
                 Dim ret As ICreditMemoRet
                 Dim txnid As String
                 Dim customer As String
-                Dim vendor As String
+                Dim arAccount As String
                 Dim txndate As String
                 Dim originalamount As Decimal
                 Dim classref As String
@@ -82,8 +82,8 @@ Partial Public Class QBProvider
                 For i1 = 0 To rs.Count - 1
                     ret = rs.GetAt(i1)
                     txnid = ret.TxnID.GetValue()
-                    ' The A/R account name travels in the vendor slot of the row.
-                    vendor = ret.ARAccountRef.FullName.GetValue()
+                    ' The A/R account name travels in the ARAccount column of the row.
+                    arAccount = ret.ARAccountRef.FullName.GetValue()
 
                     ' The Date is converted implicitly to String, so its text follows the
                     ' current culture.
@@ -153,7 +153,7 @@ Partial Public Class QBProvider
                     ' Arguments are positional and follow InvoiceDataTable's column order. The
                     ' customer name is passed twice, once in the customer slot and again after
                     ' classref.
-                    invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), originalamount, refnumber, ponumber, txndate, vendor,
+                    invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), originalamount, refnumber, ponumber, txndate, arAccount,
                                             txnid, classref, customer,
                                             "SUCCESS", "",
                                             memo, False, False, "",
@@ -183,22 +183,22 @@ Partial Public Class QBProvider
             If QBSessionMgr Is Nothing Then Throw New Exception("Connection to QB required for QB Bill Retrieval")
             Dim creditMemoDS As New CommonTables.InvoiceDataTable
             Dim msgSet As IMsgSetRequest
-            Dim bill As ICreditMemoQuery
+            Dim creditMemoQuery As ICreditMemoQuery
             Dim respMsgSet As IMsgSetResponse
             Dim response As IResponse
             msgSet = GetLatestMsgSetRequest()
             msgSet.Attributes.OnError = ENRqOnError.roeContinue
-            bill = msgSet.AppendCreditMemoQueryRq
+            creditMemoQuery = msgSet.AppendCreditMemoQueryRq
             'Add Filter
             If filter.Equals("Customer") Then
-                bill.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList.Add(filtervalue)
+                creditMemoQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList.Add(filtervalue)
             ElseIf filter.Equals("RefNumber") Then
-                bill.ORTxnQuery.RefNumberList.Add(filtervalue)
+                creditMemoQuery.ORTxnQuery.RefNumberList.Add(filtervalue)
             End If
             ' Both ends of the range are always set, since the parameters are non-nullable
             ' Dates.
-            bill.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(startdate)
-            bill.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(enddate)
+            creditMemoQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.FromTxnDate.SetValue(startdate)
+            creditMemoQuery.ORTxnQuery.TxnFilter.ORDateRangeFilter.TxnDateRangeFilter.ORTxnDateRangeFilter.TxnDateFilter.ToTxnDate.SetValue(enddate)
             log.Debug(msgSet.ToXMLString)
             respMsgSet = Me.QBSessionMgr.DoRequests(msgSet)
             If respMsgSet.ResponseList Is Nothing Then
@@ -276,8 +276,8 @@ Partial Public Class QBProvider
                     ' the same one ToString wrote with.
                     invoicerow.OrigAmt = -Decimal.Parse(ret.TotalAmount.GetValue.ToString)
                     ' With DueAmt fixed at 0 this is the negation of OrigAmt, e.g. 0 -
-                    ' (-250.00) = 250.00, stored through its text form.
-                    invoicerow.AppliedAmt = (invoicerow.DueAmt - invoicerow.OrigAmt).ToString
+                    ' (-250.00) = 250.00.
+                    invoicerow.AppliedAmt = (invoicerow.DueAmt - invoicerow.OrigAmt)
                     creditMemoDS.AddInvoiceRow(invoicerow)
                 Next
             End If
@@ -367,7 +367,7 @@ Partial Public Class QBProvider
          CommonTables.InvoiceDataTable
         log.Debug("Enter:" + System.Reflection.MethodBase.GetCurrentMethod.Name)
         Dim customer As String
-        Dim vendor As String
+        Dim arAccount As String
         Dim originalamount As Decimal
         Dim appliedamoutn As Decimal
         Dim classref As String
@@ -423,7 +423,7 @@ Partial Public Class QBProvider
             For i1 = 0 To rs.Count - 1
                 ret = rs.GetAt(i1)
                 txnid = ret.TxnID.GetValue()
-                vendor = ret.ARAccountRef.FullName.GetValue()
+                arAccount = ret.ARAccountRef.FullName.GetValue()
 
                 txndate = ret.TxnDate.GetValue
 
@@ -491,7 +491,7 @@ Partial Public Class QBProvider
                 newinvoicerow = invoiceDS.NewInvoiceRow
 
                 invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
-                                        txndate, vendor, txnid, classref, customer,
+                                        txndate, arAccount, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",
                                         shipmethod, amountdue, originalamount, "", "Invoice")
@@ -514,7 +514,7 @@ Partial Public Class QBProvider
           CommonTables.InvoiceDataTable
         log.Debug("Enter:" + System.Reflection.MethodBase.GetCurrentMethod.Name)
         Dim customer As String
-        Dim vendor As String
+        Dim arAccount As String
         Dim originalamount As Decimal
         Dim appliedamoutn As Decimal
         Dim classref As String
@@ -571,7 +571,7 @@ Partial Public Class QBProvider
             For i1 = 0 To rs.Count - 1
                 ret = rs.GetAt(i1)
                 txnid = ret.TxnID.GetValue()
-                vendor = ret.ARAccountRef.FullName.GetValue()
+                arAccount = ret.ARAccountRef.FullName.GetValue()
 
                 txndate = ret.TxnDate.GetValue
 
@@ -635,7 +635,7 @@ Partial Public Class QBProvider
 
 
                 invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
-                                        txndate, vendor, txnid, classref, customer,
+                                        txndate, arAccount, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",
                                         shipmethod, amountdue, originalamount, "", InvoiceTypes.Invoice.ToString())
@@ -657,7 +657,7 @@ Partial Public Class QBProvider
     Public Overrides Function GetSalesReceipts(ByVal filter As String, ByVal filtervalue As String, ByVal startdate As Date, ByVal enddate As Date) As CommonTables.InvoiceDataTable
         log.Debug("Enter:" + System.Reflection.MethodBase.GetCurrentMethod.Name)
         Dim customer As String
-        Dim vendor As String
+        Dim depositAccount As String
         Dim originalamount As Decimal
         Dim appliedamoutn As Decimal
         Dim classref As String
@@ -708,9 +708,9 @@ Partial Public Class QBProvider
             For i1 = 0 To rs.Count - 1
                 ret = rs.GetAt(i1)
                 txnid = ret.TxnID.GetValue()
-                ' For sales receipts the deposit account name takes the vendor slot that
+                ' For sales receipts the deposit account name takes the ARAccount column that
                 ' invoices fill with the A/R account.
-                vendor = ret.DepositToAccountRef.FullName.GetValue()
+                depositAccount = ret.DepositToAccountRef.FullName.GetValue()
 
                 txndate = ret.TxnDate.GetValue
 
@@ -778,7 +778,7 @@ Partial Public Class QBProvider
                 ' InvoiceDataTable. The third slot gets the applied amount here, but the
                 ' original total in the credit memo mapping.
                 invoiceDS.AddInvoiceRow(customer, If(duedate = "", Nothing, CDate(duedate)), appliedamoutn, refnumber, ponumber,
-                                        txndate, vendor, txnid, classref, customer,
+                                        txndate, depositAccount, txnid, classref, customer,
                                         "SUCCESS", "",
                                         memo, False, False, "",
                                         shipmethod, amountdue, originalamount, paymentmethod, InvoiceTypes.SalesReceipt.ToString())

@@ -409,16 +409,13 @@ ErrorHandler:
 
 	Public Function IsSimpleStart() As Boolean
 		' The edition checks need an exact name. The connect code uses Contains for Simple Start.
-		Dim ret As Boolean = QBVersion.Equals("QuickBooks Simple Start")
-		Return ret
+		Return QBVersion.Equals("QuickBooks Simple Start")
 	End Function
     Public Function IsQBOE() As Boolean
-        Dim ret As Boolean = QBVersion.Equals("QuickBooks Online Edition")
-        Return ret
+        Return QBVersion.Equals("QuickBooks Online Edition")
     End Function
     Public Overrides Function SupportsPayments() As Boolean
-        Dim ret As Boolean = True
-		Return ret
+		Return True
 	End Function
 
 #End Region
@@ -426,14 +423,11 @@ ErrorHandler:
 
 #Region "Public Overridables"
     Public Function SupportsDeposits() As Boolean
-        Dim ret As Boolean
-        ret = Me.QBVersion.Equals("QuickBooks Online Edition") = False
-        Return ret
+        Return Me.QBVersion.Equals("QuickBooks Online Edition") = False
     End Function
 	Public Overrides Function SupportsBillPayments() As Boolean
         ' Bill payments are off for Online Edition and Simple Start.
-        Dim ret As Boolean = Not (QBVersion.Equals("QuickBooks Online Edition") Or QBVersion.Equals("QuickBooks Simple Start"))
-		Return ret
+		Return Not (QBVersion.Equals("QuickBooks Online Edition") Or QBVersion.Equals("QuickBooks Simple Start"))
 	End Function
 
     Public Overrides Function GetBankTransTypes() As ArrayList
@@ -488,27 +482,27 @@ ErrorHandler:
             End If
 
             tbl = New BillsDataTable
-            Dim casMessageSetRequest As IMsgSetRequest
-            casMessageSetRequest = GetLatestMsgSetRequest()
+            Dim requestMsgSet As IMsgSetRequest
+            requestMsgSet = GetLatestMsgSetRequest()
             ' Processing stops at the first error in the request set. Only one query is appended
             ' here.
-            casMessageSetRequest.Attributes.OnError = ENRqOnError.roeStop
+            requestMsgSet.Attributes.OnError = ENRqOnError.roeStop
             Dim billToPayQueryRq As IBillToPayQuery
-            billToPayQueryRq = casMessageSetRequest.AppendBillToPayQueryRq()
+            billToPayQueryRq = requestMsgSet.AppendBillToPayQueryRq()
             ' Bills are selected by the payee's full name.
             billToPayQueryRq.PayeeEntityRef.FullName.SetValue(iPayee)
 
             'Execute the query request in QuickBooks
-            log.Debug(casMessageSetRequest.ToXMLString)
-            Dim casMessageSetResponse As IMsgSetResponse
-            casMessageSetResponse = QBSessionMgr.DoRequests(casMessageSetRequest)
+            log.Debug(requestMsgSet.ToXMLString)
+            Dim responseMsgSet As IMsgSetResponse
+            responseMsgSet = QBSessionMgr.DoRequests(requestMsgSet)
 
             'Process the query response from QuickBooks
-            If casMessageSetResponse.ResponseList Is Nothing Then
+            If responseMsgSet.ResponseList Is Nothing Then
                 Return Nothing
             End If
 
-            retDetail = casMessageSetResponse.ResponseList.GetAt(0)
+            retDetail = responseMsgSet.ResponseList.GetAt(0)
 
             retList = retDetail.Detail
             'If the ZERO_DETAIL option has been set
