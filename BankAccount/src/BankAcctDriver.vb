@@ -46,10 +46,12 @@ Public Class BankAcctDriver
         Dim AcctTranTB As New VelvoTix.CommonClasses.CommonTables.BankTransactionsDataTable
         Dim iStartDate As Date
         Dim iEndDate As Date
-        ' Only the generic branch below updates the count and date labels. After a NatCity or
-        ' FileFormat import they keep the values from an earlier run.
+        ' The NatCity, FileFormat and generic branches below update the count and date labels.
         If ComboBox1.Text.Equals("NatCity") Then
             NatCityNCC._ParseNatCityNCCFile(FileNameTB.Text, "Checking", AcctTranTB, iStartDate, iEndDate)
+            Nbr.Text = AcctTranTB.Rows.Count.ToString
+            EndDate.Text = iEndDate.ToString
+            StartDate.Text = iStartDate.ToString
             ImportDGV.DataSource = AcctTranTB
 
         ElseIf ComboBox1.Text.Equals("BofA-RDC") Then
@@ -60,6 +62,9 @@ Public Class BankAcctDriver
             ' ucbFileFormats.Value is the FileName column of the chosen mapping row, because the
             ' constructor sets ValueMember to "FileName".
             ExcelFile._CCParseExcelFile(FileNameTB.Text, "Checking", AcctTranTB, iStartDate, iEndDate, Me.ucbFileFormats.Value)
+            Nbr.Text = AcctTranTB.Rows.Count.ToString
+            EndDate.Text = iEndDate.ToString
+            StartDate.Text = iStartDate.ToString
             ImportDGV.DataSource = AcctTranTB
         Else
             myBankTranSTr = New BankAccountTransactions("Checking", Me.FileNameTB.Text, EVRETIX_I_W_FileType, EVRETIX_I_W_QIFDateFormat, "", False)
