@@ -215,6 +215,7 @@ Module ActImportUIProcess
         _PayeeList = Nothing
         _VendorList = Nothing
         _UndepositedFunds = Nothing
+        _dvPayees = Nothing
         ' The caches are cleared before the forms reset, so each form reloads from the current
         ' company. DoEvents between calls lets the UI process messages while each form reloads.
         fmAccountSel.ResetQBData()
@@ -374,15 +375,16 @@ Module ActImportUIProcess
 
         Try
 
+            ' get first row     
+            Dim Rowview As DataRowView = SoftView(0)
+
+            ' SoftView is a live view of the company table, so a row added above in this call
+            ' appears here. This line needs at least one row for the config.
+            row = Rowview.Row
+
             ' An existing provider is reused. A provider is only built here on the first call, or
             ' after CloseAcctSoftware has set it to Nothing.
             If GAcctSoftProvider Is Nothing Then
-                ' get first row     
-                Dim Rowview As DataRowView = SoftView(0)
-
-                ' SoftView is a live view of the company table, so a row added above in this call
-                ' appears here. This line needs at least one row for the config.
-                row = Rowview.Row
 
                 ' A Version containing the online edition name selects the OAuth2 provider. Any
                 ' other Version goes through the desktop factory.
@@ -516,9 +518,9 @@ Module ActImportUIProcess
             _CurrentSettings = DirectCast(iview.Item(0).Row, ImportSettingsRow)
 
         Catch ex As Exception
-            ' Other errors are only logged. _CurrentSettings keeps its earlier value, which may be
-            ' Nothing, and code reading CurrentSettings then fails.
+            ' Other errors are logged and passed on to the caller.
             Logger.log.Error("Error initializing configuration settings.", ex)
+            Throw
         End Try
         Logger.log.Debug("Exit:" & MethodBase.GetCurrentMethod.Name)
 
@@ -1414,7 +1416,7 @@ Module ActImportUIProcess
                 Dim vv As New DataView(VendorList)
                 payeename = FilterSafeString(payeename)
                 'get account number
-                vv.RowFilter = "FullName like '" & FilterSafeString(payeename) & "'"
+                vv.RowFilter = "FullName like '" & payeename & "'"
                 If vv.Count > 0 Then
                     Return vv.Item(0)("PrefillAccount").ToString
                 Else
@@ -1736,6 +1738,7 @@ Module ActImportUIProcess
         ' DoWork shows a processing form until cancellation is requested. Each message box below
         ' is preceded by CancelAsync so the form hides, then followed by RunWorkerAsync to show it
         ' again.
+        RemoveHandler bkWorker.DoWork, AddressOf bkWorkder_DoWork
         AddHandler bkWorker.DoWork, AddressOf bkWorkder_DoWork
         bkWorker.WorkerSupportsCancellation = True
         Dim hasBillPayment As Boolean = False
@@ -2060,6 +2063,7 @@ Module ActImportUIProcess
     Public Sub ImportCustomers(ByVal filename As String, ByVal csvFormatFileName As String, CustomersAdded As ArrayList)
         Logger.log.Debug("Enter import vendor import from file")
 
+        RemoveHandler bkWorker.DoWork, AddressOf bkWorkder_DoWork
         AddHandler bkWorker.DoWork, AddressOf bkWorkder_DoWork
         bkWorker.WorkerSupportsCancellation = True
         Try
@@ -2068,7 +2072,7 @@ Module ActImportUIProcess
             Dim FileContent As New CustomersDataTable
 
             Dim customers As New ArrayList
-            CustomersAdded = New ArrayList
+            If CustomersAdded Is Nothing Then CustomersAdded = New ArrayList
             CSVFile.GenericParseCSVFile(filename, FileContent, csvFormatFileName)
             GAcctSoftProvider.GetPrivateData = True
 
