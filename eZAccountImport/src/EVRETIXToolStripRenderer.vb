@@ -18,8 +18,9 @@ Friend Class EVRETIXToolStripRenderer
     Protected Overrides Sub OnRenderMenuItemBackground(ByVal e As System.Windows.Forms.ToolStripItemRenderEventArgs)
         If (e.Item.Selected And e.Item.BackColor = selectedForeColor) Then
             Dim rc As New Rectangle(Point.Empty, e.Item.Size)
-            Dim b As Brush = New SolidBrush(Color.LightBlue)
-            e.Graphics.FillRectangle(b, rc)
+            Using b As Brush = New SolidBrush(Color.LightBlue)
+                e.Graphics.FillRectangle(b, rc)
+            End Using
         End If
 
     End Sub
