@@ -270,7 +270,8 @@ Module StartUp
 
 
         Catch ex1 As Exception
-            CommonClasses.Logger.log.Info("Exception thrown in the main startup.", ex1)
+            CommonClasses.Logger.log.Error("Exception thrown in the main startup.", ex1)
+            MessageBox.Show("The application could not start." & Chr(13) & Chr(13) & ex1.Message, "Startup Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             processingForm.Hide()
