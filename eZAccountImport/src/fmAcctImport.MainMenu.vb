@@ -38,12 +38,16 @@ Partial Public Class fmAcctImport
         ' ReloadQBData runs synchronously on the UI thread. Refresh forces the notice to paint
         ' before the message loop is blocked.
         Dim frmProcessing As New fmProcessing
-        frmProcessing.SetText(AppConfig.GAcctImpConfig.ServiceName, "Reading Data...     Please Wait.")
-        frmProcessing.Activate()
-        frmProcessing.Show()
-        frmProcessing.Refresh()
-        ActImportUIProcess.ReloadQBData()
-        frmProcessing.Hide()
+        Try
+            frmProcessing.SetText(AppConfig.GAcctImpConfig.ServiceName, "Reading Data...     Please Wait.")
+            frmProcessing.Activate()
+            frmProcessing.Show()
+            frmProcessing.Refresh()
+            ActImportUIProcess.ReloadQBData()
+        Finally
+            frmProcessing.Close()
+            frmProcessing.Dispose()
+        End Try
         Logger.log.Debug("Exit:" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
     End Sub
 
