@@ -229,9 +229,10 @@ Partial Public Class fmPreferences
             ' open.
             Me.Hide()
         Catch ex As Exception
-            ' Errors are only logged, and the user sees no message. Assignments made before the
+            ' Errors are logged and shown to the user. Assignments made before the
             ' failing step remain in effect in memory.
             log.Error("Error saving preferences. ", ex)
+            MsgBox("Your settings could not be saved: " & ex.Message, MsgBoxStyle.Critical, "Error")
 
         End Try
         log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod().Name)
