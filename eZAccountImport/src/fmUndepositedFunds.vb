@@ -84,11 +84,11 @@ Public Class fmUndepositedFunds
         End If
 
 
+        _dvUndepositedFunds.RowFilter = "Amount > 0.0"
         If _dvUndepositedFunds.Count = 0 Then
             MsgBox("There are no undeposited funds transactions to apply to deposit.", MsgBoxStyle.Information)
             Return False
         Else
-            _dvUndepositedFunds.RowFilter = ""
             Return True
         End If
 
@@ -101,7 +101,9 @@ Public Class fmUndepositedFunds
             Dim dvSplits As New DataView(fmSplit.dtSplits)
 
             ' Checked rows are appended to the split table as Undeposited Funds lines.
+            dvSplits.RowFilter = "TxnID like '" & r.Cells("TxnID").Value.ToString() & "'"
             If CBool(r.Cells("Apply").Value) Then
+                If dvSplits.Count > 0 Then Continue For
                 Dim drTrans As BankTransactionsRow
                 drTrans = fmSplit.dtSplits.NewBankTransactionsRow
                 drTrans.TranDate = CDate(r.Cells("TranDate").Value)
