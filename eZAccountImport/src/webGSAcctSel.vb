@@ -55,7 +55,7 @@ Public Class webGSAcctSel
         If IsNothing(wbAcctSel.Document) = False Then
             If IsNothing(wbAcctSel.Document.GetElementById("cbxDontShow")) = False Then
 
-                If wbAcctSel.Document.GetElementById("cbxDontShow").GetAttribute("Value") = "on" Then
+                If String.Equals(wbAcctSel.Document.GetElementById("cbxDontShow").GetAttribute("checked"), "True", StringComparison.OrdinalIgnoreCase) Then
                     My.Settings.DisplaygsReview = False
                     My.Settings.Save()
                 End If
