@@ -46,10 +46,12 @@ Public Class webGSImport
 
         Dim htmlDoc As HtmlDocument = CType(sender, WebBrowser).Document
 
-        ' Every page loaded here must carry hdnStatus, and hdnAction as well on success;
+        ' A page loaded here may lack hdnStatus or hdnAction;
         ' GetElementById returns Nothing for a missing id.
-        If (htmlDoc.GetElementById("hdnStatus").GetAttribute("Value") = "Success") Then
-            If htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "DontShow" Then
+        Dim statusElement As HtmlElement = htmlDoc.GetElementById("hdnStatus")
+        Dim actionElement As HtmlElement = htmlDoc.GetElementById("hdnAction")
+        If statusElement IsNot Nothing AndAlso statusElement.GetAttribute("Value") = "Success" Then
+            If actionElement IsNot Nothing AndAlso actionElement.GetAttribute("Value") = "DontShow" Then
                 My.Settings.DisplayImport = False
                 My.Settings.Save()
             End If
@@ -63,7 +65,7 @@ Public Class webGSImport
         ' Document is Nothing until a page has loaded, and the current page may have no checkbox.
         If Not wbImport.Document Is Nothing Then
             If Not wbImport.Document.GetElementById("cbxDontShow") Is Nothing Then
-                If wbImport.Document.GetElementById("cbxDontShow").GetAttribute("Value") = "on" Then
+                If String.Equals(wbImport.Document.GetElementById("cbxDontShow").GetAttribute("checked"), "True", StringComparison.OrdinalIgnoreCase) Then
                     'Set user option to not show form.
                     My.Settings.DisplayImport = False
                     My.Settings.Save()
