@@ -9,7 +9,7 @@ Public Class webHelp
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-
+        InitializeConfig()
     End Sub
     ''' <summary>
     ''' Sets the form title
