@@ -91,9 +91,9 @@ Public Class webRegistration
             End If
 
 
-            ' Every page that is not cancelled must carry hdnAction, and any value other than
-            ' "Registered" or "Exit" leaves the form open.
-            If htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "Registered" Then
+            ' A page without hdnAction, or with any value other than "Registered" or "Exit",
+            ' leaves the form open.
+            If htmlDoc.GetElementById("hdnAction") IsNot Nothing AndAlso htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "Registered" Then
                 Dim addr As New Address
                 addr.SetFullAddress("", "", "", "", "", "")
                 Dim busInfo As CommonStructs.BusinessRegInfo
@@ -147,7 +147,7 @@ Public Class webRegistration
 
                 Me.Hide()
 
-            ElseIf (htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "Exit") Then
+            ElseIf htmlDoc.GetElementById("hdnAction") IsNot Nothing AndAlso (htmlDoc.GetElementById("hdnAction").GetAttribute("Value") = "Exit") Then
                 ' ExitApp is set before hiding so the caller sees it as soon as the form goes
                 ' away.
                 ExitApp = True
