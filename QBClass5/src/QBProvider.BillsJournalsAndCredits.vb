@@ -326,7 +326,7 @@ Partial Public Class QBProvider
         ' the COM object lacks the member, the call throws at that point rather than at
         ' compile time.
         If iIncludeVAT Then : CType(creditMemo, Object).IsTaxIncluded.SetValue(True) : End If
-        If invoice.SalesTaxRef.ToString.Length > 0 Then CType(creditMemo, Object).SalesTaxCodeRef.SetValue(invoice.SalesTaxRef)
+        If invoice.SalesTaxRef.ToString.Length > 0 Then CType(creditMemo, Object).SalesTaxCodeRef.FullName.SetValue(invoice.SalesTaxRef)
 
         Dim avFilteredView = New DataView(addresses)
         ' LIKE without wildcards matches the whole value. Only the first Shipping row is used.
