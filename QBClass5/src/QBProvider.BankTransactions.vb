@@ -46,7 +46,7 @@ Partial Public Class QBProvider
             ' A single deposit line is built from the row's own fields only when there are no item
             ' lines and an Account is given. Every other case reads the lines from TranItems as
             ' XML.
-            If (String.IsNullOrEmpty(iBankTran.TranItems) And (iBankTran.Account.ToString.Length > 0)) Then
+            If (String.IsNullOrEmpty(iBankTran.TranItems) AndAlso (iBankTran.Account.ToString.Length > 0)) Then
 
                 depositLineAdd = depositAdd.DepositLineAddList.Append
 
