@@ -161,8 +161,8 @@ Partial Public Class QBProvider
                             ' Fields with no value are skipped entirely, so the wrapper may be
                             ' empty.
                             If Not iDataExtRet.DataExtValue Is Nothing Then
-                                row.DataExtensions = row.DataExtensions & "<" & iDataExtRet.DataExtName.GetValue & ">" & iDataExtRet.DataExtValue.GetValue.ToString & "</" & _
-                                                        iDataExtRet.DataExtName.GetValue & ">" & vbCrLf
+                                row.DataExtensions = row.DataExtensions & "<" & System.Xml.XmlConvert.EncodeLocalName(iDataExtRet.DataExtName.GetValue) & ">" & System.Security.SecurityElement.Escape(iDataExtRet.DataExtValue.GetValue.ToString) & "</" & _
+                                                        System.Xml.XmlConvert.EncodeLocalName(iDataExtRet.DataExtName.GetValue) & ">" & vbCrLf
                             End If
                         Next
                         row.DataExtensions = row.DataExtensions & "</DataExtensions>" & vbCrLf
