@@ -16,6 +16,7 @@ Partial Public Class QBProvider
     Private QBXMLVersion As String
 
     Private QBTranTypes As ArrayList
+    Private QBCCTranTypes As ArrayList
 
     Private AppName As String
 
@@ -148,7 +149,8 @@ Partial Public Class QBProvider
         End If
         AppName = iApplicationName
         QBSessionMgr.OpenConnection2("", iApplicationName, conntype)
-        QBConnected = True
+        ' No session is begun here; BeginSession sets QBConnected.
+        QBConnected = False
 
         Exit Sub
 ErrorHandler:
@@ -171,6 +173,7 @@ ErrorHandler:
     Private Sub ConnectToQB(ByVal iApplicationName As String)
 
         log.Debug("Enter:" & Reflection.MethodBase.GetCurrentMethod().Name)
+        Dim sessionBegun As Boolean = False
         On Error GoTo ErrorHandler
         QBSessionMgr = New QBFC5.QBSessionManagerClass()
         Dim authflags As Long = 0
@@ -209,28 +212,47 @@ ErrorHandler:
         ' Only this constructor path begins a session at once; the connection and session are
         ' both open before the version check.
         QBSessionMgr.BeginSession("", QBFC5.ENOpenMode.omDontCare)
+        sessionBegun = True
 
         QBXMLVersion = QBFCLatestVersion(QBSessionMgr)
         QBConnected = True
 
-        ' QBConnected is already True when this throws, so Dispose will still end the session.
+        ' The session and connection are released before the typed exception is thrown.
         If QBXMLVersion < "2.1" Then
+            On Error GoTo 0
+            ReleaseQBConnection(True)
             Throw New AcctingBaseClass.AcctSoftCommon.InvalidAcctSoftVersion()
         End If
         Exit Sub
 ErrorHandler:
+        Dim errNumber As Integer = Err.Number
+        Dim errDescription As String = Err.Description
         log.Error("Exit:" & Reflection.MethodBase.GetCurrentMethod().Name & " ErrorNumber: " & Err.Number & " Description:" & Err.Description)
-        If (Err.Number = -2147220458) Then
+        ReleaseQBConnection(sessionBegun)
+        If (errNumber = -2147220458) Then
             Throw New AcctingBaseClass.AcctSoftCommon.AcctNotRunningException()
-        ElseIf (Err.Number = -2147220472) Then
+        ElseIf (errNumber = -2147220472) Then
             Throw New AcctingBaseClass.AcctSoftCommon.AcctNotRunningException()
-        ElseIf (Err.Number = -2147220446) Then
+        ElseIf (errNumber = -2147220446) Then
             Throw New AcctingBaseClass.AcctSoftCommon.SingleUserException()
-        ElseIf (Err.Number = -2147220457) Then
+        ElseIf (errNumber = -2147220457) Then
             Throw New AcctingBaseClass.AcctSoftCommon.NoCompanyFileException()
         Else
-            Throw New AcctingBaseClass.AcctSoftCommon.GeneralAcctSoftException("HRESULT = " & CStr(Err.Number) & " (" & Hex(Err.Number) & ") " & Err.Description)
+            Throw New AcctingBaseClass.AcctSoftCommon.GeneralAcctSoftException("HRESULT = " & CStr(errNumber) & " (" & Hex(errNumber) & ") " & errDescription)
         End If
+    End Sub
+
+    Private Sub ReleaseQBConnection(ByVal sessionBegun As Boolean)
+        Try
+            If sessionBegun Then QBSessionMgr.EndSession()
+        Catch ex As Exception
+            log.Error(Reflection.MethodBase.GetCurrentMethod().Name, ex)
+        End Try
+        Try
+            QBSessionMgr.CloseConnection()
+        Catch ex As Exception
+            log.Error(Reflection.MethodBase.GetCurrentMethod().Name, ex)
+        End Try
     End Sub
 
     Private Sub DisconnectFromQB()
@@ -368,8 +390,7 @@ ErrorHandler:
         Return Not (QBVersion.Equals("QuickBooks Online Edition") Or QBVersion.Equals("QuickBooks Simple Start"))
     End Function
     ''' <summary>
-    ''' Shares the QBTranTypes cache with GetCCTransTypes. Whichever runs first fills the list,
-    ''' and the other then returns that same list.
+    ''' Caches its list in QBTranTypes; GetCCTransTypes keeps its own separate list.
     ''' </summary>
     Public Overrides Function GetBankTransTypes() As ArrayList
         If QBTranTypes Is Nothing Then
@@ -393,17 +414,16 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Fills QBTranTypes only when it is still Nothing, so this list holds CC entries only if
-    ''' called before GetBankTransTypes.
+    ''' Fills QBCCTranTypes only when it is still Nothing, independent of GetBankTransTypes.
     ''' </summary>
     Public Overrides Function GetCCTransTypes() As ArrayList
-        If QBTranTypes Is Nothing Then
-            QBTranTypes = New ArrayList
-            QBTranTypes.Add("CC")
-            QBTranTypes.Add("CC Credit")
+        If QBCCTranTypes Is Nothing Then
+            QBCCTranTypes = New ArrayList
+            QBCCTranTypes.Add("CC")
+            QBCCTranTypes.Add("CC Credit")
         End If
 
-        Return QBTranTypes
+        Return QBCCTranTypes
     End Function
 
     Public Overrides Function GetBills(ByVal iPayee As String) As BillsDataTable
