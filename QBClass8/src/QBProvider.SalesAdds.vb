@@ -433,7 +433,7 @@ Partial Public Class QBProvider
         If invoice.ClassRef.ToString.Length > 0 Then cmAdd.ClassRef.FullName.SetValue(invoice.ClassRef)
         If invoice.RefNumber.ToString.Length > 0 Then cmAdd.RefNumber.SetValue(invoice.RefNumber)
         If iIncludeVAT Then cmAdd.IsTaxIncluded.SetValue(True)
-        If invoice.SalesTaxRef.ToString.Length > 0 Then cmAdd.SalesTaxCodeRef.SetValue(invoice.SalesTaxRef)
+        If invoice.SalesTaxRef.ToString.Length > 0 Then cmAdd.SalesTaxCodeRef.FullName.SetValue(invoice.SalesTaxRef)
 
         'ship address
         addressRows = New DataView(addresses)
