@@ -128,15 +128,16 @@ Partial Public Class QBProvider
                                     Case SplitIndex
                                         Account = ColDataList.GetAt(ColCount).value.GetValue()
                                         SplitTrans = Account.Split(":")
-                                        ' Each pass keeps only the text after the first "·" and
-                                        ' adds ":", so "6000 · Office" becomes "Office:" and then
-                                        ' "Office" once the trailing colon is cut. After the first
-                                        ' pass no "·" is left, so later passes change nothing.
+                                        ' Each segment keeps only the text after its "·", so
+                                        ' "6000 · Office" becomes "Office". The segments are then
+                                        ' joined again with ":", so parent and child both lose
+                                        ' their numbers.
                                         For z = 0 To SplitTrans.Length - 1
-                                            If Account.Contains("·") Then
-                                                Account = Account.Split("·")(1).Trim & ":"
+                                            If SplitTrans(z).Contains("·") Then
+                                                SplitTrans(z) = SplitTrans(z).Split("·")(1).Trim
                                             End If
                                         Next
+                                        Account = String.Join(":", SplitTrans)
                                         ' Names without "·" reach here unchanged, and only a
                                         ' trailing colon is removed.
                                         If Account.EndsWith(":") Then
@@ -525,7 +526,7 @@ Partial Public Class QBProvider
                 Dim JournalLnRow2 As CommonTables.JournalLineRow
                 ' The single-line path debits the bank and credits the row's account with the same
                 ' amount, so a 500.00 deposit gives a 500.00 debit and a 500.00 credit.
-                If String.IsNullOrEmpty(iBankTran.TranItems) And iBankTran.Account.ToString.Length > 0 Then
+                If String.IsNullOrEmpty(iBankTran.TranItems) AndAlso iBankTran.Account.ToString.Length > 0 Then
                     JournalLnRow = JournalLnTbl.NewJournalLineRow
                     JournalLnRow.AccountRef = iBankTran.BankAcct
                     JournalLnRow.ClassRef = iBankTran.TranClass
@@ -664,7 +665,7 @@ Partial Public Class QBProvider
             depositAddRq.TxnDate.SetValue(iBankTran.TranDate)
             depositAddRq.DepositToAccountRef.FullName.SetValue(iBankTran.BankAcct)
             depositAddRq.Memo.SetValue(iBankTran.Memo)
-            If String.IsNullOrEmpty(iBankTran.TranItems) And iBankTran.Account.ToString.Length > 0 Then
+            If String.IsNullOrEmpty(iBankTran.TranItems) AndAlso iBankTran.Account.ToString.Length > 0 Then
                 Dim depositLineAdd As QBFC8Lib.IDepositLineAdd
                 depositLineAdd = depositAddRq.DepositLineAddList.Append()
                 depositLineAdd.ORDepositLineAdd.DepositInfo.AccountRef.FullName.SetValue(iBankTran.Account)
