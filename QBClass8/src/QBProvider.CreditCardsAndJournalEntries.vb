@@ -276,6 +276,10 @@ Partial Public Class QBProvider
 
         End If
 
+        If iIncludeVAT Then
+            lCCCreditAdd.IsTaxIncluded.SetValue(iIncludeVAT)
+        End If
+
         log.Debug("Exit:" & System.Reflection.MethodBase.GetCurrentMethod.Name)
 
     End Sub
