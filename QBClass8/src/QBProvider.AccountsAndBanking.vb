@@ -598,18 +598,18 @@ Partial Public Class QBProvider
                                     refNumber = colDataList.GetAt(colDataIndex).value.GetValue
                                 ElseIf colId = splitIndex Then
                                     split = colDataList.GetAt(colDataIndex).value.GetValue
-                                    ' splitParts is used only as a loop count. Each pass keeps the
-                                    ' text after the first "·", trimmed, plus ":". For example,
-                                    ' "1000 · Checking" becomes "Checking:" and then "Checking"
-                                    ' once the trailing colon is removed below. A value with no
-                                    ' "·" is left unchanged.
+                                    ' Each part keeps only the text after its "·", trimmed, so
+                                    ' "1000 · Checking" becomes "Checking". The parts are then
+                                    ' joined again with ":". A value with no "·" is left
+                                    ' unchanged.
                                     splitParts = split.Split(":")
                                     For idx = 0 To splitParts.Length - 1
-                                        If split.Contains("·") Then
-                                            split = split.Split("·")(1).Trim & ":"
+                                        If splitParts(idx).Contains("·") Then
+                                            splitParts(idx) = splitParts(idx).Split("·")(1).Trim
                                         End If
 
                                     Next
+                                    split = String.Join(":", splitParts)
                                     ' This strips the trailing ":" added by the loop, or one
                                     ' already present in the report value.
                                     If split.EndsWith(":") Then
