@@ -133,9 +133,9 @@ Partial Public Class QBProvider
               For j As Integer = 0 To name.DataExtRetList.Count - 1
                 dataExt = name.DataExtRetList.GetAt(j)
                 If Not dataExt.DataExtValue Is Nothing Then
-                  customerRow.DataExtensions += "<" & dataExt.DataExtName.GetValue & _
-                   ">" & dataExt.DataExtValue.GetValue.ToString & "</" & _
-                   dataExt.DataExtName.GetValue & ">" & vbCrLf
+                  customerRow.DataExtensions += "<" & System.Xml.XmlConvert.EncodeLocalName(dataExt.DataExtName.GetValue) & _
+                   ">" & System.Security.SecurityElement.Escape(dataExt.DataExtValue.GetValue.ToString) & "</" & _
+                   System.Xml.XmlConvert.EncodeLocalName(dataExt.DataExtName.GetValue) & ">" & vbCrLf
                 End If
               Next
               customerRow.DataExtensions += "</DataExtensions>" & vbCrLf

@@ -366,8 +366,8 @@ Partial Public Class QBProvider
                                 For IDX2 = 0 To custRet.DataExtRetList.Count - 1
                                     Dim dataExtRet As IDataExtRet = custRet.DataExtRetList.GetAt(IDX2)
                                     If Not dataExtRet.DataExtValue Is Nothing Then
-                                        .DataExtensions = .DataExtensions & "<" & dataExtRet.DataExtName.GetValue & ">" _
-                                             & dataExtRet.DataExtValue.GetValue.ToString & "</" & dataExtRet.DataExtName.GetValue & ">" & vbCrLf
+                                        .DataExtensions = .DataExtensions & "<" & System.Xml.XmlConvert.EncodeLocalName(dataExtRet.DataExtName.GetValue) & ">" _
+                                             & System.Security.SecurityElement.Escape(dataExtRet.DataExtValue.GetValue.ToString) & "</" & System.Xml.XmlConvert.EncodeLocalName(dataExtRet.DataExtName.GetValue) & ">" & vbCrLf
                                     End If
                                 Next
                                 .DataExtensions = .DataExtensions & "</DataExtensions>" & vbCrLf
