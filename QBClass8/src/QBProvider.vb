@@ -21,6 +21,7 @@ Partial Public Class QBProvider
     Private _QBXMLVersion As String
     Dim newPropertyValue As String
     Private QBTranTypes As ArrayList
+    Private QBCCTranTypes As ArrayList
     Private AppName As String
 
 
@@ -431,9 +432,9 @@ ErrorHandler:
 	End Function
 
     Public Overrides Function GetBankTransTypes() As ArrayList
-        ' The list is built once and kept in QBTranTypes, and GetCCTransTypes fills and returns
-        ' that same field. Whichever method runs first sets the list both return. Callers get the
-        ' cached instance itself, so any change they make shows in later calls.
+        ' The list is built once and kept in QBTranTypes; GetCCTransTypes keeps its own list in
+        ' QBCCTranTypes. Callers get the cached instance itself, so any change they make shows in
+        ' later calls.
         If Not QBTranTypes Is Nothing Then
             Return QBTranTypes
         End If
@@ -458,13 +459,13 @@ ErrorHandler:
     End Function
 
     Public Overrides Function GetCCTransTypes() As ArrayList
-        If QBTranTypes Is Nothing Then
-            QBTranTypes = New ArrayList()
-            QBTranTypes.Add("CC")
-            QBTranTypes.Add("CC Credit")
+        If QBCCTranTypes Is Nothing Then
+            QBCCTranTypes = New ArrayList()
+            QBCCTranTypes.Add("CC")
+            QBCCTranTypes.Add("CC Credit")
         End If
 
-        Return QBTranTypes
+        Return QBCCTranTypes
     End Function
 
     Public Overrides Function GetBills(ByVal iPayee As String) As BillsDataTable
