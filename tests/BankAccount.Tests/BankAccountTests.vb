@@ -168,6 +168,11 @@ Public Class BankAccountTests
             CType(find("Button1"), Button).PerformClick()
             Assert.Equal(2, CType(CType(find("ImportDGV"), DataGridView).DataSource, DataTable).Rows.Count)
             Assert.Equal("2", find("Nbr").Text)
+            ' A NatCity run after it shows its own count.
+            find("FileNameTB").Text = WriteFile("n.csv", "Date,Check Number,Description,Debit,Credit" & vbLf & "01/05/2024,17,ATM,20.00," & vbLf)
+            find("ComboBox1").Text = "NatCity"
+            CType(find("Button1"), Button).PerformClick()
+            Assert.Equal("1", find("Nbr").Text)
         End Using
     End Sub
 

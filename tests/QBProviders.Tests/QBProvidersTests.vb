@@ -62,6 +62,7 @@ Public Class QBProvidersTests
         Try
             Assert.IsType(expected, p)
             Assert.Contains("Bill Payment", p.GetBankTransTypes().Cast(Of String))
+            Assert.Contains("CC", p.GetCCTransTypes().Cast(Of String))
         Finally
             p.Dispose()
         End Try

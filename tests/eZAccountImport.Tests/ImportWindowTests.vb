@@ -239,6 +239,24 @@ Public Class ImportWindowTests
     End Sub
 
     <Fact>
+    Public Sub SplitDeposit_UndepositedFundsOpen_WhenNoSplitLineMatchesThem()
+        Dim fm As fmAcctImport = OpenStatement()
+        ClickRow(600D)
+        Dim split As fmSplit = Nothing
+        Using w As New FormWatcher(Function(f)
+                                       ' The window (or message) the button opens is closed, then the split.
+                                       If split IsNot Nothing Then Return FormWatcher.Click(split, "Cancel") AndAlso False
+                                       If TypeOf f IsNot fmSplit Then Return False
+                                       split = CType(f, fmSplit)
+                                       split.dtSplits.AddBankTransactionsRow(#1/21/2026#, "", 600D, "other", "", "", "", False, "Undeposited Funds", "", "", "", "", "", "", "", "", "", "", False, False, False, "")
+                                       Return FormWatcher.Click(f, "Undeposited Funds...")
+                                   End Function)
+            fm.tsmiSplit.PerformClick()
+            Assert.True(w.Saw("fmUndepositedFunds"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InvoiceAndBill_ArePaidByTheImport()
         Dim fm As fmAcctImport = OpenStatement()
         ' The payees are picked in the grid (the file's payees are not used by default).
