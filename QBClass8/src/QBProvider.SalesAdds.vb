@@ -18,11 +18,11 @@ Partial Public Class QBProvider
             customerOpenInvoicesTable = New CommonTables.InvoiceDataTable
             Dim qbResultSet As QBFC8Lib.IMsgSetResponse
             Dim memo As String
-            Dim openBalance As Decimal
+            Dim originalAmount As Decimal
             Dim className As String
             Dim amountPaid As Decimal
             Dim arAccount As String
-            Dim totalAmount As Decimal
+            Dim dueAmount As Decimal
             Dim dueDate As String
             Dim refNumber As String
             Dim poNumber As String
@@ -97,12 +97,13 @@ Partial Public Class QBProvider
                 Else
                     className = ""
                 End If
-                ' totalAmount takes BalanceRemaining and amountPaid takes AppliedAmount. Both are
+                ' dueAmount takes BalanceRemaining and amountPaid takes AppliedAmount. Both are
                 ' passed to the row unchanged.
-                totalAmount = invoiceRet.BalanceRemaining.GetValue
+                dueAmount = invoiceRet.BalanceRemaining.GetValue
                 amountPaid = invoiceRet.AppliedAmount.GetValue
-                ' Example: BalanceRemaining 100 and AppliedAmount 40 give an openBalance of 60.
-                openBalance = totalAmount - amountPaid
+                ' QuickBooks gives the applied amount as a negative figure, so BalanceRemaining 60
+                ' and AppliedAmount -40 give an originalAmount of 100.
+                originalAmount = dueAmount - amountPaid
                 If invoiceRet.Memo IsNot Nothing Then
                     memo = invoiceRet.Memo.GetValue
                 Else
@@ -115,7 +116,7 @@ Partial Public Class QBProvider
                 End If
                 ' qbInvoiceCustomer fills two columns and the A/R account name fills another.
                 ' Every row is marked "SUCCESS" and typed as InvoiceTypes.Invoice.
-                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), amountPaid, refNumber, poNumber, txnDate, arAccount, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, totalAmount, openBalance, "", InvoiceTypes.Invoice.ToString)
+                customerOpenInvoicesTable.AddInvoiceRow(qbInvoiceCustomer, CDate(dueDate), amountPaid, refNumber, poNumber, txnDate, arAccount, txnID, className, qbInvoiceCustomer, "SUCCESS", "", memo, False, False, "", shipMethod, dueAmount, originalAmount, "", InvoiceTypes.Invoice.ToString)
             Next
             Return customerOpenInvoicesTable
 
