@@ -100,7 +100,7 @@ Public Class fmUndepositedFunds
         For Each r As Infragistics.Win.UltraWinGrid.UltraGridRow In ugTransactions.Rows
             Dim dvSplits As New DataView(fmSplit.dtSplits)
 
-            ' Checked rows are appended to the split table as Undeposited Funds lines.
+            ' Checked rows not yet in the split table are appended to it as Undeposited Funds lines.
             dvSplits.RowFilter = "TxnID like '" & r.Cells("TxnID").Value.ToString() & "'"
             If CBool(r.Cells("Apply").Value) Then
                 If dvSplits.Count > 0 Then Continue For
@@ -116,7 +116,6 @@ Public Class fmUndepositedFunds
                 fmSplit.dtSplits.AddBankTransactionsRow(drTrans)
             Else
                 '-- check if entry is in the split table - then delete it.
-                dvSplits.RowFilter = "TxnID like '" & r.Cells("TxnID").Value.ToString() & "'"
                 ' Only the first split row with this TxnID is removed. With no wildcard, LIKE
                 ' works as an exact match.
                 If dvSplits.Count > 0 Then dvSplits(0).Delete()
