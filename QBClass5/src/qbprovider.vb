@@ -102,8 +102,8 @@ Partial Public Class QBProvider
     Private Sub ConnectToQB(ByVal iApplicationName As String, ByVal mode As Common.AttendedMode)
 
         log.Debug("Enter:" & Reflection.MethodBase.GetCurrentMethod().Name)
-        ' Any failure below jumps to ErrorHandler, leaving QBConnected False, and surfaces as
-        ' one of the typed exceptions.
+        ' No session is begun here, so QBConnected stays False until BeginSession. Any failure
+        ' below jumps to ErrorHandler and surfaces as one of the typed exceptions.
         On Error GoTo ErrorHandler
         QBSessionMgr = New QBFC5.QBSessionManagerClass()
         Dim authflags As Long = 0
@@ -149,8 +149,6 @@ Partial Public Class QBProvider
         End If
         AppName = iApplicationName
         QBSessionMgr.OpenConnection2("", iApplicationName, conntype)
-        ' No session is begun here; BeginSession sets QBConnected.
-        QBConnected = False
 
         Exit Sub
 ErrorHandler:

@@ -610,8 +610,8 @@ Partial Public Class QBProvider
 
                                     Next
                                     split = String.Join(":", splitParts)
-                                    ' This strips the trailing ":" added by the loop, or one
-                                    ' already present in the report value.
+                                    ' This strips a trailing ":" already present in the report
+                                    ' value.
                                     If split.EndsWith(":") Then
                                         split = split.Substring(0, split.Length - 1)
                                     End If

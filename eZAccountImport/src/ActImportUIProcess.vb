@@ -385,7 +385,6 @@ Module ActImportUIProcess
             ' An existing provider is reused. A provider is only built here on the first call, or
             ' after CloseAcctSoftware has set it to Nothing.
             If GAcctSoftProvider Is Nothing Then
-
                 ' A Version containing the online edition name selects the OAuth2 provider. Any
                 ' other Version goes through the desktop factory.
                 If row.Version.Contains("QuickBooks Online Edition") Then

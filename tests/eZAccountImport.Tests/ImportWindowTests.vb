@@ -245,7 +245,10 @@ Public Class ImportWindowTests
         Dim split As fmSplit = Nothing
         Using w As New FormWatcher(Function(f)
                                        ' The window (or message) the button opens is closed, then the split.
-                                       If split IsNot Nothing Then Return FormWatcher.Click(split, "Cancel") AndAlso False
+                                       If split IsNot Nothing Then
+                                           FormWatcher.Click(split, "Cancel")
+                                           Return False
+                                       End If
                                        If TypeOf f IsNot fmSplit Then Return False
                                        split = CType(f, fmSplit)
                                        split.dtSplits.AddBankTransactionsRow(#1/21/2026#, "", 600D, "other", "", "", "", False, "Undeposited Funds", "", "", "", "", "", "", "", "", "", "", False, False, False, "")
