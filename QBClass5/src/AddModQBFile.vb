@@ -53,10 +53,12 @@ Public Class AddModQBFile
         If (MessageBox.Show("We are about to access QuickBooks.  Please open QuickBooks with the company file selected.  Follow the prompts and allow unattended access to the QuickBooks File.", "Information", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.OK) Then
           Try
             Application.DoEvents()
-            Dim qbp As New QBProvider("Galsatec QuickBooks Interface", Common.AttendedMode.Unattended, CB_QBVersion.Text, CStr(DateTime.Now.Year), "US")
+            Dim qbp As New QBProvider("Galsatec QuickBooks Interface", Common.AttendedMode.Unattended, CB_QBVersion.Text, CB_QBYear.Text, "US")
             Application.DoEvents()
             qbp.BeginSession()
             _QBSuccessful = True
+            ' The test is over, so the session is ended and the connection closed.
+            qbp.Dispose()
             Application.DoEvents()
           Catch ex As Exception
             _QBSuccessful = False
