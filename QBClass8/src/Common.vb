@@ -29,7 +29,7 @@ Public Class Common
         ' When the key is missing, both ByRef outputs keep the values the caller passed in.
         If Not subKey Is Nothing Then
             Dim ascii As New System.Text.ASCIIEncoding
-            byteKey = subKey.GetValue("ConnTkt", 0)
+            byteKey = subKey.GetValue("ConnTkt", New Byte() {})
             ReDim charKey(byteKey.Length - 1)
             For i = 0 To charKey.Length - 1
                 ' Each stored byte becomes one character, reversing the one-byte-per-character
@@ -51,7 +51,7 @@ Public Class Common
         Dim i As Integer
 
         strregkey = "Software\\Intuit\\QBOEQBXMLRP\\" & appname & "\\"
-        subKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strregkey, True)
+        subKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(strregkey)
 
         ReDim byteKey(connectiontkt.Length - 1)
         For i = 0 To connectiontkt.Length - 1
@@ -59,8 +59,7 @@ Public Class Common
             ' empty ticket gives a zero-length array.
             byteKey(i) = CByte(AscW(connectiontkt.ToCharArray()(i)))
         Next
-        ' OpenSubKey does not create the key, so if it is absent nothing is written and no error
-        ' is raised.
+        ' CreateSubKey opens the key for writing, creating it when it is absent.
         If (Not subKey Is Nothing) Then
             subKey.SetValue("ConnTkt", byteKey)
             subKey.SetValue("InstallationID", connectionid)
