@@ -331,11 +331,11 @@ Partial Public Class QBProvider
             End If
 
             If iBill.SalesTaxRef.ToString.Length > 0 Then
-                BillAddRq.SalesTaxCodeRef.SetValue(iBill.SalesTaxRef)
+                BillAddRq.SalesTaxCodeRef.FullName.SetValue(iBill.SalesTaxRef)
             End If
 
             If iBill.Terms.ToString.Length > 0 Then
-                BillAddRq.TermsRef.SetValue(iBill.Terms)
+                BillAddRq.TermsRef.FullName.SetValue(iBill.Terms)
             End If
 
             ' A list whose text form is empty or one character long counts as no list. The bill
@@ -506,11 +506,11 @@ Partial Public Class QBProvider
             End If
 
             If billrow.SalesTaxRef.ToString.Length > 0 Then
-                BillAddRq.SalesTaxCodeRef.SetValue(billrow.SalesTaxRef)
+                BillAddRq.SalesTaxCodeRef.FullName.SetValue(billrow.SalesTaxRef)
             End If
 
             If billrow.Terms.ToString.Length > 0 Then
-                BillAddRq.TermsRef.SetValue(billrow.Terms)
+                BillAddRq.TermsRef.FullName.SetValue(billrow.Terms)
             End If
 
             For i = 0 To expenselines.Count - 1
@@ -645,11 +645,11 @@ Partial Public Class QBProvider
                 End If
             End If
             If billrow.SalesTaxRef.ToString.Length > 0 Then
-                VendorCreditAddRq.SalesTaxCodeRef.SetValue(billrow.SalesTaxRef)
+                VendorCreditAddRq.SalesTaxCodeRef.FullName.SetValue(billrow.SalesTaxRef)
             End If
 
             If billrow.Terms.ToString.Length > 0 Then
-                VendorCreditAddRq.TermsRef.SetValue(billrow.Terms)
+                VendorCreditAddRq.TermsRef.FullName.SetValue(billrow.Terms)
             End If
 
             Dim expLineAdd As Interop.QBFC5.IExpenseLineAdd

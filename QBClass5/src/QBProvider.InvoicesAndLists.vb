@@ -51,7 +51,7 @@ Partial Public Class QBProvider
         End If
 
         If invoice.ShipMethod.ToString.Length > 0 Then
-            InvoiceAddRq.ShipMethodRef.SetValue(invoice.ShipMethod)
+            InvoiceAddRq.ShipMethodRef.FullName.SetValue(invoice.ShipMethod)
         End If
 
         ' When false, IsTaxIncluded is left unset rather than sent as False.
@@ -60,7 +60,7 @@ Partial Public Class QBProvider
         End If
 
         If invoice.SalesTaxRef.ToString.Length > 0 Then
-            InvoiceAddRq.SalesTaxCodeRef.SetValue(invoice.SalesTaxRef)
+            InvoiceAddRq.SalesTaxCodeRef.FullName.SetValue(invoice.SalesTaxRef)
         End If
 
 
@@ -486,6 +486,7 @@ Partial Public Class QBProvider
                             finalformat = item_group_ret.Name.GetValue
                             iType = "Group"
                             sortOrder = 7
+                            iIndentLvl = 0
                             iName = finalformat
 
                         Case QBFC5.ENORItemRet.orirItemDiscountRet
@@ -509,6 +510,7 @@ Partial Public Class QBProvider
                             finalformat = item_payment_ret.Name.GetValue
                             iType = "Payment"
                             sortOrder = 9
+                            iIndentLvl = 0
                             iName = finalformat
 
                         Case QBFC5.ENORItemRet.orirItemSalesTaxRet
@@ -516,6 +518,7 @@ Partial Public Class QBProvider
                             finalformat = item_salestax_ret.Name.GetValue
                             iType = "Sales Tax Item"
                             sortOrder = 10
+                            iIndentLvl = 0
                             iName = finalformat
                         Case QBFC5.ENORItemRet.orirItemSalesTaxGroupRet
 
@@ -523,6 +526,7 @@ Partial Public Class QBProvider
                             finalformat = item_salestaxgroup_ret.Name.GetValue
                             iType = "Sales Tax Group"
                             sortOrder = 11
+                            iIndentLvl = 0
                             iName = finalformat
 
                     End Select

@@ -293,9 +293,9 @@ Partial Public Class QBProvider
                 Throw New Exception("Connection to QB required for retrieval of bank account transactions retrieval")
             End If
         Catch ex As Exception
-            ' This handler logs without rethrowing, so after an error the caller gets Nothing
-            ' instead of an exception.
+            ' The error is logged and passed on to the caller.
             log.Error("Error setting transaction clearing status. ", ex)
+            Throw ex
         End Try
 
     End Function

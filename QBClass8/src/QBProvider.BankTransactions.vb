@@ -58,8 +58,8 @@ Partial Public Class QBProvider
             CCRq.TxnDate.SetValue(iBankTran.TranDate)
             CCRq.CreditCardAccountRef.FullName.SetValue(iBankTran.BankAcct)
 
-            ' This is the same textual version check as in the check bill payment.
-            If QBXMLVersion > "2.1" Then
+            ' This is the same version check as in the check bill payment.
+            If Val(QBXMLVersion) > 2.1 Then
                 CCRq.Memo.SetValue(iBankTran.Memo)
             End If
 
@@ -107,9 +107,8 @@ Partial Public Class QBProvider
                 lBPRq.ORCheckPrint.IsToBePrinted.SetValue(False)
             End If
 
-            ' This compares version strings as text, character by character from the left, not as
-            ' numbers.
-            If QBXMLVersion > "2.1" Then
+            ' The version is compared as a number, so "13" is above 2.1.
+            If Val(QBXMLVersion) > 2.1 Then
                 lBPRq.Memo.SetValue(iBankTran.Memo)
             End If
 
@@ -325,10 +324,9 @@ Partial Public Class QBProvider
                             ParseCCChargeRet(iCCCRetList.GetAt(c), lBankTran)
 
                             If QBVersion.Equals("QuickBooks Online Edition") Then
-                                ' Online-edition charges are kept when the account name merely
-                                ' contains iAcctName, so "Visa" also keeps rows from "Visa Gold".
-                                ' Credits use an exact match instead.
-                                If lBankTran.BankAcct.Contains(iAcctName) Then
+                                ' Online-edition charges are kept only when the account name
+                                ' matches iAcctName exactly, as credits are.
+                                If lBankTran.BankAcct.Equals(iAcctName) Then
                                     CCTrans.AddBankTransactionsRow(lBankTran)
                                 End If
                             Else
@@ -389,8 +387,7 @@ Partial Public Class QBProvider
 
                             ParseCCCreditRet(iCCCRetList.GetAt(c), lBankTran)
                             If QBVersion.Equals("QuickBooks Online Edition") Then
-                                ' This is an exact name match, unlike the substring match used for
-                                ' charges.
+                                ' This is an exact name match, as for charges.
                                 If lBankTran.BankAcct.Equals(iAcctName) Then
                                     CCTrans.AddBankTransactionsRow(lBankTran)
                                 End If

@@ -124,10 +124,10 @@ Partial Public Class QBProvider
         ' unset rather than sent as False.
         If iIncludeVAT Then BillAdd.IsTaxIncluded.SetValue(True)
         If iBill.SalesTaxRef.ToString.Length > 0 Then
-            BillAdd.SalesTaxCodeRef.SetValue(iBill.SalesTaxRef)
+            BillAdd.SalesTaxCodeRef.FullName.SetValue(iBill.SalesTaxRef)
         End If
         If iBill.Terms.ToString.Length > 0 Then
-            BillAdd.TermsRef.SetValue(iBill.Terms)
+            BillAdd.TermsRef.FullName.SetValue(iBill.Terms)
         End If
         ' An ExpenseList of length 0 or 1 is treated as no list. The bill then gets one expense
         ' line built from ExpAccount, Amount and BillClass. A longer value must be XML whose first
@@ -226,10 +226,10 @@ Partial Public Class QBProvider
         If iIncludeVAT Then BillAdd.IsTaxIncluded.SetValue(True)
         If billrow.SalesTaxRef.ToString.Length > 0 Then
 
-            BillAdd.SalesTaxCodeRef.SetValue(billrow.SalesTaxRef)
+            BillAdd.SalesTaxCodeRef.FullName.SetValue(billrow.SalesTaxRef)
         End If
         If billrow.Terms.ToString.Length > 0 Then
-            BillAdd.TermsRef.SetValue(billrow.Terms)
+            BillAdd.TermsRef.FullName.SetValue(billrow.Terms)
         End If
         ' An empty table sends a bill with no expense lines, and the package's response decides
         ' the outcome.
@@ -306,13 +306,13 @@ Partial Public Class QBProvider
         If billrow.RefNo.ToString.Length > 0 Then VendorCreditAdd.RefNumber.SetValue(billrow.RefNo)
         If iIncludeVAT Then VendorCreditAdd.IsTaxIncluded.SetValue(True)
         If billrow.SalesTaxRef.ToString.Length > 0 Then
-            VendorCreditAdd.SalesTaxCodeRef.SetValue(billrow.SalesTaxRef)
+            VendorCreditAdd.SalesTaxCodeRef.FullName.SetValue(billrow.SalesTaxRef)
         End If
         If billrow.Terms.ToString.Length > 0 Then
             ' TermsRef is reached through a late-bound call, so it is resolved only at run time.
             ' This relies on Option Strict Off, which the implicit Object-to-Decimal conversion in
             ' the legacy bill builder also needs.
-            CObj(VendorCreditAdd).TermsRef.SetValue(billrow.Terms)
+            CObj(VendorCreditAdd).TermsRef.FullName.SetValue(billrow.Terms)
         End If
         For i As Integer = 0 To expenselines.Count - 1
             Dim ExpenseLineAdd As IExpenseLineAdd

@@ -138,6 +138,7 @@ Partial Public Class QBProvider
                             fullName = GroupItem.Name.GetValue
                             strType = "Group"
                             sortOrder = 7
+                            iDashCount = 0
                             sName = fullName
                         Case ENORItemRet.orirItemDiscountRet
                             discountItem = ORRet.ItemDiscountRet
@@ -156,18 +157,21 @@ Partial Public Class QBProvider
                             fullName = paymentItem.Name.GetValue
                             strType = "Payment"
                             sortOrder = 9
+                            iDashCount = 0
                             sName = fullName
                         Case ENORItemRet.orirItemSalesTaxRet
                             salesTaxItem = ORRet.ItemSalesTaxRet
                             fullName = salesTaxItem.Name.GetValue
                             strType = "Sales Tax Item"
                             sortOrder = 10
+                            iDashCount = 0
                             sName = fullName
                         Case ENORItemRet.orirItemSalesTaxGroupRet
                             salesTaxGroupItem = ORRet.ItemSalesTaxGroupRet
                             fullName = salesTaxGroupItem.Name.GetValue
                             strType = "Sales Tax Group"
                             sortOrder = 11
+                            iDashCount = 0
                             sName = fullName
                     End Select
 
@@ -250,7 +254,7 @@ Partial Public Class QBProvider
 
                 ' From qbXML 4 on, outside QBOE, only the listed fields come back. Name must stay
                 ' in the list because paging depends on it.
-                If (QBXMLVersion >= "4") And (Not IsQBOE()) Then
+                If (Val(QBXMLVersion) >= 4) And (Not IsQBOE()) Then
                     query.IncludeRetElementList.Add("ListID")
                     query.IncludeRetElementList.Add("Name")
                     query.IncludeRetElementList.Add("AccountNumber")
@@ -260,7 +264,7 @@ Partial Public Class QBProvider
                 ' several round trips. This overrides the QBOE value as well.
                 If log.IsDebugEnabled Then iMaxReturned = 10
                 ' PrefillAccountRef is requested and read only for qbXML 8 and later.
-                If QBXMLVersion >= "8" Then
+                If Val(QBXMLVersion) >= 8 Then
                     query.IncludeRetElementList.Add("PrefillAccountRef")
                 End If
                 query.ORVendorListQuery.VendorListFilter.ORNameFilter.NameRangeFilter.FromName.SetValue(sFilter)
@@ -289,7 +293,7 @@ Partial Public Class QBProvider
                                 Else
                                     accountnumber = ven.AccountNumber.GetValue
                                 End If
-                                If QBXMLVersion >= "8" Then
+                                If Val(QBXMLVersion) >= 8 Then
                                     If Not ven.PrefillAccountRefList Is Nothing Then
                                         ' Only the first prefill account is kept.
                                         PrefillAccountref = ven.PrefillAccountRefList.GetAt(0).FullName.GetValue
@@ -299,6 +303,10 @@ Partial Public Class QBProvider
                                 Else
                                     PrefillAccountref = ""
                                 End If
+
+                                ' The name range includes FromName, so a later page starts with
+                                ' the vendor that ended the page before; it is not added again.
+                                If index = 0 AndAlso vendorName.Equals(sFilter) Then Continue For
 
                                 ' This becomes the FromName of the next request, so only the last
                                 ' vendor of the page decides where paging resumes.

@@ -167,6 +167,9 @@ Partial Public Class QBProvider
                         custRet = customerRetList.GetAt(IDX)
                         'removing subcustomers
                         Try
+                            ' The name range includes FromName, so a later page starts with the
+                            ' customer that set NextName; it is not added again.
+                            If IDX = 0 AndAlso custRet.Name.GetValue().Equals(NextName) Then Continue For
                             ' Rows with Sublevel above 0 are dropped here; GetCustomerJobs keeps
                             ' them. Sublevel is read without a Nothing check, so it must be in the
                             ' response.

@@ -315,8 +315,7 @@ ErrorHandler:
         Me.QBXMLVersion = Me.QBFCLatestVersion(QBSessionMgr)
 		QBConnected = True
 
-		' Only "2" exactly is rejected here. The file-name overload rejects anything that sorts at
-		' or below "2".
+		' Only "2" exactly is rejected here. The file-name overload rejects anything at or below 2.
 		If QBXMLVersion = "2" Then
 			log.Error(System.Reflection.MethodBase.GetCurrentMethod.Name + " Invalid Version: QuickBooks 2002 version")
 			Throw New AcctSoftCommon.InvalidAcctSoftVersion()
@@ -338,9 +337,9 @@ ErrorHandler:
         QBXMLVersion = QBFCLatestVersion(QBSessionMgr)
         QBConnected = True
 
-        ' This is a string comparison, so "2" and anything sorting below it is rejected, while
-        ' "2.1" passes.
-        If QBXMLVersion <= "2" Then
+        ' The version is compared as a number, so "2" and below are rejected, while "2.1" and
+        ' two-digit versions such as "13" pass.
+        If Val(QBXMLVersion) <= 2 Then
             log.Error(System.Reflection.MethodBase.GetCurrentMethod.Name + " Invalid Version: QuickBooks 2002 version")
             Throw New AcctSoftCommon.InvalidAcctSoftVersion()
         End If

@@ -157,7 +157,6 @@ namespace QBFC8Lib
     {
         public QStr ListID => Part<QStr>();
         public QStr FullName => Part<QStr>();
-        public void SetValue(string fullName) => FullName.SetValue(fullName);
     }
 
     public abstract class QBListBase : QBNode
