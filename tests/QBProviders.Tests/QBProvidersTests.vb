@@ -205,4 +205,58 @@ Public Class QBProvidersTests
         End Try
     End Sub
 
+    <Theory, InlineData("2006"), InlineData("2009")>
+    Public Sub AnItemAfterASubItemIsListedAtTheTopLevel(year As String)
+        Dim doc = XDocument.Load(companyFile)
+        doc.Root.Add(XElement.Parse("<ItemPaymentRet><ListID>80000099-1767225600</ListID><Name>Bulk Credit</Name><IsActive>true</IsActive></ItemPaymentRet>"))
+        doc.Save(companyFile)
+        Dim p = Open(year)
+        Try
+            ' The sample's Sourdough, a sub-item, comes just before it.
+            Assert.Equal(0, p.GetItems().Single(Function(r) r("FullName").ToString = "Bulk Credit")("SubLevel"))
+        Finally
+            p.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>With debug logging on, QBClass8 reads vendors ten at a time; a session may report qbXML 13.</summary>
+    <Fact>
+    Public Sub QBClass8ReadsVendorsPageByPageOnATwoDigitQBXMLVersion()
+        Dim doc = XDocument.Load(companyFile)
+        doc.Root.SetAttributeValue("Versions", "2.1 6.0 8.0 13.0")
+        For Each name In {"Alder Mill", "Birch Dairy", "Cedar Eggs", "Dune Salt", "Elm Butter", "Fir Honey"}
+            doc.Root.Add(XElement.Parse("<VendorRet><ListID>" & name & "</ListID><Name>" & name & "</Name><IsActive>true</IsActive><Sublevel>0</Sublevel></VendorRet>"))
+        Next
+        doc.Save(companyFile)
+        log4net.LogManager.GetRepository().Configured = True
+        Dim p = Open("2009")
+        Try
+            p.BeginSession(companyFile)
+            Dim names = p.GetVendors().Select().Select(Function(r) r("Name").ToString).ToList
+            Assert.Equal(10, names.Count)
+            Assert.Equal(10, names.Distinct.Count)
+            Assert.Equal("Rent", p.GetVendors().Single(Function(r) r.Name = "Landmark Properties")("PrefillAccountRef"))
+        Finally
+            p.Dispose()
+            log4net.LogManager.GetRepository().Configured = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheOnlineEditionTicketIsStoredAndReadBack()
+        Dim app As String = "QBProviders.Tests " & Guid.NewGuid().ToString
+        Try
+            QBClass8.Common.SetQBOERegistry(app, "TGT-1", "install-1")
+            Dim ticket As String = "", installId As String = ""
+            QBClass8.Common.RetrieveQBOERegistry(app, ticket, installId)
+            Assert.Equal({"TGT-1", "install-1"}, {ticket, installId})
+            ' A key that holds no ticket reads as an empty one.
+            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\Intuit\\QBOEQBXMLRP\\" & app & "\\", True).DeleteValue("ConnTkt")
+            QBClass8.Common.RetrieveQBOERegistry(app, ticket, installId)
+            Assert.Equal("", ticket)
+        Finally
+            QBClass8.Common.ClearQBOERegistry(app)
+        End Try
+    End Sub
+
 End Class
