@@ -288,6 +288,9 @@ Partial Public Class QBProvider
                                 Dim accountnumber As String
 
                                 vendorName = ven.Name.GetValue
+                                ' The name range includes FromName, so a later page starts with
+                                ' the vendor that ended the page before; it is not added again.
+                                If index = 0 AndAlso vendorName.Equals(sFilter) Then Continue For
                                 If ven.AccountNumber Is Nothing Then
                                     accountnumber = ""
                                 Else
@@ -303,10 +306,6 @@ Partial Public Class QBProvider
                                 Else
                                     PrefillAccountref = ""
                                 End If
-
-                                ' The name range includes FromName, so a later page starts with
-                                ' the vendor that ended the page before; it is not added again.
-                                If index = 0 AndAlso vendorName.Equals(sFilter) Then Continue For
 
                                 ' This becomes the FromName of the next request, so only the last
                                 ' vendor of the page decides where paging resumes.

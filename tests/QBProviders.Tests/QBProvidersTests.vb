@@ -227,6 +227,7 @@ Public Class QBProvidersTests
         For Each name In {"Alder Mill", "Birch Dairy", "Cedar Eggs", "Dune Salt", "Elm Butter", "Fir Honey"}
             doc.Root.Add(XElement.Parse("<VendorRet><ListID>" & name & "</ListID><Name>" & name & "</Name><IsActive>true</IsActive><Sublevel>0</Sublevel></VendorRet>"))
         Next
+        ' With the sample's four active vendors they fill one page exactly.
         doc.Save(companyFile)
         log4net.LogManager.GetRepository().Configured = True
         Dim p = Open("2009")
